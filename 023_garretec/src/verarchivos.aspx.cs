@@ -1,0 +1,93 @@
+using System;
+using Microsoft.VisualBasic;
+
+namespace garretec
+{
+    public partial class verarchivos : System.Web.UI.Page
+    {
+        public verarchivos()
+        {
+            this.Init += new EventHandler(Page_Init);
+            this.Load += new EventHandler(Page_Load);
+        }
+
+        [System.Diagnostics.DebuggerStepThrough]
+        private void InitializeComponent()
+        {
+        }
+
+        private void Page_Init(object sender, EventArgs e)
+        {
+            InitializeComponent();
+        }
+
+        private void Page_Load(object sender, EventArgs e)
+        {
+            Response.Write("<br><br><br><br>");
+
+            string Path = Request["Path"];
+            string[] Archivos = null;
+            System.IO.DirectoryInfo d;
+            string PathSuperior;
+            string[] Carpetas = null;
+            string c;
+            string d2;
+            d = System.IO.Directory.GetParent(Server.MapPath(Path));
+            PathSuperior = Strings.Replace(d.FullName, Server.MapPath("/garretec"), "", 1, -1, CompareMethod.Binary);
+            PathSuperior = Strings.Replace(PathSuperior, "C:\\controlvolumetrico\\", "/garretec/archivos/", 1, -1, CompareMethod.Binary);
+
+            try
+            {
+                Carpetas = System.IO.Directory.GetDirectories(Server.MapPath(Path));
+                Archivos = System.IO.Directory.GetFiles(Server.MapPath(Path));
+            }
+            catch (Exception ex)
+            {
+                Response.Redirect(Application["PaginaError"] + "?back=-1&err=10&ref=Base Datos: " + Application["BD"] + ", Servidor: " + Application["Servidor"] + "&error=" + encripta.QuitarCambioDeLinea(ex.Message, ""));
+            }
+            if (PathSuperior != "C:\\")
+            {
+                if (PathSuperior == "C:\\controlvolumetrico")
+                {
+                    PathSuperior = "/garretec/archivos/";
+                }
+                PathSuperior = Strings.Replace(PathSuperior, "/", "\\", 1, -1, CompareMethod.Binary);
+
+                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + PathSuperior + "'>" + Flechitas(PathSuperior) + "</a><br><br>");
+            }
+            foreach (string Carpeta in Carpetas)
+            {
+                d2 = "/" + Strings.Replace(Carpeta, Server.MapPath("/"), "", 1, -1, CompareMethod.Binary);
+                d2 = Strings.Replace(d2, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
+                d2 = Strings.Replace(d2, "/", "\\", 1, -1, CompareMethod.Binary);
+
+                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + d2 + "'>" + UltimaCarpeta(d2) + "</a>");
+            }
+            Response.Write("<br>");
+            foreach (string Carpeta in Archivos)
+            {
+                c = "/" + Strings.Replace(Carpeta, Server.MapPath("/"), "", 1, -1, CompareMethod.Binary);
+                c = Strings.Replace(c, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
+                Response.Write("<br><a href='" + c + "' target=_blank>" + UltimaCarpeta(c) + "</a>");
+            }
+        }
+
+        protected string UltimaCarpeta(string Path)
+        {
+            int o;
+            string d;
+            o = Strings.InStrRev(Path, "\\", -1, CompareMethod.Binary);
+            d = Strings.Right(Path, checked(Strings.Len(Path) - o));
+            return d;
+        }
+
+        protected string Flechitas(string Path)
+        {
+            string d;
+            string d2;
+            d2 = Strings.Replace(Path, "\\", "->", 1, -1, CompareMethod.Binary);
+            d = Strings.Right(d2, checked(Strings.Len(d2) - 2));
+            return d;
+        }
+    }
+}
