@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="subirarchivo2.aspx.vb" Inherits="garretec.subirarchivo2" AspCompat="true" EnableSessionState="True" Debug="true" %>
+<%@ Page Language="vb" AutoEventWireup="false" Inherits="garretec.subirarchivo2" AspCompat="true" EnableSessionState="True" Debug="true" %>
 <HTML>
 	<HEAD>
 		<LINK href="/garretec/css/Estilo1.css" rel="stylesheet"></LINK>

@@ -1,4 +1,4 @@
-<%@ Page language="vb" Inherits="garretec.reporte_dispensarios_op" src="reporte_dispensarios_op.aspx.vb" AutoEventWireup="false" %>
+<%@ Page language="vb" Inherits="garretec.reporte_dispensarios_op" AutoEventWireup="false" %>
 <!DOCTYPE HTML PUBLIC "-//W3C//DTD HTML 4.0 Transitional//EN">
 <HTML>
 	<HEAD>

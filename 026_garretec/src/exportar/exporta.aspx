@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" Inherits="garretec.exporta" CodeFile="exporta.aspx.vb" %>
+<%@ Page Language="vb" AutoEventWireup="false" Inherits="garretec.exporta" %>
 <!DOCTYPE HTML PUBLIC "-//W3C//DTD HTML 4.0 Transitional//EN">
 <HTML>
 	<HEAD>

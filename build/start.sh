@@ -1,0 +1,75 @@
+#!/usr/bin/env bash
+# Starts the program on 127.0.0.1 (after build/build.sh): PostgreSQL and the SQL Server stand-in,
+# mono-fastcgi-server4 serving out/www/garretec as /garretec, and nginx in front of it.
+# Site: http://127.0.0.1:${WEB_PORT:-8080}/garretec/garretec.aspx   Stop: build/start.sh stop
+set -euo pipefail
+cd "$(dirname "$0")/.."
+root=$PWD
+run=$root/out/run
+web_port=${WEB_PORT:-8080}
+fcgi_port=${FCGI_PORT:-9000}
+sql_port=${SQL_PORT:-14330}
+mkdir -p "$run/bin"
+
+stop() {
+  [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
+  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:" 2>/dev/null || true
+  [ -x stubs/sqlserver/start.sh ] && stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
+  sleep 1
+}
+stop
+[ "${1:-}" = stop ] && exit 0
+
+# Registry settings read by Global.asax (HKLM\SOFTWARE\VELLARO\VELLARO) through MONO_REGISTRY_PATH.
+reg=$run/registry/LocalMachine/software/vellaro/vellaro
+mkdir -p "$reg"
+cat > "$reg/values.xml" <<XML
+<values>
+<value name="BaseDatos" type="string">${GARRETEC_BD:-GARRETEC}</value>
+<value name="ServidorSQL" type="string">127.0.0.1,$sql_port</value>
+</values>
+XML
+
+# Mono compiles Language="vb" markup with a command named vbnc: Roslyn's vbc.exe.
+vbc=$(ls "$root"/out/packages/microsoft.net.compilers.toolset/*/tasks/net472/vbc.exe | head -1)
+printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$vbc" > "$run/bin/vbnc"
+chmod +x "$run/bin/vbnc"
+
+[ -x stubs/sqlserver/start.sh ] && SQL_PORT=$sql_port stubs/sqlserver/start.sh
+
+MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
+  nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \
+  "/socket=tcp:127.0.0.1:$fcgi_port" > "$run/fastcgi.log" 2>&1 &
+
+mkdir -p "$run/nginx"
+cat > "$run/nginx.conf" <<CONF
+pid $run/nginx.pid;
+error_log $run/nginx-error.log;
+events {}
+http {
+  access_log off;
+  client_body_temp_path $run/nginx;
+  fastcgi_temp_path $run/nginx;
+  client_max_body_size 20m;
+  server {
+    listen 127.0.0.1:$web_port;
+    root $root/out/www;
+    location /garretec/ {
+      include /etc/nginx/fastcgi_params;
+      fastcgi_param PATH_INFO "";
+      fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+      fastcgi_read_timeout 600s;
+      fastcgi_pass 127.0.0.1:$fcgi_port;
+    }
+  }
+}
+CONF
+nginx -c "$run/nginx.conf"
+
+for i in $(seq 1 120); do
+  code=$(curl -s -o /dev/null -w '%{http_code}' "http://127.0.0.1:$web_port/garretec/comunes/error.aspx" || true)
+  [ "$code" = 200 ] && { echo "garretec: http://127.0.0.1:$web_port/garretec/garretec.aspx"; exit 0; }
+  sleep 1
+done
+echo "the site did not answer; see $run/fastcgi.log" >&2
+exit 1
