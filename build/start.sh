@@ -2,6 +2,7 @@
 # Starts the program on 127.0.0.1 (after build/build.sh): PostgreSQL and the SQL Server stand-in,
 # mono-fastcgi-server4 serving out/www/garretec as /garretec, and nginx in front of it.
 # Site: http://127.0.0.1:${WEB_PORT:-8080}/garretec/garretec.aspx   Stop: build/start.sh stop
+# Ports: WEB_PORT, FCGI_PORT, SQL_PORT (the stand-in), GARRETEC_PG_PORT; data in GARRETEC_PG_DIR.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 root=$PWD

@@ -1,10 +1,18 @@
+Imports System.Data
+Imports System.Data.SqlClient
 Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
-' Acceso al programa en marcha (build/start.sh) para las pruebas de paginas.
+' Acceso al programa en marcha (build/start.sh) y a su base de datos para las pruebas.
 Public Module Sitio
-    Public ReadOnly Url As String = If(Environment.GetEnvironmentVariable("GARRETEC_URL"), "http://127.0.0.1:8080/garretec")
+    Public ReadOnly Url As String = "http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & "/garretec"
+    Public ReadOnly Conexion As String = "data source=127.0.0.1," & If(Environment.GetEnvironmentVariable("SQL_PORT"), "14330") & _
+        ";initial catalog=GARRETEC;user id=SQLAdmin;password=YOUR_DB_PASSWORD"
+
+    ' Usuario de database/02_catalogos.sql, con todas las opciones.
+    Public Const Usuario As String = "admin"
+    Public Const Clave As String = "admin"
 
     ' Un cliente con su propia sesion (cookies) que no sigue las redirecciones.
     Public Function Cliente() As HttpClient
@@ -12,7 +20,38 @@ Public Module Sitio
         Return New HttpClient(Manejador) With {.Timeout = TimeSpan.FromMinutes(5)}
     End Function
 
+    ' Entra con el usuario a la pagina (ruta bajo /garretec) como lo hace garretec.aspx.
+    Public Function Entrar(ByVal C As HttpClient, ByVal Pagina As String, Optional ByVal ClaveUsada As String = Clave) As HttpResponseMessage
+        Dim Datos As New Dictionary(Of String, String) From {{"Bandera", "1"}, {"CSobreNombre", Usuario}, {"CClave", ClaveUsada}, {"NumEs", "1"}}
+        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Datos)).Result
+    End Function
+
     Public Function Texto(ByVal Html As String) As String
         Return WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(Html, "<[^>]*>", " "), "\s+", " "))
+    End Function
+
+    ' Corre T-SQL en la base de datos; los parametros van como @p0, @p1...
+    Public Function Ejecutar(ByVal Sql As String, ByVal ParamArray Valores() As Object) As Integer
+        Using Conn As New SqlConnection(Conexion)
+            Conn.Open()
+            Return Comando(Conn, Sql, Valores).ExecuteNonQuery()
+        End Using
+    End Function
+
+    Public Function Consultar(ByVal Sql As String, ByVal ParamArray Valores() As Object) As DataTable
+        Dim Tabla As New DataTable()
+        Using Conn As New SqlConnection(Conexion)
+            Conn.Open()
+            Tabla.Load(Comando(Conn, Sql, Valores).ExecuteReader())
+        End Using
+        Return Tabla
+    End Function
+
+    Private Function Comando(ByVal Conn As SqlConnection, ByVal Sql As String, ByVal Valores() As Object) As SqlCommand
+        Dim Cmd As New SqlCommand(Sql, Conn)
+        For i As Integer = 0 To Valores.Length - 1
+            Cmd.Parameters.AddWithValue("@p" & i, Valores(i))
+        Next
+        Return Cmd
     End Function
 End Module
