@@ -14,12 +14,13 @@ mkdir -p "$run/bin"
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
-  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:" 2>/dev/null || true
-  [ -x stubs/sqlserver/start.sh ] && stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
+  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:$root/out/www/garretec/" 2>/dev/null || true
+  GARRETEC_PG_DIR=${GARRETEC_PG_DIR:-$run/pg} stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
   sleep 1
 }
 stop
 [ "${1:-}" = stop ] && exit 0
+# With `reset`, the stand-in's catalogs are made anew from database/*.sql (see below).
 
 # Registry settings read by Global.asax (HKLM\SOFTWARE\VELLARO\VELLARO) through MONO_REGISTRY_PATH.
 reg=$run/registry/LocalMachine/software/vellaro/vellaro
@@ -36,7 +37,15 @@ vbc=$(ls "$root"/out/packages/microsoft.net.compilers.toolset/*/tasks/net472/vbc
 printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$vbc" > "$run/bin/vbnc"
 chmod +x "$run/bin/vbnc"
 
-[ -x stubs/sqlserver/start.sh ] && SQL_PORT=$sql_port stubs/sqlserver/start.sh
+# The SQL Server stand-in and its catalogs: made from database/*.sql when missing;
+# `build/start.sh reset` makes them anew.
+export GARRETEC_PG_DIR=${GARRETEC_PG_DIR:-$run/pg}
+sql=stubs/sqlserver/start.sh
+$sql start "$sql_port"
+for bd in "${GARRETEC_BD:-GARRETEC}" GARRETECBAK; do
+  [ "${1:-}" = reset ] && $sql query master "Drop Database $bd" >/dev/null 2>&1 || true
+  $sql query "$bd" "Select Count(*) From TEstaciones" >/dev/null 2>&1 || $sql load "$bd" database/*.sql
+done
 
 MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
   nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \

@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 build/build.sh
 dotnet build tests/garretec.Tests.vbproj -nologo -v:q -clp:ErrorsOnly -o out/tests
-build/start.sh
+build/start.sh reset
 set +e
 mono out/packages/xunit.runner.console/*/tools/net472/xunit.console.exe out/tests/garretec.Tests.dll \
   -parallel none -noshadow "$@" | tee out/tests/output.txt
