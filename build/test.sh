@@ -6,7 +6,7 @@ build/build.sh
 dotnet build tests/garretec.Tests.vbproj -nologo -v:q -clp:ErrorsOnly -o out/tests
 build/start.sh reset
 set +e
-mono out/packages/xunit.runner.console/*/tools/net472/xunit.console.exe out/tests/garretec.Tests.dll \
+MONO_IOMAP=all mono out/packages/xunit.runner.console/*/tools/net472/xunit.console.exe out/tests/garretec.Tests.dll \
   -parallel none -noshadow "$@" | tee out/tests/output.txt
 rc=${PIPESTATUS[0]}
 set -e

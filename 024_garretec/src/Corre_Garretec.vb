@@ -120,7 +120,7 @@ Public Module corre_garretec
         Dim Sqlcoves As New SqlCommand
         Dim Connectioncoves As SqlConnection
         Dim FechaDentro As String
-        Dim FechaUltimaRecepcionConDatos As String
+        Dim FechaUltimaRecepcionConDatos As Date
         Dim AUX As SqlDataReader
         Dim FechaMenorRecepcionConDatos As Boolean
         Movimiento = ""
@@ -251,7 +251,7 @@ Public Module corre_garretec
         Try
             ' The operation mode is mapped through TTModoOperPC to an EstadoPemex, and that
             ' state's Siglas go on the line.
-            Movimiento = "Str(NumDispensario, 2)+'|'+ Str(NumPosCarga, 2)+'|'+ dbo.ClaveProductoPemexManguera(TEstadosDispensarios.NumPosCarga, TEstadosDispensarios.NumManguera)+'|'+ (Select Siglas From TTEstadoPemex Where EstadoPemex = (Select EstadoPemex From TTModoOperPC Where ModoOperPC = TEstadosDispensarios.ModoOperacion))+'|'+ Convert(Char (22), Fecha, 21)+'|' as Movimiento From TEstadosDispensarios Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumEs = " & NumEs & " Order By Fecha"
+            Movimiento = "Str(NumDispensario, 2)+'|'+ Str(NumPosCarga, 2)+'|'+ dbo.ClaveProductoPemexManguera(TEstadosDispensarios.NumEs, TEstadosDispensarios.NumPosCarga, TEstadosDispensarios.NumManguera)+'|'+ (Select Siglas From TTEstadoPemex Where EstadoPemex = (Select EstadoPemex From TTModoOperPC Where ModoOperPC = TEstadosDispensarios.ModoOperacion))+'|'+ Convert(Char (22), Fecha, 21)+'|' as Movimiento From TEstadosDispensarios Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumEs = " & NumEs & " Order By Fecha"
             StrResultado = GenerarArchivoGeneral(Movimiento, "", "", "", "", "ADI", Folder, StrConexionSql, NumEs, Serve, False, FechaInicial, FechaFinal)
             If StrResultado = "ok" Then
 
@@ -420,7 +420,7 @@ Public Module corre_garretec
         ' file. With Verificar the loop below opens it on the first row.
         If Not Verificar Then
             Try
-                myfileStream = New System.IO.FileStream(Nombrecarpeta & "\" & Nombrearchivo, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+                myfileStream = New System.IO.FileStream(Nombrecarpeta & "\" & Nombrearchivo, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 myfile = New System.IO.StreamWriter(myfileStream)
             Catch ex As Exception
                 Connectioncoves.Close()
@@ -440,7 +440,7 @@ Public Module corre_garretec
             While medio.Read()
                 If Abierto = False Then
                     Try
-                        myfileStream = New System.IO.FileStream(Nombrecarpeta & "\" & Nombrearchivo, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+                        myfileStream = New System.IO.FileStream(Nombrecarpeta & "\" & Nombrearchivo, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                         myfile = New System.IO.StreamWriter(myfileStream)
                     Catch ex As Exception
                         Connectioncoves.Close()

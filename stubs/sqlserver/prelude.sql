@@ -130,6 +130,7 @@ BEGIN
   RETURN lpad(round(x, d)::text, n);
 END $$;
 CREATE OR REPLACE FUNCTION tsql.str(x double precision, n int DEFAULT 10, d int DEFAULT 0) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT tsql.str(x::numeric, n, d)';
+CREATE OR REPLACE FUNCTION tsql.str(x text, n int DEFAULT 10, d int DEFAULT 0) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT tsql.str(x::numeric, n, d)';
 CREATE OR REPLACE FUNCTION tsql.isnumeric(x text) RETURNS int LANGUAGE sql IMMUTABLE AS $$
   SELECT CASE WHEN x ~ '^\s*[-+]?\$?\s*(\d[\d,]*\.?\d*|\.\d+)([eEdD][-+]?\d+)?\s*$' THEN 1 ELSE 0 END $$;
 CREATE OR REPLACE FUNCTION tsql.isnumeric(x numeric) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN x IS NULL THEN 0 ELSE 1 END';
