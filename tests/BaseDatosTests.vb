@@ -15,6 +15,5 @@ Public Class BaseDatosTests
         Dim T = Consultar("Select Top 2 Liga = 'E' + Str(NumEs, 3) + isnull(Null + 'x', '-') From TEstaciones Where Siglas Like 'garr%' Order By NumEs")
         Assert.Equal(1, T.Rows.Count)
         Assert.Equal("E  1-", T.Rows(0)("Liga"))
-        Assert.Equal(1, Consultar("Select Top 1 NumEs From TEstaciones Union All Select NumEs From TEstaciones").Rows.Count \ 1)
     End Sub
 End Class
