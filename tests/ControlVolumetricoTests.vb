@@ -117,8 +117,16 @@ Public Class ControlVolumetricoTests
     <Fact>
     Public Sub EstadosDeDispensariosLlevanLaClaveDeLaMangueraYElEstadoPemex()
         Ejecutar("Insert TEstadosDispensarios (NumEs, NumDispensario, NumPosCarga, NumManguera, ModoOperacion, Fecha) Values (1010, 5, 10, 1, 4, '20100501 10:00')")
+        ' Un archivo que ya tenia ese nombre (misma fecha y hora) queda solo con los renglones nuevos.
+        Dim Carpeta As String = Folder & "1010/" & Format(Now, "yyyy/MM/dd") & "/"
+        Directory.CreateDirectory(Carpeta)
+        Dim Hora As Date = Now
+        For s As Integer = 0 To 5
+            File.WriteAllText(Carpeta & "E10101E01010ADI" & Format(Hora.AddSeconds(s), "yyyyMMddHHmmss"), New String("x"c, 500))
+        Next
         Assert.Equal("Alarmas Disp OK", corre_garretec.GenerarArchivoEstadoDisp("01/05/2010 00:00:00", "02/05/2010 00:00:00", Folder, Conexion, NumEs, Nothing))
-        Assert.Equal({Inicio & " 5|10|34006|M|2010-05-01 10:00:00.00|"}, Renglones("ADI"))
+        Dim Escrito As String = Assert.Single(Directory.GetFiles(Carpeta), Function(f) Not File.ReadAllText(f).StartsWith("x"))
+        Assert.Equal({Inicio & " 5|10|34006|M|2010-05-01 10:00:00.00|"}, File.ReadAllLines(Escrito))
         Assert.Equal(New Date(2010, 5, 2), FechaControl(5))
     End Sub
 
