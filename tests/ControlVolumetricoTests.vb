@@ -11,6 +11,7 @@ Imports garretec
 ' Archivos de control volumetrico, dibujos de tanques e importacion de existencias (024), llamados
 ' directamente como los llamaba el programa que los programaba. Estacion 1010, tanque 1, posicion 10.
 Public Class ControlVolumetricoTests
+    Implements IDisposable
     Private Const NumEs As Integer = 1010
     Private Const Inicio As String = "CVO100101AA1|E10101|"
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "cv10-" & Guid.NewGuid().ToString("N")) & "/"
@@ -26,6 +27,10 @@ Public Class ControlVolumetricoTests
         For Each Tabla As String In {"TExistenciasTanques", "TEstadosTanques", "TRecepcion", "TMovs", "TEstadosDispensarios"}
             Ejecutar("Delete " & Tabla & " Where NumEs = 1010")
         Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
     End Sub
 
     ' El unico archivo de la clase bajo Folder\1010\aaaa\mm\dd (fecha de hoy), con su nombre.
