@@ -40,4 +40,67 @@ Public Class condicion_reporte
     Protected WithEvents CNumColumnaReporte As TextBox
     Protected WithEvents CTipoCondicion As TextBox
 
+    ' Muestra la condicion que pide la columna NumColumna del formato: "Between" (rango de fechas),
+    ' "Menor" o "Mayor" (hasta o desde una fecha), "Char" (texto) o "Float" (numeros separados por
+    ' comas); Descripcion es el nombre de la columna.
+    Public Sub MostrarCondicion(ByVal NumColumna As Integer, ByVal TipoCondicion As String, ByVal Descripcion As String)
+        CNumColumnaReporte.Text = NumColumna
+        CTipoCondicion.Text = Trim(TipoCondicion)
+        LDateTime1.Text = Descripcion
+        LDateTime2.Text = Descripcion
+        LDateTime.Text = Descripcion & IIf(CTipoCondicion.Text = "Menor", " Hasta", " Desde")
+        LChar.Text = Descripcion
+        LFloat.Text = Descripcion
+        PanelFechasBetween.Visible = (CTipoCondicion.Text = "Between")
+        PanelFechaMenorMayor.Visible = (CTipoCondicion.Text = "Menor" Or CTipoCondicion.Text = "Mayor")
+        PanelChar.Visible = (CTipoCondicion.Text = "Char")
+        PanelFloat.Visible = (CTipoCondicion.Text = "Float")
+        Me.Visible = True
+    End Sub
+
+    Public ReadOnly Property NumColumnaReporte() As Integer
+        Get
+            Return CInt(Val(CNumColumnaReporte.Text))
+        End Get
+    End Property
+
+    Public ReadOnly Property TipoCondicion() As String
+        Get
+            Return CTipoCondicion.Text
+        End Get
+    End Property
+
+    ' Primer valor de la condicion: la fecha inicial (o la unica fecha) como dd/MM/yyyy HH:mm, el
+    ' texto o la lista de numeros.
+    Public ReadOnly Property Valor1() As String
+        Get
+            Select Case CTipoCondicion.Text
+                Case "Between"
+                    Return FechaCapturada(CFechaInicial.Text, CHoraInicial.Text)
+                Case "Menor", "Mayor"
+                    Return FechaCapturada(CFecha.Text, CHora.Text)
+                Case "Char"
+                    Return Trim(CCharr.Text)
+                Case "Float"
+                    Return Trim(CFloat.Text)
+            End Select
+            Return ""
+        End Get
+    End Property
+
+    ' Segundo valor: la fecha final del rango.
+    Public ReadOnly Property Valor2() As String
+        Get
+            If CTipoCondicion.Text = "Between" Then
+                Return FechaCapturada(CFechaFinal.Text, CHoraFinal.Text)
+            End If
+            Return ""
+        End Get
+    End Property
+
+    ' La fecha dd-mm-aaaa y la hora hhmm capturadas, como dd/MM/yyyy HH:mm.
+    Private Function FechaCapturada(ByVal Fecha As String, ByVal Hora As String) As String
+        Return Replace(Trim(Fecha), "-", "/") & " " & Fechas.Hora5(Hora)
+    End Function
+
 End Class
