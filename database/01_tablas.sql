@@ -569,6 +569,14 @@ Create Table dbo.TFormatosReportesColumnas (
   OrdenColumna int not null,
   FormatoDateTime varchar(30) not null default '',
   Reporteada bit not null default 1,
+  -- 009: la columna (Campo de TMovs o TFacturas, titulo Descripcion), su condicion (Between, Menor,
+  -- Mayor, Char, Float o vacia), los valores que captura la forma y si se suma en los totales
+  Descripcion varchar(40) not null default '',
+  Campo varchar(40) not null default '',
+  TipoCondicion varchar(10) not null default '',
+  Valor1 varchar(60) null,
+  Valor2 varchar(60) null,
+  Sumar bit not null default 0,
   primary key (NumFormatoReporte, OrdenColumna))
 GO
 -- 009, 025: resultado de ReportePersonalizado*; el codigo las borra y el procedimiento las crea

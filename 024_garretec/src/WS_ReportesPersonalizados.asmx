@@ -1,0 +1,1 @@
+<%@ WebService Language="vb" Class="garretec.WS_ReportesPersonalizados" %>
