@@ -60,7 +60,12 @@ Public Class ReportesPersonalizadosTests
         Dim Destino As String = R.Headers.Location.OriginalString
         Assert.Contains("reporte_personalizado.aspx?TipoReporte=" & Num & "&NumEs=1", Destino)
 
-        Dim T As String = Texto(C.GetStringAsync(Url & Destino.Substring("/garretec".Length)).Result)
+        Dim Reporte As String = C.GetStringAsync(Url & Destino.Substring("/garretec".Length)).Result
+        Dim T As String = Texto(Reporte)
+        ' La liga Excel regresa el mismo reporte como hoja de Excel.
+        Dim Excel As HttpResponseMessage = Enviar(C, Destino.Substring("/garretec".Length), Reporte, "__EVENTTARGET", "LinkExcel")
+        Assert.Equal("application/vnd.ms-excel", Excel.Content.Headers.ContentType.MediaType)
+        Assert.Contains("I9 Premium", Excel.Content.ReadAsStringAsync().Result)
         Assert.Contains("Periodo: 01/09/2019 00:00:00 - 30/09/2019 23:59:00", T)
         Assert.Matches("(?i)Fecha Producto Litros Importe 10/09/2019 I9 Magna 10 190[.,]5.* 20/09/2019 I9 Premium 20 420", T)
         Assert.DoesNotContain("999", T)

@@ -271,7 +271,7 @@ Public Class reporte_personalizado
         Dim Archivo As String = "\garretec\temporales\MovimientosGasolinera.txt"
         Dim FileSys, VarFile As Object, RowCount, ColCount As Integer
 
-        FileSys = Server.CreateObject("Scripting.FileSystemObject") 'Crea el Objeto
+        FileSys = CreateObject("Scripting.FileSystemObject") 'Crea el Objeto
         VarFile = FileSys.CreateTextFile(Server.MapPath(Archivo)) 'en el FileSys
         For RowCount = 0 To Datos.Items.Count - 1
             ' The column count comes from the first row. With zero rows the outer loop never runs,
