@@ -416,7 +416,7 @@ Partial Class formato_factura
                     Case Else
                         'Crea el archivo temporal que tendra el redireccionador
                         Dim SrcFolderF2Xvariable As Object = Application("FolderFacturas") + "FacturaPrevia.txt"
-                        Dim fs2 As Object = Server.CreateObject("Scripting.FileSystemObject")
+                        Dim fs2 As Object = CreateObject("Scripting.FileSystemObject")
                         Dim a2 As Object = fs2.CreateTextFile(Server.MapPath(SrcFolderF2Xvariable))
                         a2.writeLine(strHTML)
                         a2.close()

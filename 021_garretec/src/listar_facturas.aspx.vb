@@ -34,7 +34,7 @@ Public Class listar_facturas
                 Else
                     ' JavaScriptStringEncode escapes the request values for use inside the quoted
                     ' JavaScript string.
-                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("EnCarpetaFE_PDF").Trim) + "/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("NombreArchivoFacturaElectronica").Trim) + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
+                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("CarpetaEnFE_PDF").Trim) + "/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("NombreArchivoFacturaElectronica").Trim) + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
                 End If
 
             Else

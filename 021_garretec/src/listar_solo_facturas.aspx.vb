@@ -25,7 +25,7 @@ Partial Class listar_solo_facturas
                 If Left(Request("NombreArchivoFacturaElectronica"), 7) = "MENSAJE" Then
                     lblEjecutar.Text = "<script>window.open('/garretec/comunes/mensajes.asp?mensaje1=Mensaje Facturacion Electronica&Mensaje2=" & Archivo & "','Mensaje','scrollbars=yes,resizable=no,width=350,height=290,left=150,top=150;');</script>"
                 Else
-                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + Request("EnCarpetaFE_PDF").Trim + "/" + Request("NombreArchivoFacturaElectronica").Trim + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
+                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + Request("CarpetaEnFE_PDF").Trim + "/" + Request("NombreArchivoFacturaElectronica").Trim + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
                 End If
             Else
                 lblEjecutar.Text = ""
