@@ -7,11 +7,10 @@ Imports System.Data.SqlClient
 ' archivo de impresion.
 Public Module Facturas
     ' Elementos de TElementosFact (database/02_catalogos.sql) que se llenan con datos de la factura.
-    Private Const ElemFolio As Integer = 1, ElemFecha As Integer = 2, ElemRazonSocial As Integer = 3, ElemRFC As Integer = 4
-    Private Const ElemDireccion As Integer = 5, ElemCiudad As Integer = 6, ElemCodigoPostal As Integer = 7
-    Private Const ElemCantidad As Integer = 8, ElemDescripcion As Integer = 9, ElemPrecio As Integer = 10, ElemImporte As Integer = 11
-    Private Const ElemSubtotal As Integer = 12, ElemIVA As Integer = 13, ElemTotal As Integer = 14, ElemImporteLetra As Integer = 15
-    Private Const ElemInfoAdicional As Integer = 16, ElemTipoPago As Integer = 17, ElemConcepto As Integer = 18, ElemCancelada As Integer = 19
+    Private Const ElemRazonSocial As Integer = 1, ElemRFC As Integer = 2, ElemDireccion As Integer = 3, ElemColonia As Integer = 4
+    Private Const ElemCiudad As Integer = 5, ElemFecha As Integer = 6, ElemCantidad As Integer = 7, ElemImporte As Integer = 10
+    Private Const ElemSubtotal As Integer = 11, ElemIVA As Integer = 12, ElemTotal As Integer = 13, ElemImporteLetra As Integer = 14
+    Private Const ElemFolio As Integer = 15
 
     ' Regresa "0" si no hubo conexion, "1" si fallo la consulta, o el texto de la factura.
     ' Con un elemento encimado en otro regresa "Error:<elemento>:". La factura electronica regresa
@@ -38,9 +37,8 @@ Public Module Facturas
             Dim Datos As New Collections.Generic.Dictionary(Of Integer, String)
             Dim NumFormato As Integer, TamanoFact As Integer, NumArtFact As Integer, IVADesglosado As Integer
             Dim Monto As Double
-            Cmd.CommandText = "Select F.Concepto, F.Monto, F.InfoAdicional, F.Cancelada, S.Descripcion As Serie, S.NumFormatoFactura, " & _
-                "T.TamañoFact, T.NumArtFact, T.IVADesglosado, E.RazonSocial, E.RFC, E.Direccion, E.Colonia, E.Ciudad, E.CodigoPostal, " & _
-                "TipoPago = (Select Descripcion From TTPago Where TipoPago = F.TipoPago) " & _
+            Cmd.CommandText = "Select F.Monto, S.Descripcion As Serie, S.NumFormatoFactura, " & _
+                "T.TamañoFact, T.NumArtFact, T.IVADesglosado, E.RazonSocial, E.RFC, E.Direccion, E.Colonia, E.Ciudad, E.CodigoPostal " & _
                 "From TFacturas F Join TSeriesFact S On S.NumSerie = F.NumSerie " & _
                 "Join TTFormatoFactura T On T.NumFormatoFactura = S.NumFormatoFactura " & _
                 "Left Join TEmpresas E On E.NumEmpresa = F.NumEmpresa " & _
@@ -56,13 +54,9 @@ Public Module Facturas
                 Datos(ElemFecha) = FormatDateTime(FechaEmision, DateFormat.ShortDate)
                 Datos(ElemRazonSocial) = Trim(Dr("RazonSocial") & "")
                 Datos(ElemRFC) = Trim(Dr("RFC") & "")
-                Datos(ElemDireccion) = Trim(Dr("Direccion") & "") & " " & Trim(Dr("Colonia") & "")
-                Datos(ElemCiudad) = Trim(Dr("Ciudad") & "")
-                Datos(ElemCodigoPostal) = Trim(Dr("CodigoPostal") & "")
-                Datos(ElemInfoAdicional) = Trim(Dr("InfoAdicional") & "")
-                Datos(ElemTipoPago) = Trim(Dr("TipoPago") & "")
-                Datos(ElemConcepto) = Trim(Dr("Concepto") & "")
-                If Cancelada Or CInt(Dr("Cancelada")) = 1 Then Datos(ElemCancelada) = "CANCELADA"
+                Datos(ElemDireccion) = Trim(Dr("Direccion") & "")
+                Datos(ElemColonia) = Trim(Dr("Colonia") & "")
+                Datos(ElemCiudad) = Trim(Dr("Ciudad") & "") & If(Trim(Dr("CodigoPostal") & "") <> "", " C.P. " & Trim(Dr("CodigoPostal") & ""), "")
             End Using
 
             Dim Subtotal As Double = Monto / (1 + IVA / 100)
