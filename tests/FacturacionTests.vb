@@ -1,0 +1,265 @@
+Imports System.Data
+Imports System.IO
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Facturacion (issue 7): clientes, factura de mostrador, de tickets, series, formato, reimpresion,
+' mantenimiento y reporte mensual, por el programa en marcha. Datos con prefijo 7 (series 7001,
+' 7002, formato 7001, productos 7001-7003, empresas "F7 ...").
+Public Class FacturacionTests
+    Private Shared ReadOnly Temporales As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "www", "garretec", "temporales")
+    Private Shared Preparado As Boolean
+
+    ' La estacion de trabajo de quien llama (REMOTE_HOST) con las dos series, el formato de factura y los productos.
+    Private Shared Sub Preparar()
+        If Preparado Then Return
+        Ejecutar("If Not Exists (Select * From TEstacionesTrabajo Where NombreMaquina = 'localhost' and NumEs = 1) " & _
+                 "Insert TEstacionesTrabajo (NumEs, NombreMaquina, Descripcion) Values (1, 'localhost', 'Caja')")
+        Ejecutar("Update TEstacionesTrabajo Set NumSerie1 = 7001, NumSerie2 = 7002 Where NombreMaquina = 'localhost'")
+        Ejecutar("Delete TPosFactura Where NumFormatoFactura = 7001 Delete TTFormatoFactura Where NumFormatoFactura = 7001 " & _
+                 "Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion, NumArtFact, TamañoFact, IVADesglosado) Values (7001, 1, 'F7 Carta', 10, 30, 0)")
+        ' Razon social 1, RFC 2, Fecha 6, Cantidad 7, Descripcion 8, Importe 10, Total 13, Folio 15
+        For Each P As Integer() In {New Integer() {1, 2, 5, 40, 1}, New Integer() {2, 3, 5, 15, 1}, New Integer() {6, 2, 60, 10, 1}, _
+                                    New Integer() {7, 8, 1, 8, 2}, New Integer() {8, 8, 10, 30, 1}, New Integer() {10, 8, 41, 12, 2}, _
+                                    New Integer() {13, 20, 41, 12, 2}, New Integer() {15, 1, 60, 10, 1}}
+            Ejecutar("Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (7001, @p0, @p1, @p2, @p3, @p4)", P(0), P(1), P(2), P(3), P(4))
+        Next
+        Ejecutar("Delete TSeriesFact Where NumSerie In (7001, 7002) " & _
+                 "Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (7001, 1, 'F7A', 100, 7001) " & _
+                 "Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (7002, 1, 'F7B', 500, 7001)")
+        Ejecutar("Delete TProductos Where Producto In (7001, 7002, 7003) " & _
+                 "Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Disponibles, Tipo) Values (7001, 'M7', 'F7 Magna', 20, 20, 0, 0, 1) " & _
+                 "Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Disponibles, Tipo) Values (7002, 'A7', 'F7 Aceite', 100, 100, 0, 5, 0) " & _
+                 "Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Disponibles, Tipo, FolioVales) Values (7003, 'V7', 'F7 Vale', 50, 50, 0, 100, 2, 1000)")
+        Preparado = True
+    End Sub
+
+    Private Shared Function Empresa(ByVal Nombre As String, ByVal TipoEmpresa As Integer) As Integer
+        Ejecutar("Insert TEmpresas (RazonSocial, Siglas, RFC, Direccion, Colonia, Ciudad, Estado, TipoEmpresa, EstadoOper) Values (@p0, @p1, @p2, 'Calle 7', 'Centro', 'Zapopan', 14, @p3, 1)", _
+                 Nombre, Left(Nombre.Replace(" ", ""), 10), "RFC" & Nombre.GetHashCode().ToString("X"), TipoEmpresa)
+        Return CInt(Consultar("Select Max(NumEmpresa) From TEmpresas Where RazonSocial = @p0", Nombre).Rows(0)(0))
+    End Function
+
+    ' --- Formularios de Web Forms: campos del HTML, post-back de un boton o de una liga ---
+    Private Shared Function Campos(ByVal Html As String) As Dictionary(Of String, String)
+        Dim D As New Dictionary(Of String, String)
+        For Each M As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
+            Dim Nombre As String = Atributo(M.Value, "name"), Tipo As String = Atributo(M.Value, "type").ToLower()
+            If Nombre = "" OrElse Tipo = "submit" OrElse Tipo = "button" OrElse Tipo = "image" Then Continue For
+            If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
+            D(Nombre) = If(Tipo = "checkbox" AndAlso Atributo(M.Value, "value") = "", "on", WebUtility.HtmlDecode(Atributo(M.Value, "value")))
+        Next
+        For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]+)""[^>]*>(.*?)</select>", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+            Dim Opcion As Match = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""|<option[^>]*value=""([^""]*)""[^>]*selected")
+            If Not Opcion.Success Then Opcion = Regex.Match(M.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
+            If Opcion.Success Then D(M.Groups(1).Value) = WebUtility.HtmlDecode(Opcion.Groups(1).Value & Opcion.Groups(2).Value)
+        Next
+        Return D
+    End Function
+
+    Private Shared Function Atributo(ByVal Etiqueta As String, ByVal Nombre As String) As String
+        Dim M As Match = Regex.Match(Etiqueta, "\s" & Nombre & "=""([^""]*)""", RegexOptions.IgnoreCase)
+        Return If(M.Success, M.Groups(1).Value, "")
+    End Function
+
+    ' Nombre (name) del control cuyo id termina en Id.
+    Private Shared Function NombreDe(ByVal Html As String, ByVal Id As String) As String
+        Return Regex.Match(Html, "name=""([^""]*\$" & Id & "|" & Id & ")""").Groups(1).Value
+    End Function
+
+    ' Manda el formulario de Html a la pagina con los cambios; Boton es el name del boton o "" .
+    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Cambios As Dictionary(Of String, String), Optional ByVal Boton As String = "", Optional ByVal Liga As String = "") As HttpResponseMessage
+        Dim D As Dictionary(Of String, String) = Campos(Html)
+        For Each K As String In Cambios.Keys
+            If Cambios(K) Is Nothing Then D.Remove(K) Else D(K) = Cambios(K)
+        Next
+        If Boton <> "" Then D(Boton) = "x"
+        If Liga <> "" Then D("__EVENTTARGET") = Liga : D("__EVENTARGUMENT") = ""
+        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(D)).Result
+    End Function
+
+    ' Sigue las redirecciones y regresa el HTML final.
+    Private Shared Function Seguir(ByVal C As HttpClient, ByVal R As HttpResponseMessage) As String
+        For i As Integer = 1 To 5
+            If CInt(R.StatusCode) <> 302 Then Exit For
+            R = C.GetAsync(New Uri(New Uri(Url & "/"), R.Headers.Location)).Result
+        Next
+        Return R.Content.ReadAsStringAsync().Result
+    End Function
+
+    Private Shared Function Ubicacion(ByVal R As HttpResponseMessage) As String
+        Return If(R.Headers.Location Is Nothing, "", R.Headers.Location.ToString())
+    End Function
+
+    ' Entra a la pagina y elige la serie 7001 en selecciona_serie; regresa el HTML de la pagina.
+    Private Shared Function EntrarConSerie(ByVal C As HttpClient, ByVal Pagina As String) As String
+        Dim R As HttpResponseMessage = Entrar(C, Pagina)
+        Dim Html As String = Seguir(C, R)
+        Assert.Contains("F7B", Html)
+        Dim Liga As String = Regex.Match(Html, "7001</td>.*?__doPostBack\('([^']+)'", RegexOptions.Singleline).Groups(1).Value
+        Return Seguir(C, Enviar(C, "/facturacion/selecciona_serie.aspx", Html, New Dictionary(Of String, String), Liga:=Liga))
+    End Function
+
+    ' Agrega un renglon a la factura de mostrador.
+    Private Shared Function Agregar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Producto As String, ByVal Cantidad As String) As String
+        Dim Lista As String = NombreDe(Html, "CProducto")
+        Dim Valor As String = Regex.Match(Html, "value=""(\d+#" & Producto & ")""").Groups(1).Value
+        Return Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{Lista, Valor}, {NombreDe(Html, "CCantidad"), Cantidad}}, NombreDe(Html, "BtnAgregar")).Content.ReadAsStringAsync().Result
+    End Function
+
+    <Fact>
+    Public Sub FacturaDeMostradorDeContadoGrabaFacturaArticulosMovimientosYArchivo()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Contado SA", 3)
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7001").Rows(0)(0))
+        Dim C As HttpClient = Cliente()
+        Dim Pagina As String = "/facturacion/factura_rapida.aspx?NumEmpresa=" & NumEmpresa
+        Dim Html As String = EntrarConSerie(C, Pagina)
+        Assert.Contains("F7 Contado SA", Html)
+        Html = Agregar(C, Pagina, Html, "M7", "200")
+        Html = Agregar(C, Pagina, Html, "A7", "2")
+        Assert.Contains("F7 Aceite", Html)
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnRealizarFactura"))
+        Assert.Contains("listar_empresas_factura.aspx", Ubicacion(R))
+
+        Dim F As DataTable = Consultar("Select Monto, MontoPagado, TipoFactura, Cancelada From TFacturas Where NumFactura = @p0 and NumSerie = 7001 and NumEmpresa = @p1", Folio, NumEmpresa)
+        Assert.Equal(1, F.Rows.Count)
+        Assert.Equal(400D, CDec(F.Rows(0)("Monto")))
+        Assert.Equal(3, CInt(F.Rows(0)("TipoFactura")))
+        Assert.Equal(2, Consultar("Select * From TArticulosFactura Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows.Count)
+        Assert.Equal(2, Consultar("Select * From TMovs Where NumFactura = @p0 and NumSerie = 7001 and NumEmpresa = @p1 and TipoMov = 2", Folio, NumEmpresa).Rows.Count)
+        Assert.Equal(3.0, CDbl(Consultar("Select Disponibles From TProductos Where Producto = 7002").Rows(0)(0)))
+        Assert.Equal(Folio + 1, CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7001").Rows(0)(0)))
+        Dim Impreso As String = File.ReadAllText(Path.Combine(Temporales, "FF7A.txt"))
+        Assert.Contains("F7 Contado SA", Impreso)
+        Assert.Contains("F7A" & Folio, Impreso)
+        Assert.Matches("F7 Aceite\s+200\.00", Impreso)
+    End Sub
+
+    <Fact>
+    Public Sub ReglasDeLaFacturaDeMostrador()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Sin Credito SA", 3)
+        Dim C As HttpClient = Cliente()
+        Dim Pagina As String = "/facturacion/factura_rapida.aspx?NumEmpresa=" & NumEmpresa
+        Dim Html As String = EntrarConSerie(C, Pagina)
+        ' Vales: el monto debe dar vales enteros (50 cada uno)
+        Dim Html2 As String = Agregar(C, Pagina, Html, "V7", "75")
+        Assert.Contains("Cantidad incorrecta de vales", Html2)
+        ' Piezas: no mas de las que hay
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Html, "CProducto"), Regex.Match(Html, "value=""(\d+#A7)""").Groups(1).Value}, {NombreDe(Html, "CCantidad"), "99"}}, NombreDe(Html, "BtnAgregar"))
+        Assert.Contains("err=913", Ubicacion(R))
+        ' Credito: solo a empresas de credito
+        Html = Agregar(C, Pagina, Html, "M7", "100")
+        Html2 = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Html, "CMonto"), "50"}}, NombreDe(Html, "BtnRealizarFactura")).Content.ReadAsStringAsync().Result
+        Assert.Contains("No puedes hacer una Factura de Credito", Html2)
+        Assert.Equal(0, Consultar("Select * From TFacturas Where NumEmpresa = @p0", NumEmpresa).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FacturaDeTicketsMarcaLosTickets()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Tickets SA", 3)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Precio, Monto, NumEmpresa, NumFactura) Values (1, 7, 7001, 2, 10, 20, 200, 0, 0)")
+        Dim T1 As Integer = CInt(Consultar("Select Max(NumMov) From TMovs").Rows(0)(0))
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Precio, Monto, NumEmpresa, NumFactura) Values (1, 7, 7001, 2, 5, 20, 100, 0, 0)")
+        Dim T2 As Integer = T1 + 1
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7001").Rows(0)(0))
+        Dim C As HttpClient = Cliente()
+        Dim Pagina As String = "/facturacion/factura_tickets.aspx?NumEmpresa=" & NumEmpresa
+        Dim Html As String = EntrarConSerie(C, Pagina)
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Html, "CFolios"), T1 & "," & T2}}, NombreDe(Html, "BtnFolios")).Content.ReadAsStringAsync().Result
+        Assert.Contains("F7 Magna", Html)
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnRealizarFactura"))
+        Assert.Contains("listar_empresas_factura.aspx", Ubicacion(R))
+        Assert.Equal(2, Consultar("Select * From TMovs Where NumMov In (@p0, @p1) and NumFactura = @p2 and NumSerie = 7001", T1, T2, Folio).Rows.Count)
+        Assert.Equal(300D, CDec(Consultar("Select Monto From TFacturas Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows(0)(0)))
+        Assert.Equal(15.0, CDbl(Consultar("Select Volumen From TArticulosFactura Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub AltaDeEmpresaYListaDeEmpresas()
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Seguir(C, Entrar(C, "/facturacion/alta_empresa_facturacion.aspx?Opcion=0"))
+        Dim Cambios As New Dictionary(Of String, String) From {{"CRazonSocial", "F7 Nueva Alta"}, {"CDireccion", "Calle 7"}, {"CCiudad", "Tepic"}, {"CColonia", "Centro"}, _
+            {"CEstado", "18"}, {"CCodigoPostal", "63000"}, {"CRFC", "FNA700101"}, {"CRFC2", "AB1"}, {"CTelefono", "311-000"}, {"CFax", "311-001"}}
+        Enviar(C, "/facturacion/alta_empresa_facturacion.aspx?Opcion=0", Html, Cambios, "BtnAceptar")
+        Dim E As DataTable = Consultar("Select RFC, TipoEmpresa, Fax From TEmpresas Where RazonSocial = 'F7 Nueva Alta'")
+        Assert.Equal("FNA700101 AB1", E.Rows(0)("RFC").ToString().Trim())
+        Assert.Equal(3, CInt(E.Rows(0)("TipoEmpresa")))
+        ' La lista para facturar la encuentra y lleva a la factura de mostrador
+        Html = Seguir(C, C.GetAsync(Url & "/facturacion/listar_empresas_factura.aspx?opcion=1").Result)
+        Html = Enviar(C, "/facturacion/listar_empresas_factura.aspx?opcion=1", Html, New Dictionary(Of String, String) From {{"CBusqueda", "F7 Nueva"}}, "BtnBuscar").Content.ReadAsStringAsync().Result
+        Assert.Contains("F7 Nueva Alta", Html)
+    End Sub
+
+    <Fact>
+    Public Sub ElFormatoMueveElElementoEnElTextoImpreso()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Formato SA", 3)
+        Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, MontoPagado) Values (7, 7001, @p0, GetDate(), 116, 116) " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, MontoPagado) Values (7, 7002, @p0, GetDate(), 116, 116)", NumEmpresa)
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Seguir(C, Entrar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001"))
+        ' RFC (elemento 2) pasa del renglon 3 al 5, columna 9
+        Dim Fila As String = Regex.Match(Html, "<td>2</td>.*?</tr>", RegexOptions.Singleline).Value
+        Dim Cambios As New Dictionary(Of String, String) From {{NombreDe(Fila, "CRenglon"), "5"}, {NombreDe(Fila, "CColumna"), "9"}}
+        Dim R As HttpResponseMessage = Enviar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001", Html, Cambios, NombreDe(Html, "BtnAceptar"))
+        Assert.Contains("formatos.aspx?MostrarFactura=1", Ubicacion(R))
+        Dim Lineas() As String = File.ReadAllText(Path.Combine(Temporales, "FacturaPrevia.txt")).Split(New String() {vbCrLf}, StringSplitOptions.None)
+        Assert.StartsWith("        RFC", Lineas(4))
+        Assert.DoesNotContain("RFC", Lineas(2))
+        ' Un elemento encimado en otro no se imprime
+        Fila = Regex.Match(Html, "<td>1</td>.*?</tr>", RegexOptions.Singleline).Value
+        Html = Seguir(C, C.GetAsync(Url & "/facturacion/formato_factura.aspx?NumFormatoFactura=7001").Result)
+        Cambios = New Dictionary(Of String, String) From {{NombreDe(Fila, "CRenglon"), "5"}, {NombreDe(Fila, "CColumna"), "10"}}
+        Html = Enviar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001", Html, Cambios, NombreDe(Html, "BtnAceptar")).Content.ReadAsStringAsync().Result
+        Ejecutar("Update TPosFactura Set Renglon = 2, Columna = 5 Where NumFormatoFactura = 7001 and NumElementoFact = 1 " & _
+                 "Update TPosFactura Set Renglon = 3, Columna = 5 Where NumFormatoFactura = 7001 and NumElementoFact = 2")
+        Assert.Contains("se esta empalmando", Html)
+    End Sub
+
+    <Fact>
+    Public Sub ReimpresionConOtroFolioCancelaLaAnteriorYMantenimientoLaLista()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Reimpresion SA", 3)
+        Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (8, 7002, @p0, GetDate(), 'F7 Concepto', 50, 50) " & _
+                 "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (8, 7002, 'F7 Magna', 2.5, 20, 50, 6.9)", NumEmpresa)
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7001").Rows(0)(0))
+        Dim C As HttpClient = Cliente()
+        EntrarConSerie(C, "/facturacion/listar_empresas_mantenimiento_facturas.aspx")
+        ' Mantenimiento: facturas de la empresa
+        Dim Html As String = Seguir(C, C.GetAsync(Url & "/facturacion/listar_facturas.aspx?NumEmpresa=" & NumEmpresa).Result)
+        Assert.Contains("F7 Concepto", Html)
+        ' Reimpresion con nuevo folio de la serie elegida (7001)
+        Dim R As HttpResponseMessage = C.GetAsync(Url & "/facturacion/reimpresion_factura.aspx?NumFactura=8&NumSerie=7002&NuevoFolio=1&TipoBusqueda=1&NumEmpresa=" & NumEmpresa).Result
+        Assert.Contains("listar_facturas.aspx?CarpetaEnFE_PDF=", Ubicacion(R))
+        Assert.Equal(1, CInt(Consultar("Select Cancelada From TFacturas Where NumFactura = 8 and NumSerie = 7002").Rows(0)(0)))
+        Assert.Equal(0, CInt(Consultar("Select Cancelada From TFacturas Where NumFactura = @p0 and NumSerie = 7001 and NumEmpresa = @p1", Folio, NumEmpresa).Rows(0)(0)))
+        Assert.Equal(1, Consultar("Select * From TArticulosFactura Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows.Count)
+        Assert.Contains("F7A" & Folio, File.ReadAllText(Path.Combine(Temporales, "FF7A.txt")))
+        ' La lista por serie y folio muestra la nueva
+        Html = Seguir(C, C.GetAsync(Url & "/facturacion/listar_solo_facturas.aspx?FacturaInicial=" & Folio & "&FacturaFinal=" & Folio & "&NumSerie=7001").Result)
+        Assert.Contains("F7 Concepto", Html)
+    End Sub
+
+    <Fact>
+    Public Sub ReporteMensualSumaVentasYFacturado()
+        Preparar()
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, TipoVenta, Fecha, Volumen, Precio, Monto) Values (1, 7, 7001, 2, 1, '20200310 10:00', 10, 20, 200) " & _
+                 "Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, TipoVenta, Fecha, Volumen, Precio, Monto) Values (1, 7, 7001, 2, 6, '20200311 10:00', 3, 20, 60) " & _
+                 "Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, TipoVenta, Fecha, Volumen, Precio, Monto, NumFactura, NumSerie) Values (1, 7, 7001, 2, 1, '20200312 10:00', 5, 20, 100, 9, 7002) " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, MontoPagado) Values (9, 7002, 0, '20200312', 100, 100)")
+        Dim C As HttpClient = Cliente()
+        Dim Pagina As String = "/facturacion/factura_mensual/factura_mensual.aspx"
+        Dim Html As String = Seguir(C, Entrar(C, Pagina))
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CProducto", "7001"}, {"CFechaInicial", "01/03/2020"}, {"CHoraInicial", "0000"}, _
+            {"CFechaFinal", "31/03/2020"}, {"CHoraFinal", "2359"}}, "BtnBuscarMovimientos").Content.ReadAsStringAsync().Result
+        Assert.Matches("id=""LVentasTotal""[^>]*>360\.00<", Html)
+        Assert.Matches("id=""LFacturadoTotal""[^>]*>100\.00<", Html)
+        Assert.Matches("id=""LVentasJarreo""[^>]*>60\.00<", Html)
+        Assert.Matches("id=""LSugerido""[^>]*>200\.00<", Html)
+    End Sub
+End Class
