@@ -26,7 +26,7 @@ Public Class FacturacionTests
                                     New Integer() {13, 20, 41, 12, 2}, New Integer() {15, 1, 60, 10, 1}}
             Ejecutar("Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (7001, @p0, @p1, @p2, @p3, @p4)", P(0), P(1), P(2), P(3), P(4))
         Next
-        Ejecutar("Delete TSeriesFact Where NumSerie In (7001, 7002) " & _
+        Ejecutar("Delete TFacturas Where NumSerie In (7001, 7002) Delete TArticulosFactura Where NumSerie In (7001, 7002) Delete TSeriesFact Where NumSerie In (7001, 7002) " & _
                  "Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (7001, 1, 'F7A', 100, 7001) " & _
                  "Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (7002, 1, 'F7B', 500, 7001)")
         Ejecutar("Delete TProductos Where Producto In (7001, 7002, 7003) " & _
@@ -98,7 +98,7 @@ Public Class FacturacionTests
         Dim R As HttpResponseMessage = Entrar(C, Pagina)
         Dim Html As String = Seguir(C, R)
         Assert.Contains("F7B", Html)
-        Dim Liga As String = Regex.Match(Html, "7001</td>.*?__doPostBack\('([^']+)'", RegexOptions.Singleline).Groups(1).Value
+        Dim Liga As String = Regex.Match(Html, "7001</td>.*?__doPostBack\((?:'|&#39;)([^'&]+)", RegexOptions.Singleline).Groups(1).Value
         Return Seguir(C, Enviar(C, "/facturacion/selecciona_serie.aspx", Html, New Dictionary(Of String, String), Liga:=Liga))
     End Function
 
@@ -122,7 +122,7 @@ Public Class FacturacionTests
         Html = Agregar(C, Pagina, Html, "A7", "2")
         Assert.Contains("F7 Aceite", Html)
         Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnRealizarFactura"))
-        Assert.Contains("listar_empresas_factura.aspx", Ubicacion(R))
+        Assert.Contains("listar_empresas_factura.aspx", Uri.UnescapeDataString(Ubicacion(R)))
 
         Dim F As DataTable = Consultar("Select Monto, MontoPagado, TipoFactura, Cancelada From TFacturas Where NumFactura = @p0 and NumSerie = 7001 and NumEmpresa = @p1", Folio, NumEmpresa)
         Assert.Equal(1, F.Rows.Count)
@@ -173,7 +173,7 @@ Public Class FacturacionTests
         Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Html, "CFolios"), T1 & "," & T2}}, NombreDe(Html, "BtnFolios")).Content.ReadAsStringAsync().Result
         Assert.Contains("F7 Magna", Html)
         Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnRealizarFactura"))
-        Assert.Contains("listar_empresas_factura.aspx", Ubicacion(R))
+        Assert.Contains("listar_empresas_factura.aspx", Uri.UnescapeDataString(Ubicacion(R)))
         Assert.Equal(2, Consultar("Select * From TMovs Where NumMov In (@p0, @p1) and NumFactura = @p2 and NumSerie = 7001", T1, T2, Folio).Rows.Count)
         Assert.Equal(300D, CDec(Consultar("Select Monto From TFacturas Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows(0)(0)))
         Assert.Equal(15.0, CDbl(Consultar("Select Volumen From TArticulosFactura Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows(0)(0)))

@@ -71,7 +71,7 @@ Public Class formatos
             ' file path is mapped on the server and its backslashes are turned into forward
             ' slashes so it can sit in the URL.
             If Request("MostrarFactura") = "1" Then
-                Response.Write("<script>window.open('/garretec/SelvotoExe/wfm.dll/Archivo?archivo=" & Replace(Server.MapPath("\garretec\temporales\FacturaPrevia.txt"), "\", "/") & "','FacturaPrevia','resizable=no,width=1024,height=700,left=0,top=0');</script>")
+                Response.Write("<script>window.open('/garretec/SelvotoExe/wfm.dll/Archivo?archivo=" & Replace(Server.MapPath("/garretec/temporales/FacturaPrevia.txt"), "\", "/") & "','FacturaPrevia','resizable=no,width=1024,height=700,left=0,top=0');</script>")
 
             End If
 
