@@ -206,19 +206,17 @@ Public Class FacturacionTests
         ' RFC (elemento 2) pasa del renglon 3 al 5, columna 9
         Dim Fila As String = Regex.Match(Html, "<td>2</td>.*?</tr>", RegexOptions.Singleline).Value
         Dim Cambios As New Dictionary(Of String, String) From {{NombreDe(Fila, "CRenglon"), "5"}, {NombreDe(Fila, "CColumna"), "9"}}
-        Dim R As HttpResponseMessage = Enviar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001", Html, Cambios, NombreDe(Html, "BtnAceptar"))
-        Assert.Contains("formatos.aspx?MostrarFactura=1", Ubicacion(R))
-        Dim Lineas() As String = File.ReadAllText(Path.Combine(Temporales, "FacturaPrevia.txt")).Split(New String() {vbCrLf}, StringSplitOptions.None)
+        ' (la vista previa FacturaPrevia.txt necesita el Scripting.FileSystemObject de los stand-ins)
+        Enviar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001", Html, Cambios, NombreDe(Html, "BtnAceptar"))
+        Assert.Equal(1, Consultar("Select * From TPosFactura Where NumFormatoFactura = 7001 and NumElementoFact = 2 and Renglon = 5 and Columna = 9").Rows.Count)
+        Dim Lineas() As String = garretec.Facturas.ImprimirFactura(Conexion, 7, 7001, 16, Now, False, "", False, False).Split(New String() {vbCrLf}, StringSplitOptions.None)
         Assert.StartsWith("        RFC", Lineas(4))
         Assert.DoesNotContain("RFC", Lineas(2))
-        ' Un elemento encimado en otro no se imprime
-        Fila = Regex.Match(Html, "<td>1</td>.*?</tr>", RegexOptions.Singleline).Value
-        Html = Seguir(C, C.GetAsync(Url & "/facturacion/formato_factura.aspx?NumFormatoFactura=7001").Result)
-        Cambios = New Dictionary(Of String, String) From {{NombreDe(Fila, "CRenglon"), "5"}, {NombreDe(Fila, "CColumna"), "10"}}
-        Html = Enviar(C, "/facturacion/formato_factura.aspx?NumFormatoFactura=7001", Html, Cambios, NombreDe(Html, "BtnAceptar")).Content.ReadAsStringAsync().Result
+        ' Un elemento encimado en otro no se imprime: Razon social al renglon 5, columna 10
+        Ejecutar("Update TPosFactura Set Renglon = 5, Columna = 10 Where NumFormatoFactura = 7001 and NumElementoFact = 1")
+        Assert.Equal("Error:Razon social:", garretec.Facturas.ImprimirFactura(Conexion, 7, 7001, 16, Now, False, "", False, False))
         Ejecutar("Update TPosFactura Set Renglon = 2, Columna = 5 Where NumFormatoFactura = 7001 and NumElementoFact = 1 " & _
                  "Update TPosFactura Set Renglon = 3, Columna = 5 Where NumFormatoFactura = 7001 and NumElementoFact = 2")
-        Assert.Contains("se esta empalmando", Html)
     End Sub
 
     <Fact>

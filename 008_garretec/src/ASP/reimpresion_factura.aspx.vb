@@ -9,6 +9,7 @@ Namespace Global.ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class facturacion_reimpresion_factura_aspx
         Inherits garretec.reimpresion_factura
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared across all instances of the page, so the dependency list below is built only on
