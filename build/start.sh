@@ -50,7 +50,6 @@ done
 MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
   nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \
   "/socket=tcp:127.0.0.1:$fcgi_port" > "$run/fastcgi.log" 2>&1 &
-echo $! > "$run/fastcgi.pid"
 
 mkdir -p "$run/nginx"
 cat > "$run/nginx.conf" <<CONF
