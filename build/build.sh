@@ -14,7 +14,7 @@ dotnet restore build/tools.csproj --packages out/packages -v:q
 # The web root /garretec: each part's src tree without its code, plus bin/.
 site=out/www/garretec
 rm -rf out/www
-mkdir -p "$site/bin"
+mkdir -p "$site/bin" "$site/temporales/graficos"
 for d in 0*/src; do
   (cd "$d" && find . -type f ! -name '*.vb' ! -name '*.cs' ! -name '*.*proj' ! -path './ASP/*' \
      ! -path './obj/*' ! -path './bin/*' -exec cp --parents -t "$root/$site" {} +)
