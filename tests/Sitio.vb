@@ -21,8 +21,8 @@ Public Module Sitio
     End Function
 
     ' Entra con el usuario a la pagina (ruta bajo /garretec) como lo hace garretec.aspx.
-    Public Function Entrar(ByVal C As HttpClient, ByVal Pagina As String, Optional ByVal ClaveUsada As String = Clave) As HttpResponseMessage
-        Dim Datos As New Dictionary(Of String, String) From {{"Bandera", "1"}, {"CSobreNombre", Usuario}, {"CClave", ClaveUsada}, {"NumEs", "1"}}
+    Public Function Entrar(ByVal C As HttpClient, ByVal Pagina As String, Optional ByVal ClaveUsada As String = Clave, Optional ByVal UsuarioUsado As String = Usuario) As HttpResponseMessage
+        Dim Datos As New Dictionary(Of String, String) From {{"Bandera", "1"}, {"CSobreNombre", UsuarioUsado}, {"CClave", ClaveUsada}, {"NumEs", "1"}}
         Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Datos)).Result
     End Function
 
