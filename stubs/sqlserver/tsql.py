@@ -533,6 +533,11 @@ class Translator:
                 parts += [cur, it]; cur = []
             else:
                 cur.append(it)
+        # ORDER BY after a UNION names the output columns: 'Order By T.Col' becomes 'Order By Col'.
+        o = next((k for k in range(len(cur) - 1) if U(cur[k]) == 'ORDER' and U(cur[k + 1]) == 'BY'), None) if parts else None
+        if o is not None:
+            cur = cur[:o] + [t for k, t in enumerate(cur) if k >= o and not (k + 1 < len(cur) and getattr(cur[k + 1], 'v', None) == '.'
+                             and getattr(t, 'k', None) in ('id', 'qid')) and not (getattr(t, 'v', None) == '.' and k > o)]
         parts.append(cur)
         out, limit, top = [], None, ctx.top
         for p in parts:
