@@ -83,7 +83,7 @@ Partial Class reporte_inicial_corte_turno_excel
                   "and Fecha >= TPosCarga.FechaCorte and Fecha < '" + FechaHasta + "' " + _
                   "and TMovs.NumPosCarga in (" + PosCargas + ") " + _
                   "and TMovs.NumEs = " + Session("NumEs").ToString() + " " + _
-                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2) " + _
+                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2, TPosCarga.Producto3) " + _
                   "and TipoMov = 2 " + _
                   "and NumCorte = 0 " + _
                   "Group By TMovs.Producto, TPosCarga.Descripcion, TMovs.NumPosCarga " + _
@@ -131,7 +131,7 @@ Partial Class reporte_inicial_corte_turno_excel
                   "and Fecha >= TPosCarga.FechaCorte and Fecha < '" + FechaHasta + "' " + _
                   "and TMovs.NumPosCarga in (" + PosCargas + ") " + _
                   "and TMovs.NumEs = " + Session("NumEs").ToString() + " " + _
-                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2) " + _
+                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2, TPosCarga.Producto3) " + _
                   "and TipoMov = 2 " + _
                   "and NumCorte = 0 " + _
                   "Group By TMovs.Producto"
@@ -175,7 +175,7 @@ Partial Class reporte_inicial_corte_turno_excel
                   "and Fecha >= TPosCarga.FechaCorte and Fecha < '" + FechaHasta + "' " + _
                   "and TMovs.NumPosCarga in (" + PosCargas + ") " + _
                   "and TMovs.NumEs = " + Session("NumEs").ToString() + " " + _
-                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2) " + _
+                  "and TMovs.Producto in (TPosCarga.Producto1, TPosCarga.Producto2, TPosCarga.Producto3) " + _
                   "and TipoMov = 2 " + _
                   "and NumCorte = 0 " + _
                   "Group By TMovs.Producto"
