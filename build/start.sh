@@ -14,7 +14,7 @@ mkdir -p "$run/bin"
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
-  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:" 2>/dev/null || true
+  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:$root/out/www/garretec/ "  2>/dev/null || true
   [ -x stubs/sqlserver/start.sh ] && stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
   sleep 1
 }
