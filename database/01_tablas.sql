@@ -239,7 +239,7 @@ Create Table dbo.TPosCarga (
   Prepago money not null default 0,
   NumMov int not null default 0,
   NumUsuario int not null default 0,
-  FechaMov datetime null,
+  FechaMov datetime null default getdate(),
   FechaCorte datetime not null default getdate(),
   primary key (NumEs, NumPosCarga))
 GO

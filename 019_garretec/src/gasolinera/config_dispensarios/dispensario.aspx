@@ -81,7 +81,7 @@
 								<asp:BoundColumn DataField="NumManguera1" HeaderText="Manguera 1"></asp:BoundColumn>
 								<asp:BoundColumn DataField="NumManguera2" HeaderText="Manguera 2"></asp:BoundColumn>
 								<asp:BoundColumn DataField="Mangueras" HeaderText="Mangueras"></asp:BoundColumn>
-								<asp:BoundColumn DataField="FechaMov" HeaderText="Ultimo Movimiento" DataFormatString="{0:dd/MM/yyyy HH:mm}" NullDisplayText="01/01/2000 00:00"></asp:BoundColumn>
+								<asp:BoundColumn DataField="FechaMov" HeaderText="Ultimo Movimiento" DataFormatString="{0:dd/MM/yyyy HH:mm}"></asp:BoundColumn>
 							</Columns>
 						</asp:datagrid></td>
 				</tr>
