@@ -29,6 +29,7 @@ cat > "$reg/values.xml" <<XML
 <values>
 <value name="BaseDatos" type="string">${GARRETEC_BD:-GARRETEC}</value>
 <value name="ServidorSQL" type="string">127.0.0.1,$sql_port</value>
+<value name="FolderArchivosGARRETEC" type="string">$run/controlvolumetrico/</value>
 </values>
 XML
 
