@@ -1,0 +1,203 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Issue 4: posiciones de carga, dispensarios, tickets y tanques (claves 41 a 49 de la estacion 1).
+Public Class BombasTests
+    Private Const Lista As String = "/gasolinera/config_dispensarios/listar_dispensarios.aspx"
+
+    ' Folder de los archivos de control volumetrico que build/start.sh da al sitio.
+    Private Shared ReadOnly Folder As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "run", "controlvolumetrico", "0001"))
+
+    ' Deja la estacion 1 con la impresora 41, el dispensario 41 y su posicion 41 (Magna manguera 1, Premium manguera 2).
+    Private Shared Sub Preparar(ByVal EstadoActual As Integer)
+        Ejecutar("Delete TImpresionesPend Where NumEs = 1 and NumMov in (Select NumMov From TMovs Where NumEs = 1 and NumPosCarga between 41 and 49)")
+        For Each T As String In {"TMovs", "TPosCarga"}
+            Ejecutar("Delete " & T & " Where NumEs = 1 and NumPosCarga between 41 and 49")
+        Next
+        Ejecutar("Delete TDispensarios Where NumEs = 1 and NumDispensario between 41 and 49")
+        Ejecutar("Delete TBitacoraGarretec Where NumEs = 1 and (NumPosCarga between 41 and 49 or NumDispensario between 41 and 49)")
+        Ejecutar("Delete TImpresoras Where NumEs = 1 and NumImpresora in (41, 42)")
+        Ejecutar("Insert TImpresoras (NumEs, NumImpresora, Descripcion) Values (1, 41, 'Impresora 41')")
+        Ejecutar("Insert TImpresoras (NumEs, NumImpresora, Descripcion) Values (1, 42, 'Impresora 42')")
+        Ejecutar("Insert TDispensarios (NumEs, NumDispensario, Descripcion, MAC) Values (1, 41, 'Dispensario 41', '00:11:22:33:44:41')")
+        Ejecutar("Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario, NumLadoDisp, Producto1, Producto2, Producto3, NumManguera1, NumManguera2, NumManguera3, " &
+                 "NumImpresora, TipoVenta, EstadoActual, Producto, Monto, Volumen) Values (1, 41, 'Posicion 41', 41, 1, 1, 2, 3, 1, 2, 0, 41, 1, @p0, 1, 123.45, 5.5)", EstadoActual)
+    End Sub
+
+    ' Manda la forma de la pagina (campos ocultos, de texto, marcados y elegidos) con los cambios dados.
+    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Cambios As Dictionary(Of String, String)) As HttpResponseMessage
+        Dim Campos As New Dictionary(Of String, String)
+        For Each M As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
+            Dim Nombre = Regex.Match(M.Value, "name=""([^""]*)""").Groups(1).Value
+            Dim Tipo = Regex.Match(M.Value, "type=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value.ToLower()
+            If Nombre = "" OrElse {"submit", "image", "button"}.Contains(Tipo) Then Continue For
+            If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
+            Dim Valor = Regex.Match(M.Value, "value=""([^""]*)""")
+            Campos(Nombre) = If(Valor.Success, WebUtility.HtmlDecode(Valor.Groups(1).Value), "on")
+        Next
+        For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
+            Dim Elegida = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""")
+            If Not Elegida.Success Then Elegida = Regex.Match(M.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
+            Campos(M.Groups(1).Value) = WebUtility.HtmlDecode(Elegida.Groups(1).Value)
+        Next
+        For Each Cambio In Cambios
+            Campos(Cambio.Key) = Cambio.Value
+        Next
+        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Campos)).Result
+    End Function
+
+    ' Nombre del control Control (o destino de __doPostBack) en el renglon del grid que contiene Clave.
+    Private Shared Function EnRenglon(ByVal Html As String, ByVal Clave As String, ByVal Control As String) As String
+        For Each Renglon As String In Regex.Split(Html, "<tr", RegexOptions.IgnoreCase)
+            If Renglon.Contains(">" & Clave & "<") Then
+                Return Regex.Match(Renglon, "(?:name=""|__doPostBack\(&#39;|__doPostBack\(')([^""&']*" & Control & ")").Groups(1).Value
+            End If
+        Next
+        Return ""
+    End Function
+
+    Private Shared Function Leer(ByVal R As HttpResponseMessage) As String
+        Return R.Content.ReadAsStringAsync().Result
+    End Function
+
+    Private Shared Function ArchivosNuevos(ByVal Concepto As String, ByVal Desde As DateTime) As List(Of String)
+        If Not Directory.Exists(Folder) Then Return New List(Of String)
+        Return Directory.GetFiles(Folder, "*" & Concepto & "*", SearchOption.AllDirectories).Where(Function(F) File.GetLastWriteTime(F) >= Desde.AddSeconds(-1)).SelectMany(Function(F) File.ReadAllLines(F)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub CambiaElTipoDeVentaYLoAnotaEnLaBitacora()
+        Preparar(1)
+        Dim C = Cliente()
+        Dim Pagina = "/gasolinera/modooperacion/listar_modo_venta.aspx"
+        Dim Html = Leer(Entrar(C, Pagina))
+        Dim Boton = EnRenglon(Html, "41", "BtnJarreos")
+        Assert.NotEqual("", Boton)
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CTipoVenta", "6"}, {Boton & ".x", "3"}, {Boton & ".y", "3"}})
+        Assert.Equal(6, CInt(Consultar("Select TipoVenta From TPosCarga Where NumEs = 1 and NumPosCarga = 41").Rows(0)(0)))
+        Assert.Equal(1, Consultar("Select Folio From TBitacoraGarretec Where NumPosCarga = 41 and Descripcion = 'Cambio Tipo Venta Jarreo' and Fecha > DateAdd(minute, -5, GetDate())").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub NoCambiaElTipoDeVentaMientrasDespacha()
+        Preparar(7)
+        Dim C = Cliente()
+        Dim Pagina = "/gasolinera/modooperacion/listar_modo_venta.aspx"
+        Dim Html = Leer(Entrar(C, Pagina))
+        Assert.Contains("Posicion 41 .:DESPACHANDO:.", Texto(Html))
+        Dim Boton = EnRenglon(Html, "41", "BtnConsignacion")
+        Dim Respuesta = Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CTipoVenta", "8"}, {Boton & ".x", "3"}, {Boton & ".y", "3"}}))
+        Assert.Contains("no puede ser modificado", Respuesta)
+        Assert.Equal(1, CInt(Consultar("Select TipoVenta From TPosCarga Where NumEs = 1 and NumPosCarga = 41").Rows(0)(0)))
+    End Sub
+
+    Private Shared Function BuscarTicket(ByVal C As HttpClient, ByRef NumMov As Integer) As String
+        Preparar(1)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Monto, Fecha) Values (1, 41, 1, 2, 10, 225.5, GetDate())")
+        NumMov = CInt(Consultar("Select Max(NumMov) From TMovs Where NumEs = 1 and NumPosCarga = 41").Rows(0)(0))
+        Dim Pagina = "/gasolinera/reimpresion_tickets/reimpresion_tickets.aspx"
+        Dim Html = Leer(Entrar(C, Pagina))
+        Return Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"BtnTodas", "Todas"}}))
+    End Function
+
+    <Fact>
+    Public Sub BuscaLosTicketsDelDiaYMuestraLaColaDeImpresion()
+        Dim C = Cliente()
+        Dim NumMov As Integer
+        Ejecutar("Delete TImpresionesPend Where NumEs = 1 and NumImpresora = 42")
+        Ejecutar("Insert TImpresionesPend (NumEs, NumMov, NumImpresora, Monto) Values (1, 4199, 42, 12)")
+        Dim Html = BuscarTicket(C, NumMov)
+        Assert.Matches("<td[^>]*>" & NumMov & "</td><td[^>]*>41</td>", Html)
+        Assert.Matches(">4199</td><td[^>]*>42</td>", Html)
+        Ejecutar("Delete TImpresionesPend Where NumEs = 1 and NumImpresora = 42")
+    End Sub
+
+    <Fact(Skip:="El sustituto de SQL Server no convierte '$225.50' (texto de la celda Monto con formato {0:c}) a money, como SQL Server si lo hace")>
+    Public Sub ReimprimeUnTicketEnLaImpresoraDeSuPosicion()
+        Dim C = Cliente()
+        Dim NumMov As Integer
+        Dim Html = BuscarTicket(C, NumMov)
+        Dim Imp = EnRenglon(Html, NumMov.ToString, "ctl00")
+        Enviar(C, "/gasolinera/reimpresion_tickets/reimpresion_tickets.aspx", Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", Imp}, {"__EVENTARGUMENT", ""}})
+        Dim Cola = Consultar("Select NumImpresora, Monto From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov)
+        Assert.Equal(41, CInt(Cola.Rows(0)("NumImpresora")))
+        Assert.Equal(225.5D, CDec(Cola.Rows(0)("Monto")))
+    End Sub
+
+    <Fact>
+    Public Sub ElTableroEncolaElUltimoTicketDeLaPosicion()
+        Preparar(1)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Monto) Values (1, 41, 1, 2, 4, 90)")
+        Dim NumMov = CInt(Consultar("Select Max(NumMov) From TMovs Where NumEs = 1 and NumPosCarga = 41").Rows(0)(0))
+        Dim C = Cliente()
+        Dim Pagina = "/gasolinera/impresion_tickets/impresion_Tickets.aspx"
+        Dim Html = Leer(Entrar(C, "/gasolinera/modooperacion/listar_modo_venta.aspx"))
+        Html = C.GetStringAsync(Url & Pagina).Result
+        Assert.Contains("document.forma.CNumPosCarga.value = 41;", Html)
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})
+        Assert.Equal(41, CInt(Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows(0)(0)))
+        ' El tablero de estado muestra la posicion y su estado.
+        Assert.Contains("Posicion 41 Esperando", Texto(C.GetStringAsync(Url & "/dispensarios/estado_dispensarios.aspx").Result))
+    End Sub
+
+    <Fact>
+    Public Sub ModificaUnDispensario()
+        Preparar(1)
+        Dim C = Cliente()
+        Dim Pagina = "/gasolinera/config_dispensarios/dispensario.aspx?NumDispensario=41&NumEs=1"
+        Dim Html = Leer(Entrar(C, Pagina))
+        Assert.Contains("value=""Dispensario 41""", Html)
+        Dim R = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CDescripcion", "Isla 41"}, {"CDireccionIP", "10.0.0.41"}, {"CTipoDisp", "2"}, {"BtnAceptar", "Aceptar"}})
+        Assert.Equal(HttpStatusCode.Found, R.StatusCode)
+        Dim D = Consultar("Select Descripcion, DireccionIP, TipoDisp From TDispensarios Where NumEs = 1 and NumDispensario = 41").Rows(0)
+        Assert.Equal({"Isla 41", "10.0.0.41", "2"}, {CStr(D(0)), CStr(D(1)), CStr(D(2))})
+        Assert.Equal(1, Consultar("Select Folio From TBitacoraGarretec Where NumDispensario = 41 and Descripcion = 'Modif de Dispensario' and Fecha > DateAdd(minute, -5, GetDate())").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DaDeAltaUnaPosicionYEscribeSusArchivosDIS()
+        Preparar(1)
+        Dim Inicio = Now
+        Dim C = Cliente()
+        Dim Pagina = "/gasolinera/config_dispensarios/alta_poscarga.aspx?NumDispensario=41&NumEs=1"
+        Dim Html = Leer(Entrar(C, Pagina))
+        Dim R = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "42"}, {"CNumLadoDisp", "2"}, {"CDescripcion", "Posicion 42"},
+            {"CProducto1", "3"}, {"CNumManguera1", "1"}, {"CProducto2", "2"}, {"CNumManguera2", "2"}, {"CProducto3", "1"}, {"CNumManguera3", "0"},
+            {"CNumImpresora", "42"}, {"CPumpNumberEnabler", "0"}, {"BtnAceptar", "Aceptar"}})
+        Assert.Equal("/garretec/gasolinera/config_dispensarios/dispensario.aspx?NumDispensario=41&NumEs=1", R.Headers.Location.OriginalString)
+        Dim P = Consultar("Select Producto1, NumManguera1, NumImpresora, NumLadoDisp From TPosCarga Where NumEs = 1 and NumPosCarga = 42").Rows(0)
+        Assert.Equal({3, 1, 42, 2}, {CInt(P(0)), CInt(P(1)), CInt(P(2)), CInt(P(3))})
+        Assert.Equal(1, Consultar("Select Folio From TBitacoraGarretec Where NumPosCarga = 42 and Descripcion Like 'Alta Dis41 Man1 1 Prod1 34006%'").Rows.Count)
+        Dim Lineas = ArchivosNuevos("DIS", Inicio)
+        Assert.Contains("SGA010101AB1|E00001|41|1|34006|", Lineas)
+        Assert.Contains("SGA010101AB1|E00001|41|2|32012|", Lineas)
+        ' La pagina del dispensario lista la posicion nueva.
+        Assert.Contains("Posicion 42", Texto(C.GetStringAsync(Url & "/gasolinera/config_dispensarios/dispensario.aspx?NumDispensario=41&NumEs=1").Result))
+    End Sub
+
+    <Fact>
+    Public Sub GeneraLosArchivosDISDelDispensarioYElTQSDelTanque()
+        Preparar(1)
+        Ejecutar("Delete TTanques Where NumEs = 1 and NumTanque = 41")
+        Ejecutar("Insert TTanques (NumEs, NumTanque, Descripcion, Producto, Capacidad, VolumenFondaje, VolumenMinimo) Values (1, 41, 'Tanque 41', 1, 40000, 500, 2000)")
+        Dim Inicio = Now
+        Dim C = Cliente()
+        Dim Html = Leer(Entrar(C, Lista))
+        Dim Generar = EnRenglon(Html, "41", "ctl0[0-9]+"" value=""Generar Archivos")
+        Dim Respuesta = Leer(Enviar(C, Lista, Html, New Dictionary(Of String, String) From {{Generar.Split(""""c)(0), "Generar Archivos"}}))
+        Assert.Contains("Archivos Generados", Respuesta)
+        Dim Lineas = ArchivosNuevos("DIS", Inicio)
+        Assert.Contains("SGA010101AB1|E00001|41|1|32011|", Lineas)
+        Assert.Contains("SGA010101AB1|E00001|41|2|32012|", Lineas)
+
+        Dim Tanques = "/tanques/admintanques/listar_tanques.aspx"
+        Html = Leer(Entrar(C, Tanques))
+        Generar = EnRenglon(Html, "41", "ctl0[0-9]+"" value=""Generar Archivo")
+        Respuesta = Leer(Enviar(C, Tanques, Html, New Dictionary(Of String, String) From {{Generar.Split(""""c)(0), "Generar Archivo"}}))
+        Assert.Contains("Archivo Generado", Respuesta)
+        Assert.Contains("SGA010101AB1|E00001|41|32011|40000.000|38000.000|39500.000|500.000|2000.000|O|", ArchivosNuevos("TQS", Inicio))
+    End Sub
+End Class
