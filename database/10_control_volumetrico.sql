@@ -30,21 +30,3 @@ Begin
   Where NumEs = @NumEs and Fecha > @FechaInicial and Fecha <= @FechaFinal
 End
 GO
-
--- Clave Pemex del producto que lleva la manguera @NumManguera de la posicion de carga (archivos ADI
--- y DIS). La escribe tambien database/04_bombas.sql (issue 4): se crea aqui solo si aun no existe.
-If Object_Id('dbo.ClaveProductoPemexManguera') Is Null
-Exec('Create Function dbo.ClaveProductoPemexManguera (@NumEs int, @NumPosCarga int, @NumManguera int)
-Returns varchar(10)
-As
-Begin
-  Declare @Clave varchar(10)
-  Select @Clave = LTrim(RTrim(P.ClavePemex))
-  From TPosCarga PC
-  Join TProductos P On P.Producto = Case When PC.NumManguera1 = @NumManguera Then PC.Producto1
-                                         When PC.NumManguera2 = @NumManguera Then PC.Producto2
-                                         When PC.NumManguera3 = @NumManguera Then PC.Producto3 End
-  Where PC.NumEs = @NumEs and PC.NumPosCarga = @NumPosCarga
-  Return IsNull(@Clave, '''')
-End')
-GO
