@@ -11,6 +11,8 @@ web_port=${WEB_PORT:-8080}
 fcgi_port=${FCGI_PORT:-9000}
 sql_port=${SQL_PORT:-14330}
 mkdir -p "$run/bin"
+# Files the pages write (temporales) and the control-files folder, seen as /garretec/archivos.
+mkdir -p "$run/controlvolumetrico" out/www/garretec/temporales && ln -sfn "$run/controlvolumetrico" out/www/garretec/archivos
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
@@ -28,6 +30,7 @@ cat > "$reg/values.xml" <<XML
 <values>
 <value name="BaseDatos" type="string">${GARRETEC_BD:-GARRETEC}</value>
 <value name="ServidorSQL" type="string">127.0.0.1,$sql_port</value>
+<value name="FolderArchivosGARRETEC" type="string">$run/controlvolumetrico/</value>
 </values>
 XML
 

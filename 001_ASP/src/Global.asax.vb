@@ -45,7 +45,7 @@ Public Class global_asax
         Application("ConexionAsp") = "driver={SQL Server};server=" + Application("Servidor") + ";uid=" + Application("Usuario") _
                                     + ";pwd=" + Application("Password") + ";database=" + Application("BD") + ""
         Application("FolderFacturas") = "\garretec\temporales\"
-        Application("FolderArchivosGARRETEC") = "c:\controlvolumetrico\"
+        Application("FolderArchivosGARRETEC") = If(Leer("FolderArchivosGARRETEC") > "", Leer("FolderArchivosGARRETEC"), "c:\controlvolumetrico\")
         Application("FolderGraficos") = "/garretec/temporales/graficos/"
     End Sub
 

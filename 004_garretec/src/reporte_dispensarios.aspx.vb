@@ -715,7 +715,7 @@ Partial Class reporte_dispensarios
 
                 Busqueda = "*" & Session("NumEs").ToString & "VTA" & GeneraBusqueda(FechaInicial, FechaFinal) & "*.*"
 
-                DatosArchivos.DataSource = Me.ProcesarDirectorio("C:\controlvolumetrico", Busqueda, FechaInicial, FechaFinal)
+                DatosArchivos.DataSource = Me.ProcesarDirectorio(Application("FolderArchivosGARRETEC"), Busqueda, FechaInicial, FechaFinal)
                 DatosArchivos.DataBind()
 
                 Datos.DataSource = Me.ProcesarArchivosVentas(FechaInicial, FechaFinal)
@@ -755,7 +755,7 @@ Partial Class reporte_dispensarios
 
                 Titulo.Text = "Recepciones Archivos SAT"
 
-                DatosArchivos.DataSource = ProcesarDirectorio("C:\controlvolumetrico", "*" & Session("NumEs").ToString & "REC" & GeneraBusqueda(FechaInicial, FechaFinal) & "*.*", FechaInicial, FechaFinal)
+                DatosArchivos.DataSource = ProcesarDirectorio(Application("FolderArchivosGARRETEC"), "*" & Session("NumEs").ToString & "REC" & GeneraBusqueda(FechaInicial, FechaFinal) & "*.*", FechaInicial, FechaFinal)
                 DatosArchivos.DataBind()
 
                 Datos.DataSource = Me.ProcesarArchivosRecepciones(FechaInicial, FechaFinal)
@@ -869,7 +869,7 @@ Partial Class reporte_dispensarios
                 Dim FSO
                 Dim fs
                 Try
-                    FSO = Server.CreateObject("Scripting.FileSystemObject")
+                    FSO = CreateObject("Scripting.FileSystemObject")
                     fs = FSO.CreateTextFile(Server.MapPath(Archivo))
 
 
@@ -2064,7 +2064,7 @@ Partial Class reporte_dispensarios
         Dim Archivo As String
 
         Archivo = "\garretec\temporales\MovimientosGasolinera.txt"
-        FSO = Server.CreateObject("Scripting.FileSystemObject")
+        FSO = CreateObject("Scripting.FileSystemObject")
         fs = FSO.CreateTextFile(Server.MapPath(Archivo))
 
         Dim i As Integer

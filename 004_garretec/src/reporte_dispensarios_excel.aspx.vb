@@ -432,7 +432,7 @@ Partial Class reporte_dispensarios_excel
                 '   xx = Numero de Estacion
                 '   VTA = Cadena identificadora de Ventas
                 '   yyyymmdd = Año, Mes y Dia
-                DatosArchivos.DataSource = ProcesarDirectorio("C:\controlvolumetrico", "*" + Session("NumEs").ToString + "VTA" + GeneraBusqueda(FechaInicio, FechaFin) + "*.*", FechaInicio, FechaFin)
+                DatosArchivos.DataSource = ProcesarDirectorio(Application("FolderArchivosGARRETEC"), "*" + Session("NumEs").ToString + "VTA" + GeneraBusqueda(FechaInicio, FechaFin) + "*.*", FechaInicio, FechaFin)
                 ' Order matters here. DatosArchivos must be bound before ProcesarArchivosVentas,
                 ' which opens the paths shown in its first column. TotalesArchivos must come after
                 ' that call, because it reads the sums the reader leaves in the page fields.
@@ -478,7 +478,7 @@ Partial Class reporte_dispensarios_excel
                 '   xx = Numero de Estacion
                 '   REC = Cadena identificadora de Recepciones
                 '   yyyymmdd = Año, Mes y Dia
-                DatosArchivos.DataSource = ProcesarDirectorio("C:\controlvolumetrico", "*" + Session("NumEs").ToString + "REC" + GeneraBusqueda(FechaInicio, FechaFin) + "*.*", FechaInicio, FechaFin)
+                DatosArchivos.DataSource = ProcesarDirectorio(Application("FolderArchivosGARRETEC"), "*" + Session("NumEs").ToString + "REC" + GeneraBusqueda(FechaInicio, FechaFin) + "*.*", FechaInicio, FechaFin)
                 ' As with sales, the file list must be bound before the reader opens its paths.
                 DatosArchivos.DataBind()
 

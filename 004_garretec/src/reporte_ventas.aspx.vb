@@ -375,7 +375,7 @@ Partial Public Class reporte_ventas
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(ex.Message, SQL2))
         End Try
 
-        fs = Server.CreateObject("Scripting.FileSystemObject")
+        fs = CreateObject("Scripting.FileSystemObject")
         filetoread = fs.CreateTextFile(Server.MapPath(RutaArchivoTXT))
 
         Try

@@ -53,7 +53,7 @@ Partial Class exporta
 
                 Try
                     AutoAbrir = Application("FolderFacturas") + "EXPORTA.txt"
-                    Fso = Server.CreateObject("Scripting.FileSystemObject")
+                    Fso = CreateObject("Scripting.FileSystemObject")
 
                     ' CreateTextFile replaces an existing file, so each export overwrites the
                     ' previous EXPORTA.txt.
