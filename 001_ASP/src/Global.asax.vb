@@ -44,7 +44,7 @@ Public Class global_asax
                 ";persist security info=True;password=" + Application("Password") + ";user id=" + Application("Usuario") + ";packet size=4096; Connect Timeout=120"
         Application("ConexionAsp") = "driver={SQL Server};server=" + Application("Servidor") + ";uid=" + Application("Usuario") _
                                     + ";pwd=" + Application("Password") + ";database=" + Application("BD") + ""
-        Application("FolderFacturas") = "\garretec\temporales\"
+        Application("FolderFacturas") = "/garretec/temporales/"
         Application("FolderArchivosGARRETEC") = If(Leer("FolderArchivosGARRETEC") > "", Leer("FolderArchivosGARRETEC"), "c:\controlvolumetrico\")
         Application("FolderGraficos") = "/garretec/temporales/graficos/"
     End Sub

@@ -857,7 +857,7 @@ Partial Class reporte_dispensarios
                     Resultado = Comm.ExecuteReader()
 
                     Resultado.Read()
-                    Archivo = "\GARRETEC\temporales\" & Resultado("Nombrearchivo")
+                    Archivo = "/garretec/temporales/" & Resultado("Nombrearchivo")
 
                     Resultado.Close()
 
@@ -2063,7 +2063,7 @@ Partial Class reporte_dispensarios
         Dim fs
         Dim Archivo As String
 
-        Archivo = "\garretec\temporales\MovimientosGasolinera.txt"
+        Archivo = "/garretec/temporales/MovimientosGasolinera.txt"
         FSO = CreateObject("Scripting.FileSystemObject")
         fs = FSO.CreateTextFile(Server.MapPath(Archivo))
 

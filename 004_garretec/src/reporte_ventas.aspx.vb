@@ -369,7 +369,7 @@ Partial Public Class reporte_ventas
             Registro = Comando.ExecuteReader()
             Registro.Read()
             NombreArchivo = Registro.Item("Nombrearchivo")
-            RutaArchivoTXT = "\GARRETEC\temporales\" & NombreArchivo
+            RutaArchivoTXT = "/garretec/temporales/" & NombreArchivo
             Registro.Close()
         Catch ex As Exception
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(ex.Message, SQL2))
@@ -408,7 +408,7 @@ Partial Public Class reporte_ventas
         btnDescargarArchivo.Visible = True
         btnDescargarArchivo.Text = "DESCARGAR ARCHIVO DE " & ddMesFE.SelectedItem.Text & " " & ddAnoFE.SelectedItem.Value.ToString
 
-        returnvalue = Server.MapPath("\GARRETEC\temporales\" & NombreArchivo)
+        returnvalue = Server.MapPath("/garretec/temporales/" & NombreArchivo)
         NombreArchivoTXT = NombreArchivo
         lblArchivoTXT.Text = returnvalue
         lblArchivoTXT0.Text = NombreArchivoTXT

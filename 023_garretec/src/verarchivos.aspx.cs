@@ -57,7 +57,7 @@ namespace garretec
             }
             foreach (string Carpeta in Carpetas)
             {
-                d2 = "/" + Strings.Replace(Carpeta, Server.MapPath("/"), "", 1, -1, CompareMethod.Binary);
+                d2 = "/" + Strings.Replace(Carpeta, (System.IO.Directory.GetParent(Server.MapPath("/garretec")).FullName + "/"), "", 1, -1, CompareMethod.Binary);
                 d2 = Strings.Replace(d2, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
                 d2 = Strings.Replace(d2, "/", "\\", 1, -1, CompareMethod.Binary);
 
@@ -66,7 +66,7 @@ namespace garretec
             Response.Write("<br>");
             foreach (string Carpeta in Archivos)
             {
-                c = "/" + Strings.Replace(Carpeta, Server.MapPath("/"), "", 1, -1, CompareMethod.Binary);
+                c = "/" + Strings.Replace(Carpeta, (System.IO.Directory.GetParent(Server.MapPath("/garretec")).FullName + "/"), "", 1, -1, CompareMethod.Binary);
                 c = Strings.Replace(c, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
                 Response.Write("<br><a href='" + c + "' target=_blank>" + UltimaCarpeta(c) + "</a>");
             }
