@@ -1,0 +1,126 @@
+Imports System.Net.Http
+Imports Xunit
+
+' Reportes de ventas y tanques (issue 5): el visor reporte_dispensarios por tipo de reporte, su
+' version Excel, la exportacion de ventas y el listado de archivos de control. Datos propios: NumEs 1,
+' productos 501/502, tanque y posicion 51, fechas del 5 de mayo de 2005.
+Public Class ReportesTests
+    Private Const Ini As String = "05/05/2005 06:00"
+    Private Const Fin As String = "06/05/2005 06:00"
+    Private Shared Sembrado As Boolean
+
+    Private Shared Sub Sembrar()
+        If Sembrado Then Return
+        Sembrado = True
+        Ejecutar("Delete TMovs Where Fecha >= '20050505' and Fecha < '20050507' " & _
+                 "Delete TRecepcion Where FechaRecepcion >= '20050505' and FechaRecepcion < '20050507' " & _
+                 "Delete TExistenciasTanques Where NumTanque = 51 " & _
+                 "If Not Exists (Select * From TProductos Where Producto = 501) Insert TProductos (Producto, Descripcion, Tipo) Values (501, 'Magna I5', 1) " & _
+                 "If Not Exists (Select * From TProductos Where Producto = 502) Insert TProductos (Producto, Descripcion, Tipo) Values (502, 'Diesel I5', 1) " & _
+                 "If Not Exists (Select * From TTanques Where NumEs = 1 and NumTanque = 51) Insert TTanques (NumEs, NumTanque, Descripcion, Producto) Values (1, 51, 'Tanque I5', 501) " & _
+                 "If Not Exists (Select * From TPosCarga Where NumEs = 1 and NumPosCarga = 51) Insert TPosCarga (NumEs, NumPosCarga, Descripcion) Values (1, 51, 'PC I5')")
+        Dim Venta As String = "Insert TMovs (NumEs, NumPosCarga, Producto, Fecha, Volumen, Precio, Monto, Totalizador, Cancelado, TipoMov) Values (1, 51, @p0, @p1, @p2, 20, @p3, @p4, @p5, 2)"
+        Ejecutar(Venta, 501, New Date(2005, 5, 5, 10, 0, 0), 100, 2000, 1100, 0)
+        Ejecutar(Venta, 502, New Date(2005, 5, 5, 11, 0, 0), 50, 1100, 550, 0)
+        Ejecutar(Venta, 501, New Date(2005, 5, 5, 12, 0, 0), 10, 200, 1110, 2)      ' cancelada
+        Ejecutar(Venta, 501, New Date(2005, 5, 6, 7, 0, 0), 999, 9999, 2109, 0)     ' fuera del periodo
+        Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion) Values (1, 51, 'DR', 5000, @p0)", New Date(2005, 5, 5, 8, 0, 0))
+        Ejecutar("Insert TExistenciasTanques (NumEs, NumTanque, VolumenTotal, Fecha) Values (1, 51, 10000, @p0)", New Date(2005, 5, 5, 5, 0, 0))
+        Ejecutar("Insert TExistenciasTanques (NumEs, NumTanque, VolumenTotal, Fecha) Values (1, 51, 14850, @p0)", New Date(2005, 5, 5, 23, 0, 0))
+    End Sub
+
+    ' Entra y abre la pagina con la cadena de consulta; regresa el texto de la respuesta.
+    Private Shared Function Abrir(ByVal Pagina As String, ByVal Consulta As String, Optional ByRef Respuesta As HttpResponseMessage = Nothing) As String
+        Sembrar()
+        Dim C As HttpClient = Cliente()
+        Entrar(C, "/dispensarios/reporte_ventas.aspx")
+        Respuesta = C.GetAsync(Url & Pagina & "?" & Consulta).Result
+        Return Respuesta.Content.ReadAsStringAsync().Result
+    End Function
+
+    Private Shared Function Reporte(ByVal Tipo As String, Optional ByVal Extra As String = "") As String
+        Dim R As HttpResponseMessage = Nothing
+        Dim Html As String = Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin) & Extra, R)
+        Assert.Equal(Net.HttpStatusCode.OK, R.StatusCode)
+        Return Texto(Html)
+    End Function
+
+    <Fact>
+    Public Sub Lanzador_MuestraLosReportesYLaEstacion()
+        Dim C As HttpClient = Cliente()
+        Dim T As String = Texto(Entrar(C, "/dispensarios/reporte_ventas.aspx").Content.ReadAsStringAsync().Result)
+        Assert.Contains("Resumen de Gasolinera", T)
+        Assert.Contains("Reporte Mensual FE", T)
+        Assert.Contains("SGA010101AB1", T)
+    End Sub
+
+    <Fact>
+    Public Sub ResumenDeGasolinera_VentasSinCanceladasYRecepciones()
+        Dim T As String = Reporte("0")
+        Assert.Contains("Magna I5 100.000 $2,000.00 1", T)
+        Assert.Contains("Diesel I5 50.000 $1,100.00 1", T)
+        Assert.Contains("Magna I5 1 5,000.00", T)
+        ' Con Ventas=1 entra tambien la venta cancelada
+        Assert.Contains("Magna I5 110.000 $2,200.00 2", Reporte("0", "&Ventas=1"))
+    End Sub
+
+    <Fact>
+    Public Sub Conciliacion_CalculaExistenciaTeoricaYDiferencia()
+        Dim T As String = Reporte("1")
+        ' 10000 inicial + 5000 recepcion - 100 ventas = 14900 teorica; final 14850: diferencia -50
+        Assert.Contains("Magna I5 10000.000 5000.000 100.000 14900.000 14850.000 -50.000", T)
+        Assert.Contains("Magna I5 10000.000 5000.000 110.000 14890.000 14850.000 -40.000", Reporte("1", "&Ventas=1"))
+    End Sub
+
+    <Fact>
+    Public Sub VentasGeneralYPorPosicion_TotalesPorProducto()
+        Assert.Contains("150.00 $3,100.00", Reporte("3"))
+        Assert.Contains("150.00 $3,100.00", Reporte("4", "&PosCargas=51"))
+        Assert.Contains("51 Magna I5 110.000 1000.00 1110.00 110.00 0.00", Reporte("5", "&PosCargas=51"))
+    End Sub
+
+    <Fact>
+    Public Sub VentasDiariasIEPSYTipoDeVenta()
+        Assert.Contains("05/05/2005 06:00:00 Magna I5 100 2000", Reporte("19"))
+        Assert.Contains("Total 3,100.00", Reporte("20"))
+        Assert.Contains("Venta normal Magna I5 100.00 $2,000.00", Reporte("21"))
+    End Sub
+
+    <Fact>
+    Public Sub Existencias_YPeriodoVacio()
+        Assert.Contains("Tanque I5 Magna I5 14850.000", Reporte("10"))
+        Dim R As HttpResponseMessage = Nothing
+        Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=0&FechaInicial=01/01/1990%2006:00&FechaFinal=02/01/1990%2006:00", R))
+        Assert.Contains("NO SE ENCONTRO NINGUNA VENTA EN ESE PERIODO", T)
+        Assert.Contains("NO SE ENCONTRO NINGUNA RECEPCION EN ESE PERIODO", T)
+    End Sub
+
+    <Fact>
+    Public Sub Excel_RecepcionesComoHojaDeCalculo()
+        Dim R As HttpResponseMessage = Nothing
+        Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", "TipoReporte=2&NumEs=1&Consumio=0&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin), R))
+        Assert.Equal("application/vnd.ms-excel", R.Content.Headers.ContentType.MediaType)
+        Assert.Contains("51 Tanque I5 Magna I5 5000.000", T)
+    End Sub
+
+    <Fact>
+    Public Sub Exportacion_EscribeLasVentasYSeDescarga()
+        Dim Html As String = Abrir("/exportar/exporta.aspx", "FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin))
+        Dim M = Text.RegularExpressions.Regex.Match(Html, "location='([^']*)'")
+        Assert.True(M.Success, Html)
+        Dim Archivo As String = Cliente().GetStringAsync("http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & M.Groups(1).Value).Result
+        Dim Lineas = Archivo.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) L.StartsWith("2005-05-05")).ToList()
+        Assert.Equal(3, Lineas.Count)   ' incluye la cancelada; la del dia 6 queda fuera
+        Assert.Equal("2005-05-05 10:00:00", Lineas(0).Split(","c)(0))
+        Assert.Equal("100.00", Lineas(0).Split(","c)(7).Trim())
+        Assert.Contains("Fecha Inicial y Final con Formato Incorrecto", Texto(Abrir("/exportar/exporta.aspx", "FechaInicial=x&FechaFinal=y")))
+    End Sub
+
+    <Fact>
+    Public Sub Archivos_ListaLaCarpetaDeControl()
+        Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
+        IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5prueba.txt"), "I5")
+        Dim Html As String = Abrir("/verarchivos/verarchivos.aspx", "Path=/garretec/archivos/")
+        Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Html)
+    End Sub
+End Class
