@@ -11,6 +11,8 @@ web_port=${WEB_PORT:-8080}
 fcgi_port=${FCGI_PORT:-9000}
 sql_port=${SQL_PORT:-14330}
 mkdir -p "$run/bin"
+# Files the pages write (temporales) and the control-files folder, seen as /garretec/archivos.
+mkdir -p "$run/controlvolumetrico" out/www/garretec/temporales && ln -sfn "$run/controlvolumetrico" out/www/garretec/archivos
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
