@@ -14,7 +14,7 @@ mkdir -p "$run/bin"
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
-  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:" 2>/dev/null || true
+  [ -f "$run/fastcgi.pid" ] && kill "$(cat "$run/fastcgi.pid")" 2>/dev/null || true
   [ -x stubs/sqlserver/start.sh ] && stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
   sleep 1
 }
@@ -41,6 +41,7 @@ chmod +x "$run/bin/vbnc"
 MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
   nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \
   "/socket=tcp:127.0.0.1:$fcgi_port" > "$run/fastcgi.log" 2>&1 &
+echo $! > "$run/fastcgi.pid"
 
 mkdir -p "$run/nginx"
 cat > "$run/nginx.conf" <<CONF
