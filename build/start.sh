@@ -39,8 +39,8 @@ chmod +x "$run/bin/vbnc"
 [ -x stubs/sqlserver/start.sh ] && SQL_PORT=$sql_port stubs/sqlserver/start.sh
 
 MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
-  nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \
-  "/socket=tcp:127.0.0.1:$fcgi_port" > "$run/fastcgi.log" 2>&1 &
+  nohup fastcgi-mono-server4 "/socket=tcp:127.0.0.1:$fcgi_port" \
+  "/applications=/garretec:$root/out/www/garretec/" > "$run/fastcgi.log" 2>&1 &
 echo $! > "$run/fastcgi.pid"
 
 mkdir -p "$run/nginx"
