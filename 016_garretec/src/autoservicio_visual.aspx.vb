@@ -1049,7 +1049,8 @@ Partial Class autoservicio_visual
     Protected Sub RegistraScript(ByVal Script As String)
         Dim p As Page = HttpContext.Current.Handler
         Script = Script.TrimEnd(";") & ";"
-        System.Web.UI.ScriptManager.RegisterStartupScript(p, p.GetType(), Guid.NewGuid().ToString(), Script, True)
+        ' Mono's ScriptManager drops the script when the page has no ScriptManager; ClientScript is what it falls back to.
+        p.ClientScript.RegisterStartupScript(p.GetType(), Guid.NewGuid().ToString(), Script, True)
         p = Nothing
     End Sub
 
