@@ -108,8 +108,8 @@ Partial Public Class index
 
         Try
             ' The self-service button depends on whether the /covesauto/ folder exists under the
-            ' site root.
-            If System.IO.Directory.Exists(Server.MapPath("/covesauto/")) = True Then
+            ' site root, the folder above /garretec (Mono maps only paths inside the application).
+            If System.IO.Directory.Exists(System.IO.Path.Combine(Server.MapPath("/garretec/"), "../covesauto/")) = True Then
                 BtnAutoServicio.Visible = True
             Else
                 BtnAutoServicio.Visible = False
