@@ -5,6 +5,7 @@ Namespace Global.ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()> _
 Public Class comunes_arribaautoservicio_aspx
     Inherits garretec.arribaautoservicio
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __fileDependencies As Object
