@@ -1,7 +1,7 @@
 -- Facturacion (issue 7): procedimientos y funciones que llaman las paginas de facturacion.
 
--- IEPS de un volumen: cuota por litro por litros.
-Create Function dbo.IEPS (@Volumen float, @IEPS float)
+-- IEPS de un volumen: cuota por litro por litros (dbo.IEPS es la cuota del producto, 08_operacion.sql).
+Create Function dbo.IEPSVolumen (@Volumen float, @IEPS float)
 Returns float
 As
 Begin
@@ -15,7 +15,7 @@ As
 Begin
   Declare @IVA float
   Select @IVA = IsNull((Select Top 1 IVA From TEstaciones Order By NumEs), 16)
-  Return (IsNull(@Monto, 0) - dbo.IEPS(@Volumen, @IEPS)) / (1 + @IVA / 100) + dbo.IEPS(@Volumen, @IEPS)
+  Return (IsNull(@Monto, 0) - dbo.IEPSVolumen(@Volumen, @IEPS)) / (1 + @IVA / 100) + dbo.IEPSVolumen(@Volumen, @IEPS)
 End
 GO
 -- 012 factura_tickets: IVA contenido en el monto.
