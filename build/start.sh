@@ -14,7 +14,7 @@ mkdir -p "$run/bin"
 
 stop() {
   [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
-  [ -f "$run/fastcgi.pid" ] && kill "$(cat "$run/fastcgi.pid")" 2>/dev/null || true
+  pkill -f "fastcgi-mono-server4.exe /applications=/garretec:$root/out/www/garretec/" 2>/dev/null || true
   GARRETEC_PG_DIR=${GARRETEC_PG_DIR:-$run/pg} stubs/sqlserver/start.sh stop >/dev/null 2>&1 || true
   sleep 1
 }
@@ -48,9 +48,8 @@ for bd in "${GARRETEC_BD:-GARRETEC}" GARRETECBAK; do
 done
 
 MONO_REGISTRY_PATH=$run/registry MONO_IOMAP=all PATH=$run/bin:$PATH \
-  nohup fastcgi-mono-server4 "/socket=tcp:127.0.0.1:$fcgi_port" \
-  "/applications=/garretec:$root/out/www/garretec/" > "$run/fastcgi.log" 2>&1 &
-echo $! > "$run/fastcgi.pid"
+  nohup fastcgi-mono-server4 "/applications=/garretec:$root/out/www/garretec/" \
+  "/socket=tcp:127.0.0.1:$fcgi_port" > "$run/fastcgi.log" 2>&1 &
 
 mkdir -p "$run/nginx"
 cat > "$run/nginx.conf" <<CONF
