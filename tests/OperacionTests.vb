@@ -60,13 +60,14 @@ Public Class OperacionTests
         Ejecutar("Delete TEstacionesTrabajo Where NombreMaquina Like 'PC8%' Delete TSeriesFact Where NumSerie In (801, 802)")
         Ejecutar("Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie) Values (801, 0, 'S801', 5) Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie) Values (802, 0, 'S802', 9)")
         Dim C = Sesion()
-        Dim Alta = Leer(C, Estaciones & "alta_estacion_trabajo.aspx")
+        ' Elegir la estacion recarga las dos listas de series (su postback va primero, como en el navegador).
+        Dim Alta = Cuerpo(Enviar(C, Estaciones & "alta_estacion_trabajo.aspx", Leer(C, Estaciones & "alta_estacion_trabajo.aspx"), "__EVENTTARGET=CNumEs", "CNumEs=1"))
         ' Cambiar la serie 1 quita esa serie de la lista de la serie 2.
         Dim Filtro = Cuerpo(Enviar(C, Estaciones & "alta_estacion_trabajo.aspx", Alta, "__EVENTTARGET=CNumSerie1", "CNumSerie1=802"))
         Dim Serie2 = Regex.Match(Filtro, "<select name=""CNumSerie2"".*?</select>", RegexOptions.Singleline).Value
         Assert.Contains("value=""801""", Serie2)
         Assert.DoesNotContain("value=""802""", Serie2)
-        Dim R = Enviar(C, Estaciones & "alta_estacion_trabajo.aspx", Filtro, "CNumEs=1", "CNombreMaquina=PC801", "CDescripcion=Caja 8", "CNumSerie1=802", "CNumSerie2=801", "BtnAceptar=Aceptar")
+        Dim R = Enviar(C, Estaciones & "alta_estacion_trabajo.aspx", Filtro, "CNombreMaquina=PC801", "CDescripcion=Caja 8", "CNumSerie1=802", "CNumSerie2=801", "BtnAceptar=Aceptar")
         Assert.Equal(HttpStatusCode.Found, R.StatusCode)
         Dim Num = CInt(Dato("Select NumEstacionTrabajo From TEstacionesTrabajo Where NombreMaquina = 'PC801' and NumSerie1 = 802 and NumSerie2 = 801"))
         Assert.Equal(1, CInt(Dato("Select Count(*) From TBitacoraGarretec Where NumEstacionTrabajo = @p0 and Descripcion = 'Alta de Estacion Trabajo'", Num)))
