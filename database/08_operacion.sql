@@ -12,24 +12,6 @@ Begin
 End
 GO
 
--- 016 autoservicio_visual: la consola usa dbo.NumManguera (la escribe database/04_bombas.sql);
--- se crea aqui solo si aun no existe, con la misma definicion.
-If Object_Id('dbo.NumManguera') Is Null
-  Exec('Create Function dbo.NumManguera (@NumPosCarga int, @NumEs int, @Producto int)
-Returns int
-As
-Begin
-  Declare @NumManguera int
-  Select @NumManguera = Case When Producto1 = @Producto Then NumManguera1
-                             When Producto2 = @Producto Then NumManguera2
-                             When Producto3 = @Producto Then NumManguera3
-                             Else 0 End
-  From TPosCarga
-  Where NumPosCarga = @NumPosCarga and NumEs = @NumEs
-  Return IsNull(@NumManguera, 0)
-End')
-GO
-
 -- 016 autoservicio_visual: asigna la venta @NumMov de una posicion de carga a la empresa de la
 -- tarjeta. Carga el monto a la cuenta de la empresa con un movimiento de credito (TipoMov 3) que
 -- apunta a la venta (NumMovFact) y lleva el saldo anterior y el nuevo; la venta queda marcada con
