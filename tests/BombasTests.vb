@@ -157,6 +157,81 @@ Public Class BombasTests
         Assert.Equal(1, Consultar("Select Folio From TBitacoraGarretec Where NumDispensario = 41 and Descripcion = 'Modif de Dispensario' and Fecha > DateAdd(minute, -5, GetDate())").Rows.Count)
     End Sub
 
+    Private Const Dispensario As String = "/gasolinera/config_dispensarios/dispensario.aspx?NumDispensario=41&NumEs=1"
+
+    ' Nombre del boton con el texto dado en el renglon del grid que contiene Clave ("" si no esta).
+    Private Shared Function Boton(ByVal Html As String, ByVal Clave As String, ByVal Texto As String) As String
+        Return EnRenglon(Html, Clave, "ctl[0-9]+"" value=""" & Texto).Split(""""c)(0)
+    End Function
+
+    ' Pulsa Eliminar en el renglon de Clave y contesta Si a la confirmacion (MsgBox) de la baja de Llave.
+    Private Shared Function Eliminar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Clave As String, ByVal Llave As String) As HttpResponseMessage
+        Dim Html = Leer(Entrar(C, Pagina))
+        Html = Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{Boton(Html, Clave, "Eliminar"), "Eliminar"}}))
+        Assert.Contains("Esta seguro que desea eliminar", Html)
+        Return Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", "Mensaje"}, {"__EVENTARGUMENT", "Y:" & Llave}})
+    End Function
+
+    Private Shared Function Bitacora(ByVal Descripcion As String) As Integer
+        Return Consultar("Select Folio From TBitacoraGarretec Where NumEs = 1 and NumDispensario between 41 and 49 and Descripcion Like @p0 and Fecha > DateAdd(minute, -5, GetDate())", Descripcion).Rows.Count
+    End Function
+
+    <Fact>
+    Public Sub ModificaUnaPosicionYLoAnotaEnLaBitacora()
+        Preparar(1)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Monto, Totalizador) Values (1, 41, 1, 2, 4, 90, 4100.4)")
+        Dim C = Cliente()
+        Dim Html = Leer(Entrar(C, Dispensario))
+        Dim Pagina = Enviar(C, Dispensario, Html, New Dictionary(Of String, String) From {{Boton(Html, "Posicion 41", "Editar"), "Editar"}}).Headers.Location.OriginalString.Substring(9)
+        Html = C.GetStringAsync(Url & Pagina).Result
+        Assert.Contains("value=""Posicion 41""", Html)
+        ' La manguera vacia se guarda como 0; sin movimientos del producto el totalizador es 0.0.
+        Dim R = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "43"}, {"CDescripcion", "Posicion 43"}, {"CNumManguera1", "5"}, {"CNumManguera3", ""}, {"BtnAceptar", "Aceptar"}})
+        Assert.Equal("/garretec" & Dispensario, R.Headers.Location.OriginalString)
+        Dim P = Consultar("Select Descripcion, NumManguera1, NumManguera3 From TPosCarga Where NumEs = 1 and NumPosCarga = 43").Rows(0)
+        Assert.Equal({"Posicion 43", "5", "0"}, {CStr(P(0)), CStr(P(1)), CStr(P(2))})
+        Assert.Equal(1, Bitacora("Modif Disp41 Man1 5 Prod1 32011 O tot1 %4100 Man2 2 Prod2 32012 O tot2 0.0 Man3 0 Prod3 34006 O tot3 0.0"))
+    End Sub
+
+    <Fact>
+    Public Sub EliminaUnaPosicionYUnDispensarioConConfirmacion()
+        Preparar(1)
+        Ejecutar("Update TPosCarga Set FechaMov = DateAdd(month, -2, GetDate()) Where NumEs = 1 and NumPosCarga = 41")
+        Dim C = Cliente()
+        Assert.Equal("/garretec" & Dispensario, Eliminar(C, Dispensario, "Posicion 41", "41").Headers.Location.OriginalString)
+        Assert.Equal(0, Consultar("Select NumPosCarga From TPosCarga Where NumEs = 1 and NumPosCarga = 41").Rows.Count)
+        Assert.Equal(1, Bitacora("Baja de Pos Carga"))
+        Dim Html = Leer(Eliminar(C, Lista, "Dispensario 41", "41"))
+        Assert.DoesNotContain(">Dispensario 41<", Html)
+        Assert.Equal(0, Consultar("Select NumDispensario From TDispensarios Where NumEs = 1 and NumDispensario = 41").Rows.Count)
+        Assert.Equal(1, Bitacora("Baja de Dispensario"))
+    End Sub
+
+    <Fact>
+    Public Sub OcultaLasBajasQueNoProcedenYLlevaLosErroresASuPagina()
+        Preparar(1)
+        Ejecutar("Insert TDispensarios (NumEs, NumDispensario, Descripcion) Values (1, 43, 'Dispensario 43')")
+        Ejecutar("Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario, NumImpresora, FechaMov) Values (1, 44, 'Posicion 44', 41, 41, DateAdd(day, -32, GetDate()))")
+        Dim C = Cliente()
+        ' Un dispensario con posiciones no se puede eliminar; una posicion que movio en el ultimo mes tampoco.
+        Dim Html = Leer(Entrar(C, Lista))
+        Assert.Equal("", Boton(Html, "Dispensario 41", "Eliminar"))
+        Assert.NotEqual("", Boton(Html, "Dispensario 43", "Eliminar"))
+        Html = C.GetStringAsync(Url & Dispensario).Result
+        Assert.Equal("", Boton(Html, "Posicion 41", "Eliminar"))
+        Assert.NotEqual("", Boton(Html, "Posicion 44", "Eliminar"))
+        ' Un dispensario o una posicion que no existen, y un numero de posicion ya ocupado, van a la pagina de error.
+        Dim Errores = "/garretec/comunes/error.aspx?back=-1&err=-1&"
+        Assert.StartsWith(Errores, C.GetAsync(Url & "/gasolinera/config_dispensarios/dispensario.aspx?NumDispensario=449&NumEs=1").Result.Headers.Location.OriginalString)
+        Dim Pagina = "/gasolinera/config_dispensarios/poscarga.aspx?NumEs=1&NumDispensario=41&NumPosCarga="
+        Assert.StartsWith(Errores, C.GetAsync(Url & Pagina & "449").Result.Headers.Location.OriginalString)
+        Html = C.GetStringAsync(Url & Pagina & "44").Result
+        Dim R = Enviar(C, Pagina & "44", Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"CDescripcion", "Posicion 41b"}, {"BtnAceptar", "Aceptar"}})
+        Assert.StartsWith(Errores, R.Headers.Location.OriginalString)
+        Assert.Equal(1, Consultar("Select NumPosCarga From TPosCarga Where NumEs = 1 and Descripcion = 'Posicion 44'").Rows.Count)
+        Assert.Equal(0, Bitacora("Modif Disp41 %"))
+    End Sub
+
     <Fact>
     Public Sub DaDeAltaUnaPosicionYEscribeSusArchivosDIS()
         Preparar(1)
