@@ -36,7 +36,7 @@ Public Class BombasTests
             If Nombre = "" OrElse {"submit", "image", "button"}.Contains(Tipo) Then Continue For
             If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
             Dim Valor = Regex.Match(M.Value, "value=""([^""]*)""")
-            Campos(Nombre) = If(Valor.Success, WebUtility.HtmlDecode(Valor.Groups(1).Value), "on")
+            Campos(Nombre) = If(Valor.Success, WebUtility.HtmlDecode(Valor.Groups(1).Value), If(Tipo = "text", "", "on"))
         Next
         For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
             Dim Elegida = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""")
