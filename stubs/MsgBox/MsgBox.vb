@@ -1,6 +1,7 @@
 ' Stand-in for the third-party MsgBox web control (MsgBox.MsgBox), written for this project from
 ' its callers: ShowMessage, ShowConfirmation(text, key, post back on yes, post back on no) and the
-' YesChoosed / NoChoosed events raised on the post-back that the chosen button sends.
+' YesChoosed / NoChoosed events raised on the post-back that the chosen button sends. The dialog
+' opens once the page has loaded, so that the post-back carries the whole form.
 Imports System.Web
 Imports System.Web.UI
 
@@ -37,7 +38,7 @@ Namespace MsgBox
         Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
             If Texto Is Nothing Then Return
             Dim js As String = HttpUtility.JavaScriptStringEncode(Texto)
-            writer.Write("<div id=""" & ClientID & """ class=""MsgBox"">" & HttpUtility.HtmlEncode(Texto) & "</div><script type=""text/javascript"">")
+            writer.Write("<div id=""" & ClientID & """ class=""MsgBox"">" & HttpUtility.HtmlEncode(Texto) & "</div><script type=""text/javascript"">window.addEventListener('load', function () {")
             If Not Confirmar Then
                 writer.Write("alert('" & js & "');")
             Else
@@ -45,7 +46,7 @@ Namespace MsgBox
                 Dim No As String = If(PostNo, Page.ClientScript.GetPostBackEventReference(Me, "N:" & Llave), "")
                 writer.Write("if (confirm('" & js & "')) {" & Si & "} else {" & No & "}")
             End If
-            writer.Write("</script>")
+            writer.Write("});</script>")
         End Sub
     End Class
 End Namespace
