@@ -260,4 +260,74 @@ Public Class FacturacionTests
         Assert.Matches("id=""LVentasJarreo""[^>]*>60\.00<", Html)
         Assert.Matches("id=""LSugerido""[^>]*>200\.00<", Html)
     End Sub
+
+    ' Formatos 7101-7102, serie 7101 "7BA" con las facturas 7, 11 y 12
+    Private Shared Preparado7B As Boolean
+
+    Private Shared Sub Preparar7B()
+        Preparar()
+        If Preparado7B Then Return
+        Ejecutar("Delete TPosFactura Where NumFormatoFactura = 7101 Delete TTFormatoFactura Where NumFormatoFactura = 7101 " & _
+                 "Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion) Values (7101, 1, '7B Usado') " & _
+                 "Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño) Values (7101, 15, 1, 60, 10), (7101, 1, 2, 5, 40), (7101, 8, 8, 10, 30)")
+        Ejecutar("Delete TFacturas Where NumSerie = 7101 Delete TArticulosFactura Where NumSerie = 7101 Delete TSeriesFact Where NumSerie = 7101 " & _
+                 "Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (7101, 1, '7BA', 700, 7101)")
+        Dim NumEmpresa As Integer = Empresa("7B Reimpresion SA", 3)
+        For Each F As Integer In {7, 11, 12}
+            Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (@p0, 7101, @p1, '20260105 10:30', '7B Concepto', 50, 50) " & _
+                     "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (@p0, 7101, @p2, 2.5, 20, 50, 6.9)", F, NumEmpresa, "7B Articulo " & F)
+        Next
+        Preparado7B = True
+    End Sub
+
+    <Fact>
+    Public Sub FormatosBorraUnFormatoYLaVistaPreviaSeDescarga()
+        Preparar7B()
+        Ejecutar("Delete TTFormatoFactura Where NumFormatoFactura = 7102 Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion) Values (7102, 1, '7B Borrar') " & _
+                 "Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño) Values (7102, 1, 1, 1, 10)")
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Seguir(C, Entrar(C, "/facturacion/formatos.aspx"))
+        ' El formato que usa una serie no se puede borrar
+        Assert.Contains("<a class=""aspNetDisabled"">Eliminar", Regex.Match(Html, "<td>7101</td>.*?</tr>", RegexOptions.Singleline).Value)
+        Dim Ligas As MatchCollection = Regex.Matches(Regex.Match(Html, "<td>7102</td>.*?</tr>", RegexOptions.Singleline).Value, "__doPostBack\(&#39;([^&]+)")
+        Html = Enviar(C, "/facturacion/formatos.aspx", Html, New Dictionary(Of String, String), Liga:=Ligas(1).Groups(1).Value).Content.ReadAsStringAsync().Result
+        Assert.Contains("Eliminar Este Formato de Factura: 7B Borrar", Html)
+        Enviar(C, "/facturacion/formatos.aspx", Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", "Mensaje"}, {"__EVENTARGUMENT", "Y:7102"}})
+        Assert.Equal(0, Consultar("Select NumEs From TTFormatoFactura Where NumFormatoFactura = 7102 Union All Select Renglon From TPosFactura Where NumFormatoFactura = 7102").Rows.Count)
+        ' Vista previa: Aceptar en formato_factura escribe FacturaPrevia.txt y formatos.aspx lo abre por la descarga
+        Dim Pagina As String = "/facturacion/formato_factura.aspx?NumFormatoFactura=7101"
+        Html = Seguir(C, C.GetAsync(Url & Pagina).Result)
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnAceptar"))
+        Assert.EndsWith("formatos.aspx?MostrarFactura=1", Ubicacion(R))
+        Dim Liga As String = Regex.Match(Seguir(C, R), "window.open\('([^']+)'").Groups(1).Value
+        Dim Previa As String = C.GetAsync(New Uri(New Uri(Url), Liga)).Result.Content.ReadAsStringAsync().Result
+        Assert.Matches("^ {59}7BA\d+\r\n    7B Reimpresion SA", Previa)
+    End Sub
+
+    <Fact>
+    Public Sub ReimpresionConElMismoFolioYConOtroFolio()
+        Preparar7B()
+        Dim Archivo As String = Path.Combine(Temporales, "FF7A.txt")
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0))
+        Dim C As HttpClient = Cliente()
+        Const Pagina As String = "/facturacion/reimpresion.aspx?algo=2"
+        Dim Html As String = EntrarConSerie(C, "/facturacion/reimpresion.aspx")
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CSerie", "7101"}, {"CFacturaInicial", "11"}, {"CFacturaFinal", "12"}}, "BtnBuscarFacturas").Content.ReadAsStringAsync().Result
+        Assert.Contains("7B Reimpresion SA", Html)
+        ' Solo la 11: la 12 se desmarca
+        Dim Fila12 As String = Regex.Match(Html, "<td class=""oculto"">12</td>.*?</tr>", RegexOptions.Singleline).Value
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Fila12, "ChkFacturar"), Nothing}}, "BtnRealizarFacturas").Content.ReadAsStringAsync().Result
+        Assert.Contains("Desea Imprimir las Facturas con otro Folio", Html)
+        ' No: se reimprime con su folio
+        File.Delete(Archivo)
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", "Mensaje"}, {"__EVENTARGUMENT", "N:"}})
+        Assert.Matches("^ {59}7BA11\r\n(?!(.|\n)*7BA12)", File.ReadAllText(Archivo))
+        Assert.Equal(0, CInt(Consultar("Select Cancelada From TFacturas Where NumFactura = 11 and NumSerie = 7101").Rows(0)(0)))
+        ' Si: nuevo folio de la serie, la 11 cancelada, sus articulos pasan al nuevo folio
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", "Mensaje"}, {"__EVENTARGUMENT", "Y:"}})
+        Assert.Matches("7BA" & Folio & "\r\n    7B Reimpresion SA(.|\n)*7B Articulo 11", File.ReadAllText(Archivo))
+        Assert.Equal("1 0 0", String.Join(" ", From F In Consultar("Select Cancelada From TFacturas Where NumSerie = 7101 and NumFactura In (11, 12, @p0) Order By NumFactura", Folio).Rows.Cast(Of DataRow)() Select CStr(F(0))))
+        Assert.Equal(Folio, CInt(Consultar("Select NumFactura From TArticulosFactura Where NumSerie = 7101 and Descripcion = '7B Articulo 11'").Rows(0)(0)))
+        Assert.Equal(Folio + 1, CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0)))
+    End Sub
 End Class
