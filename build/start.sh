@@ -66,6 +66,7 @@ http {
   client_max_body_size 20m;
   server {
     listen 127.0.0.1:$web_port;
+    charset utf-8;
     root $root/out/www;
     location /garretec/ {
       include /etc/nginx/fastcgi_params;
