@@ -115,7 +115,7 @@ Public Class BombasTests
         Ejecutar("Delete TImpresionesPend Where NumEs = 1 and NumImpresora = 42")
     End Sub
 
-    <Fact(Skip:="El sustituto de SQL Server no convierte '$225.50' (texto de la celda Monto con formato {0:c}) a money, como SQL Server si lo hace")>
+    <Fact>
     Public Sub ReimprimeUnTicketEnLaImpresoraDeSuPosicion()
         Dim C = Cliente()
         Dim NumMov As Integer

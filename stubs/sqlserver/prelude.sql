@@ -63,6 +63,23 @@ CREATE OR REPLACE FUNCTION tsql.datename(p text, d timestamp) RETURNS text LANGU
   SELECT CASE tsql.dpart(p) WHEN 'month' THEN to_char(d, 'FMMonth') WHEN 'weekday' THEN to_char(d, 'FMDay')
     ELSE tsql.datepart(p, d)::text END $$;
 
+-- money/smallmoney columns: numeric domains, so that the translator knows them; character data stored into
+-- them (or CAST/CONVERT to money) goes through tomoney, which takes a currency symbol and thousands separators
+DO $$ BEGIN
+  CREATE DOMAIN tsql.money AS numeric(19,4);
+  CREATE DOMAIN tsql.smallmoney AS numeric(10,4);
+EXCEPTION WHEN duplicate_object THEN NULL; END $$;
+CREATE OR REPLACE FUNCTION tsql.tomoney(x text) RETURNS numeric LANGUAGE plpgsql IMMUTABLE AS $$
+DECLARE m text[] := regexp_match(x, '^\s*([-+]?)\s*[$¢£¤¥৲৳฿៛₠-₱﷼﹩＄￠￡￥￦]?\s*([-+]?)\s*(\d[\d,]*\.?\d*|\.\d+)?\s*$');
+BEGIN
+  IF m IS NULL AND x IS NOT NULL OR m[1] <> '' AND m[2] <> '' THEN
+    RAISE invalid_text_representation USING MESSAGE = 'Cannot convert a char value to money. The char value has incorrect syntax.';
+  END IF;
+  RETURN (m[1] || m[2] || coalesce(replace(m[3], ',', ''), '0'))::numeric;
+END $$;
+CREATE OR REPLACE FUNCTION tsql.tomoney(x numeric) RETURNS numeric LANGUAGE sql IMMUTABLE AS 'SELECT x';
+CREATE OR REPLACE FUNCTION tsql.tomoney(x double precision) RETURNS numeric LANGUAGE sql IMMUTABLE AS 'SELECT x::numeric';
+
 -- conversions used by CONVERT/CAST
 CREATE OR REPLACE FUNCTION tsql.tostr(x timestamp, s int DEFAULT 0) RETURNS text LANGUAGE sql IMMUTABLE AS $$
   SELECT CASE coalesce(s, 0) % 100 WHEN 1 THEN to_char(x, CASE WHEN s > 99 THEN 'MM/DD/YYYY' ELSE 'MM/DD/YY' END)

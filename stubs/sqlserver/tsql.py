@@ -334,10 +334,8 @@ def pg_type(spec):
         return 'citext'
     if name == 'BIT':
         return 'boolean'
-    if name == 'MONEY':
-        return 'numeric(19,4)'
-    if name == 'SMALLMONEY':
-        return 'numeric(10,4)'
+    if name in ('MONEY', 'SMALLMONEY'):
+        return 'tsql.' + name.lower()
     if name in ('DECIMAL', 'NUMERIC', 'DEC'):
         return 'numeric(%s)' % ','.join(args) if args else 'numeric(18,0)'
     if name == 'FLOAT':
@@ -371,6 +369,8 @@ def cast_sql(expr, spec, style=None):
         return '(%s)::citext' % s
     if name in INT_TYPES:
         return 'CAST(tsql.toint(%s) AS %s)' % (expr, INT_TYPES[name])
+    if name in ('MONEY', 'SMALLMONEY'):
+        return 'CAST(tsql.tomoney(%s) AS %s)' % (expr, pg_type(spec))
     if name in DATE_TYPES:
         s = 'tsql.todt(%s, %s)' % (expr, st)
         return 'CAST(%s AS date)' % s if name == 'DATE' else s
@@ -427,6 +427,7 @@ class Ctx:
 
     def __init__(self, var, top=True):
         self.var, self.assign, self.names, self.top, self.plpgsql = var, [], {}, top, False
+        self.into, self.cols = None, []    # SELECT .. INTO: the new table, its columns as (name, aliased)
 
 
 # ------------------------------------------------------------------------------------- translator
@@ -453,8 +454,15 @@ class Translator:
             parts = parts[1:]
         return '.'.join(p if p == '*' else qi(p) for p in parts), j, parts[-1]
 
+    def tr_value(self, a, ctx, money):
+        """An expression stored into a column: character data converts to money (money() tells) as in SQL Server."""
+        e = self.tr(a, ctx)
+        if len(a) == 1 and isinstance(a[0], Tok) and a[0].k in ('str', 'var') and e[:1] == "'" == e[-1:] and money():
+            return 'tsql.tomoney(%s)' % e
+        return e
+
     def tr_plain(self, items, ctx):
-        out, i, n = [], 0, len(items)
+        out, i, n, money, targets = [], 0, len(items), None, []
         if n and U(items[0]) == 'DELETE' and U(items[1] if n > 1 else None) != 'FROM':
             out.append('DELETE FROM'); i = 1
         elif n and U(items[0]) == 'INSERT':
@@ -462,15 +470,32 @@ class Translator:
             sql, i, _ = self.name_chain(items, i)
             out.append(sql)
             self.last_insert = sql
-            if i < n and not isinstance(items[i], G) and hasattr(self, 'insert_columns'):
-                cols = self.insert_columns(sql)
-                if cols:
-                    out.append('(%s)' % ', '.join(cols))
+            listed = i < n and isinstance(items[i], G)
+            vals = any(getattr(t, 'k', '') in ('str', 'var') for g in items[i:] if isinstance(g, G) for t in g)
+            cols = self.columns(sql) if hasattr(self, 'columns') and i < n and (not listed or vals) else []
+            if not listed and any(c[1] for c in cols):
+                out.append('(%s)' % ', '.join(qi(c[0]) for c in cols if not c[1]))
+            money = {c[0] for c in cols if c[2]}
+            targets = [a[-1].v.lower() in money for a in split_commas(items[i])] if listed else [c[2] for c in cols if not c[1]]
+        elif n > 1 and U(items[0]) == 'UPDATE' and hasattr(self, 'columns'):
+            money = lambda col, t=self.name_chain(items, 1)[0]: col.lower() in {c[0] for c in self.columns(t) if c[2]}
+        sets = values = False
         while i < n:
             it = items[i]
             if isinstance(it, G):
-                out.append('(' + self.tr(it, ctx) + ')'); i += 1; continue
+                if values and any(targets):
+                    out.append('(%s)' % ', '.join(self.tr_value(a, ctx, lambda m=m: m)
+                                                  for a, m in zip(split_commas(it), targets + [False] * n)))
+                else:
+                    out.append('(' + self.tr(it, ctx) + ')')
+                i += 1; continue
             k, u = it.k, it.u
+            if u == 'VALUES' and money:
+                values = True; out.append(u); i += 1; continue
+            sets = callable(money) and (u == 'SET' or sets and u not in ('FROM', 'WHERE', 'OUTPUT'))
+            if sets and k in ('str', 'var') and getattr(items[i - 1], 'v', '') == '=' and getattr(items[i - 2], 'k', '') in ('id', 'qid') \
+                    and (i + 1 == n or getattr(items[i + 1], 'v', '') == ',' or U(items[i + 1]) in ('FROM', 'WHERE', 'OUTPUT')):
+                out.append(self.tr_value([it], ctx, lambda: money(items[i - 2].v))); i += 1; continue
             nxt = items[i + 1] if i + 1 < n else None
             if u == 'COLLATE':
                 i += 2; continue
@@ -535,9 +560,10 @@ class Translator:
                 cur.append(it)
         # ORDER BY after a UNION names the output columns: 'Order By T.Col' becomes 'Order By Col'.
         o = next((k for k in range(len(cur) - 1) if U(cur[k]) == 'ORDER' and U(cur[k + 1]) == 'BY'), None) if parts else None
+        order = []
         if o is not None:
-            cur = cur[:o] + [t for k, t in enumerate(cur) if k >= o and not (k + 1 < len(cur) and getattr(cur[k + 1], 'v', None) == '.'
-                             and getattr(t, 'k', None) in ('id', 'qid')) and not (getattr(t, 'v', None) == '.' and k > o)]
+            cur, order = cur[:o], [t for k, t in enumerate(cur) if k >= o and not (k + 1 < len(cur) and getattr(cur[k + 1], 'v', None) == '.'
+                                   and getattr(t, 'k', None) in ('id', 'qid')) and not (getattr(t, 'v', None) == '.' and k > o)]
         parts.append(cur)
         out, limit, top = [], None, ctx.top
         for p in parts:
@@ -547,10 +573,16 @@ class Translator:
                 out.append('ALL'); p = p[1:]
             if p and U(p[0]) == 'SELECT':
                 s, lim = self.tr_select1(p, ctx, top)
-                limit = limit or lim; top = False
+                top = False
+                if lim and len(parts) > 1:    # in a UNION, Top limits its own query
+                    s = '(%s LIMIT %s)' % (s, lim)
+                else:
+                    limit = limit or lim
                 out.append(s)
             else:
                 out.append(self.tr_plain(p, ctx))
+        if order:
+            out.append(self.tr_plain(order, Ctx(ctx.var, False)))
         ctx.top = False
         return ' '.join(out) + (' LIMIT ' + limit if limit else '')
 
@@ -583,6 +615,7 @@ class Translator:
         if rest and U(rest[0]) == 'INTO':
             sql, k, last = self.name_chain(rest, 1)
             into = (' INTO TEMP ' if last.startswith('#') else ' INTO ') + sql
+            ctx.into = last if top else None
             rest = rest[k:]
         if ctx.plpgsql and ctx.assign and top:
             into = ' INTO ' + ', '.join(ctx.var(v) for v in ctx.assign)
@@ -605,8 +638,12 @@ class Translator:
             ctx.names.update(sub.names)
         if alias is not None:
             ctx.names[alias.lower()] = alias
+            if top:
+                ctx.cols.append((alias, True))
             return '%s AS "%s"' % (e, alias.lower().replace('"', '""'))
         simple = all(isinstance(x, Tok) and (x.k in ('id', 'qid') or x.v in ('.', '*')) for x in it)
+        if simple and top and it[-1].k in ('id', 'qid'):
+            ctx.cols.append((it[-1].v, False))
         return e if simple or not top else e + ' AS "?column?"'
 
     def join_target(self, target, frm, ctx):
@@ -649,7 +686,8 @@ class Translator:
         sets = []
         for a in split_commas(items[idx['SET'] + 1:idx['FROM']]):
             eq = next(i for i, x in enumerate(a) if isinstance(x, Tok) and x.v == '=')
-            sets.append(qi(a[eq - 1].v) + ' = ' + self.tr(a[eq + 1:], ctx))
+            sets.append(qi(a[eq - 1].v) + ' = ' + self.tr_value(a[eq + 1:], ctx, lambda c=a[eq - 1].v.lower(): c in {
+                x[0] for x in self.columns(j[0].split(' ')[0]) if x[2]}))
         conds = j[2] + (['(' + self.tr_plain(items[wh + 1:], ctx) + ')'] if wh < len(items) else [])
         return 'UPDATE %s SET %s%s%s' % (j[0], ', '.join(sets), ' FROM ' + j[1] if j[1] else '',
                                         ' WHERE ' + ' AND '.join(conds) if conds else '')
@@ -816,7 +854,7 @@ class Session(Translator):
         self.cur = self.conn.cursor()
         self.nocount, self.trancount, self.identity, self.rowcount, self.error = False, 0, None, 0, 0
         self.fetch_status, self.err_info, self.try_depth, self.nest, self.events = -1, {}, 0, 0, []
-        self.seqs, self.last_sql, self.last_insert = {}, '', None
+        self.seqs, self.last_sql, self.last_insert, self.relnames = {}, '', None, {}
         self.login_catalog = catalog
         self.use(catalog, login=True)
         self.set_dateformat('mdy')
@@ -887,22 +925,31 @@ class Session(Translator):
             return TsqlError(8134, 'Divide by zero error encountered.')
         if code == '42P07':
             return TsqlError(2714, "There is already an object named '%s' in the database." % name)
+        if code == '22P02' and msg.startswith('Cannot convert a char value to money'):
+            return TsqlError(235, msg)
         if code.startswith('22'):
             return TsqlError(245, 'Conversion failed: %s' % msg)
         if code == '42601':
             return TsqlError(102, 'Incorrect syntax: %s' % msg, 15)
         return TsqlError(50000, msg)
 
-    def colname(self, name, ctx):
-        if name == '?column?':
+    def colname(self, d, ctx):
+        if d.name == '?column?':
             return ''
-        return ctx.names.get(name) or self.names.get(name) or name
+        n = ctx.names.get(d.name)
+        if n is None and d.table_oid:    # a table made by SELECT .. INTO keeps its columns as 'table.column'
+            if d.table_oid not in self.relnames:
+                with self.conn.cursor() as c:
+                    c.execute('SELECT relname FROM pg_class WHERE oid = %s', (d.table_oid,))
+                    self.relnames[d.table_oid] = (c.fetchone() or ('',))[0]
+            n = self.names.get(self.relnames[d.table_oid] + '.' + d.name)
+        return n or self.names.get(d.name) or d.name
 
     def run_sql(self, sql, ctx, kind):
         cur = self.pg(sql)
         if cur.description:
-            rows = cur.fetchall()
-            cols = [(self.colname(d.name, ctx), d.type_code, d.precision, d.scale) for d in cur.description]
+            desc, rows = cur.description, cur.fetchall()
+            cols = [(self.colname(d, ctx), d.type_code, d.precision, d.scale) for d in desc]
             self.events.append(('rows', cols, rows, self.nocount))
             self.rowcount = len(rows)
         else:
@@ -924,11 +971,12 @@ class Session(Translator):
             self.seqs[table] = r[0] if r else None
         return self.seqs[table]
 
-    def insert_columns(self, table):
-        self.cur.execute("""SELECT attname, attidentity FROM pg_attribute WHERE attrelid = to_regclass(%s) AND attnum > 0
-                            AND NOT attisdropped ORDER BY attnum""", (table,))
-        rows = self.cur.fetchall()
-        return [qi(n) for n, ident in rows if not ident] if any(ident for n, ident in rows) else None
+    def columns(self, table):
+        """[(name, is identity, is money)] of a table's columns, in order."""
+        self.cur.execute("""SELECT attname, attidentity <> '', atttypid IN ('tsql.money'::regtype, 'tsql.smallmoney'::regtype)
+                            FROM pg_attribute WHERE attrelid = to_regclass(%s) AND attnum > 0 AND NOT attisdropped ORDER BY attnum""",
+                         (table,))
+        return self.cur.fetchall()
 
     def resync_identity(self, table=None):
         self.cur.execute("""SELECT format('%%I.%%I', n.nspname, c.relname), a.attname FROM pg_attribute a
@@ -942,11 +990,17 @@ class Session(Translator):
     def finish_load(self):
         self.resync_identity()
 
-    def save_names(self, names):
+    def save_names(self, names, table=None):
+        """Names as written, by lower-case name; with table, the columns of that table ('table.column') replace its old ones."""
+        if table:
+            t = table.lower() + '.'
+            self.cur.execute('DELETE FROM tsql.names WHERE catalog = %s AND left(lname, %s) = %s', (self.schema, len(t), t))
+            self.names = {k: v for k, v in self.names.items() if not k.startswith(t)}
         for n in names:
-            self.names[n.lower()] = n
+            k = (t if table else '') + n.lower()
+            self.names[k] = n
             self.cur.execute("""INSERT INTO tsql.names VALUES (%s, %s, %s) ON CONFLICT (catalog, lname)
-                                DO UPDATE SET name = EXCLUDED.name""", (self.schema, n.lower(), n))
+                                DO UPDATE SET name = EXCLUDED.name""", (self.schema, k, n))
 
     # ----------------------------------------------------------------- variables
     def sysvar(self, n):
@@ -1323,7 +1377,10 @@ class Session(Translator):
                         frame.vars[n.lower()][1] = v
                 self.rowcount, self.error = len(rows), 0
                 return
-            return self.run_sql(sql, ctx, u)
+            self.run_sql(sql, ctx, u)
+            if ctx.into:
+                self.save_names([n for n, alias in ctx.cols if alias or n.lower() not in self.names], ctx.into)
+            return
         if u == 'UPDATE':
             return self.run_sql(self.tr_update(items, ctx), ctx, u)
         if u == 'DELETE':
@@ -1349,6 +1406,7 @@ class Session(Translator):
             if w == 'TABLE':
                 sql, names = self.tr_create_table(items, ctx)
                 self.run_sql(sql, ctx, u)
+                self.save_names([], names[0])
                 return self.save_names(names)
             if w == 'DATABASE':
                 return create_catalog(items[2].v, self.cur)
