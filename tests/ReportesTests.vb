@@ -38,9 +38,9 @@ Public Class ReportesTests
         Return Respuesta.Content.ReadAsStringAsync().Result
     End Function
 
-    Private Shared Function Reporte(ByVal Tipo As String, Optional ByVal Extra As String = "") As String
+    Private Shared Function Reporte(ByVal Tipo As String, Optional ByVal Extra As String = "", Optional ByVal Desde As String = Ini, Optional ByVal Hasta As String = Fin) As String
         Dim R As HttpResponseMessage = Nothing
-        Dim Html As String = Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin) & Extra, R)
+        Dim Html As String = Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Desde) & "&FechaFinal=" & Uri.EscapeDataString(Hasta) & Extra, R)
         Assert.Equal(Net.HttpStatusCode.OK, R.StatusCode)
         Return Texto(Html)
     End Function
@@ -122,5 +122,35 @@ Public Class ReportesTests
         IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5prueba.txt"), "I5")
         Dim Html As String = Abrir("/verarchivos/verarchivos.aspx", "Path=/garretec/archivos/")
         Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Html)
+    End Sub
+
+    ' Columnas con punto o en blanco ('No. Tanque', ' ' = Cancelada...) se leen por su nombre completo
+    ' (sustituto de DataGrid en stubs/Rejilla). Datos propios del 7 de mayo de 2005.
+    <Fact>
+    Public Sub ColumnasConPuntoOEnBlanco_MuestranSusRenglones()
+        Sembrar()
+        Ejecutar("Delete TMovs Where Fecha >= '20050507' and Fecha < '20050508' Delete TRecepcion Where FechaRecepcion >= '20050507' and FechaRecepcion < '20050508' " & _
+                 "Delete TFacturas Where NumSerie = 55 Delete TCortesTurno Where NumEs = 1 and Descripcion = 'Corte I5' " & _
+                 "If Not Exists (Select * From TSeriesFact Where NumSerie = 55) Insert TSeriesFact (NumSerie, NumEs, Descripcion) Values (55, 1, 'I5B') " & _
+                 "If Not Exists (Select * From TEmpresas Where Siglas = 'I5B') Insert TEmpresas (RazonSocial, Siglas) Values ('Empresa I5', 'I5B') " & _
+                 "Update TPosCarga Set Producto1 = 501 Where NumEs = 1 and NumPosCarga = 51")
+        Dim F As New Date(2005, 5, 7, 10, 0, 0)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, Fecha, FechaIni, Volumen, Precio, Monto, Totalizador, TipoMov) Values (1, 51, 501, @p0, @p0, 40, 20, 800, 3040, 2)", F)
+        Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion) Values (1, 51, 'DR', 4321, @p0)", F)
+        Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, FolioDocumento, VolumenDocumentado, FechaRecepcion) Values (1, 51, '0', 5518, 3000, @p0)", F)
+        Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, TipoFactura, Cancelada) Select 5501, 55, NumEmpresa, @p0, 116, 1, 1 From TEmpresas Where Siglas = 'I5B'", F)
+        Ejecutar("Insert TCortesTurno (NumEs, Descripcion, FechaInicial, FechaFinal) Values (1, 'Corte I5', @p0, @p1) " & _
+                 "Insert TCortesTurnoDetalles (NumCorte, NumPosCarga, Producto1, TotalizadorInicial1, TotalizadorFinal1) Values (SCOPE_IDENTITY(), 51, 501, 3000, 3040)", F.AddHours(-2), F.AddHours(2))
+        Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
+        IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I51VTA20050507.txt"), "D|1|1|5507|1|2|32011|12.5|20|250|2005-05-07 10:00:00" & vbCrLf)
+        Dim Esperado As New Dictionary(Of String, String) From {
+            {"2", "No. Tanque Descripcion Producto Volumen Recepcion Fecha Recepcion"}, {"2 ", "51 Tanque I5 Magna I5 4321.000"},
+            {"14&Canceladas=1&TTFactura=1&Detallado=1", "I5B 5501"}, {"16", "Magna I5 40.00 40.00 0.00 $0.00 0.00 %"},
+            {"17&PosCarga=51", "Magna I5 40.00 3000 3040"}, {"18", "5518 3000.00"}, {"6&Ventas=1", "51 M 3000 3040 40"},
+            {"12&Detallado=1", "5507 1 2 Magna 12.50 $20.00 $250.00 07/05/2005 10:00:00"}}
+        For Each Caso In Esperado
+            Dim T As String = Reporte(Caso.Key.Trim(), "", "07/05/2005 06:00", "08/05/2005 06:00")
+            Assert.True(T.Contains(Caso.Value), Caso.Key & ": " & T)
+        Next
     End Sub
 End Class
