@@ -117,11 +117,16 @@ Public Class ReportesTests
     End Sub
 
     <Fact>
-    Public Sub Archivos_ListaLaCarpetaDeControl()
+    Public Sub Archivos_ListaLaCarpetaDeControlYSusSubcarpetas()
         Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
         IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5prueba.txt"), "I5")
+        IO.Directory.CreateDirectory(IO.Path.Combine(Carpeta, "I5sub"))
+        IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5sub", "I5hijo.txt"), "I5")
         Dim Html As String = Abrir("/verarchivos/verarchivos.aspx", "Path=/garretec/archivos/")
         Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Html)
+        ' La liga de la subcarpeta lleva diagonales invertidas y se abre
+        Assert.Contains("Path=\garretec\archivos\I5sub'", Html)
+        Assert.Contains("href='/garretec/archivos/I5sub/I5hijo.txt'", Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString("\garretec\archivos\I5sub")))
     End Sub
 
     ' Columnas con punto o en blanco ('No. Tanque', ' ' = Cancelada...) se leen por su nombre completo

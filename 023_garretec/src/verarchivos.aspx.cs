@@ -25,7 +25,8 @@ namespace garretec
         {
             Response.Write("<br><br><br><br>");
 
-            string Path = Request["Path"];
+            // The links carry backslash paths (\garretec\archivos\sub), which Mono's MapPath does not map.
+            string Path = Strings.Replace(Request["Path"], "\\", "/", 1, -1, CompareMethod.Binary);
             string[] Archivos = null;
             System.IO.DirectoryInfo d;
             string PathSuperior;
