@@ -158,4 +158,40 @@ Public Class ReportesTests
             Assert.True(T.Contains(Caso.Value), Caso.Key & ": " & T)
         Next
     End Sub
+
+    ' Envia el formulario del lanzador con sus campos ocultos y los campos dados (nombre, valor...).
+    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Html As String, ByVal ParamArray Campos() As String) As HttpResponseMessage
+        Dim Datos As New Dictionary(Of String, String)
+        For Each M As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""[^>]*value=""([^""]*)""")
+            Datos(M.Groups(1).Value) = Net.WebUtility.HtmlDecode(M.Groups(2).Value)
+        Next
+        For i As Integer = 0 To Campos.Length - 1 Step 2
+            Datos(Campos(i)) = Campos(i + 1)
+        Next
+        Return C.PostAsync(Url & "/dispensarios/reporte_ventas.aspx", New FormUrlEncodedContent(Datos)).Result
+    End Function
+
+    <Fact>
+    Public Sub Lanzador_AbreElVisorYDescargaElReporteMensualFE()
+        Sembrar()
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Entrar(C, "/dispensarios/reporte_ventas.aspx").Content.ReadAsStringAsync().Result
+        Html = Enviar(C, Html, "__EVENTTARGET", "TipoReporte", "TipoReporte", "0").Content.ReadAsStringAsync().Result
+        Dim R As String = Enviar(C, Html, "TipoReporte", "0", "CFechaInicial", "05/05/2005", "CHoraInicial", "0600", "CFechaFinal", "06/05/2005", "CHoraFinal", "0600", "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
+        Dim M = Text.RegularExpressions.Regex.Match(R, "window.open\('([^']*)'")
+        Assert.True(M.Success, R)
+        Assert.Contains("Magna I5 100.000 $2,000.00 1", Texto(C.GetStringAsync("http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & Text.RegularExpressions.Regex.Unescape(M.Groups(1).Value)).Result))
+        ' Tipo 32: archivo mensual de facturas electronicas del mes pasado, luego su descarga
+        Dim Mes As Date = Now.AddMonths(-1)
+        Ejecutar("Delete TFacturas Where NumSerie = 55 and NumFactura = 5532 " & _
+                 "If Not Exists (Select * From TEmpresas Where Siglas = 'I5B') Insert TEmpresas (RazonSocial, Siglas) Values ('Empresa I5', 'I5B') " & _
+                 "Update TEmpresas Set RFC = 'EIC050505I5B' Where Siglas = 'I5B' " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, SerieElectronica, SerieE, NumFacturaE) Select 5532, 55, NumEmpresa, @p0, 116, 1, 'I5', 5532 From TEmpresas Where Siglas = 'I5B'", New Date(Mes.Year, Mes.Month, 2, 10, 0, 0))
+        Html = Enviar(C, Html, "__EVENTTARGET", "TipoReporte", "TipoReporte", "32").Content.ReadAsStringAsync().Result
+        Html = Enviar(C, Html, "TipoReporte", "32", "ddMesFE", Mes.Month.ToString, "ddAnoFE", Mes.Year.ToString, "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
+        Assert.Contains("btnDescargarArchivo", Html)
+        Dim Archivo As HttpResponseMessage = Enviar(C, Html, "TipoReporte", "32", "btnDescargarArchivo", "x")
+        Assert.EndsWith(Mes.ToString("MMyyyy") & ".txt", Archivo.Content.Headers.GetValues("Content-Disposition").First())
+        Assert.Contains("|EIC050505I5B|I5|5532|02/" & Mes.ToString("MM/yyyy") & " 10:00:00|116.00|", Archivo.Content.ReadAsStringAsync().Result)
+    End Sub
 End Class
