@@ -194,4 +194,11 @@ Public Class ReportesTests
         Assert.EndsWith(Mes.ToString("MMyyyy") & ".txt", Archivo.Content.Headers.GetValues("Content-Disposition").First())
         Assert.Contains("|EIC050505I5B|I5|5532|02/" & Mes.ToString("MM/yyyy") & " 10:00:00|116.00|", Archivo.Content.ReadAsStringAsync().Result)
     End Sub
+
+    <Fact>
+    Public Sub ReporteOp_LlenaSusRejillasConLasConsultasDelVisor()
+        Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", "TipoReporte=0&PosCarga=0&Consumio=0&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)))
+        Assert.Contains("Magna I5 100.000 $2,000.00 1 Diesel I5 50.000 $1,100.00 1", T)
+        Assert.Contains("Magna I5 1 5,000.00", T)
+    End Sub
 End Class

@@ -66,14 +66,14 @@ Partial Public Class reporte_dispensarios_op
         Select Case Request("TipoReporte")
             Case "0"
                 'Resumen de Gasolinera
-                Reportes.ReporteResumenGasolinera(Condiciones)
-                Reportes.ReporteGlobalResumenGasolinera(Condiciones)
+                Datos.DataSource = Reportes.ReporteResumenGasolinera(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalResumenGasolinera(Condiciones)
                 Titulo.Text = "Resumen de Gasolinera"
                 Titulo1.Text = "Total de Ventas"
                 Titulo2.Text = "Total de Recepciones"
             Case "1"
                 'Conciliacion Tanques Dispensarios
-                Reportes.ReporteConciliacion(Condiciones)
+                Datos.DataSource = Reportes.ReporteConciliacion(Condiciones)
                 ' Condiciones.Ventas is read after the report call. Any non-empty value shows the
                 ' title wrapped in literal double quotes.
                 Select Case Condiciones.Ventas
@@ -85,32 +85,32 @@ Partial Public Class reporte_dispensarios_op
                 Titulo1.Text = "Entradas y Salidas"
             Case "16"
                 'Resumen Ventas Por Producto
-                Reportes.ReporteResumenVentas(Condiciones)
+                Datos.DataSource = Reportes.ReporteResumenVentas(Condiciones)
                 Titulo1.Text = "Resumen Ventas"
             Case "2"
                 'Recepciones In y Out
-                Reportes.ReporteRecepciones(Condiciones)
-                Reportes.ReporteGlobalRecepciones(Condiciones)
+                Datos.DataSource = Reportes.ReporteRecepciones(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalRecepciones(Condiciones)
                 Titulo.Text = "Recepciones en Tanques"
                 Titulo1.Text = "Recepciones"
                 Titulo2.Text = "Total de Recepciones"
             Case "18"
                 'Documentos Recepciones
-                Reportes.ReporteDocumentosRecepciones(Condiciones)
+                Datos.DataSource = Reportes.ReporteDocumentosRecepciones(Condiciones)
                 Titulo.Text = "Documentos de Recepciones"
                 Titulo1.Text = "Documentos de Recepciones"
                 Titulo2.Text = "Total de Documentos de Recepciones"
             Case "10"
                 'Existencias en Tanques
-                Reportes.ReporteExistencias(Condiciones)
-                Reportes.ReporteGlobalExistencias(Condiciones)
+                Datos.DataSource = Reportes.ReporteExistencias(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalExistencias(Condiciones)
                 Titulo.Text = "Existencia en Tanques"
                 Titulo1.Text = "Existencias"
                 Titulo2.Text = "Promedio de Existencias"
             Case "3"
                 'Reporte Ventas en General
-                Reportes.ReporteVentasGeneral(Condiciones)
-                Reportes.ReporteGlobalVentasGeneral(Condiciones)
+                Datos.DataSource = Reportes.ReporteVentasGeneral(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalVentasGeneral(Condiciones)
                 Select Case Condiciones.Ventas
                     Case ""
                         Titulo.Text = "Reporte de Ventas en General"
@@ -121,16 +121,16 @@ Partial Public Class reporte_dispensarios_op
                 Titulo2.Text = "Total de Ventas por Producto"
             Case "20"
                 'Resumen Ventas con IEPS
-                Reportes.ReporteVentasConIEPS(Condiciones)
+                Datos.DataSource = Reportes.ReporteVentasConIEPS(Condiciones)
                 Titulo1.Text = "Resumen de Ventas con IEPS"
             Case "21"
                 'Resumen Ventas Tipo
-                Reportes.ReporteResumenTipoVentas(Condiciones)
+                Datos.DataSource = Reportes.ReporteResumenTipoVentas(Condiciones)
                 Titulo1.Text = "Resumen de Ventas Tipo Venta"
             Case "4"
                 'Resumen Ventas por Posicion de Carga
-                Reportes.ReporteResumenPosCarga(Condiciones)
-                Reportes.ReporteGlobalResumenPosCarga(Condiciones)
+                Datos.DataSource = Reportes.ReporteResumenPosCarga(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalResumenPosCarga(Condiciones)
                 Select Case Condiciones.Ventas
                     Case ""
                         Titulo.Text = "Reporte de Ventas Por Posicion de Carga"
@@ -141,37 +141,37 @@ Partial Public Class reporte_dispensarios_op
                 Titulo2.Text = "Total de Ventas por Producto"
             Case "17"
                 'Ventas por Posicion de Carga
-                Reportes.ReporteVentasPosCarga(Condiciones)
-                Reportes.ReporteGlobalVentasPosCarga(Condiciones)
+                Datos.DataSource = Reportes.ReporteVentasPosCarga(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalVentasPosCarga(Condiciones)
                 Titulo.Text = "Reporte por Posicion de Carga"
                 Titulo1.Text = "Ventas"
                 Titulo2.Text = "Total de Ventas por Producto"
             Case "5"
                 'Totalizadores
-                Reportes.ReporteTotalizadores(Condiciones)
+                Datos.DataSource = Reportes.ReporteTotalizadores(Condiciones)
                 Titulo.Text = "Reporte de Totalizadores"
                 Titulo1.Text = "Totalizadores de Posiciones de Carga"
             Case "6"
                 'Cortes de Turno
-                Reportes.ReporteCortesTurno(Condiciones)
-                Reportes.ReporteGlobalCortesTurno(Condiciones)
+                Datos.DataSource = Reportes.ReporteCortesTurno(Condiciones)
+                Totales.DataSource = Reportes.ReporteGlobalCortesTurno(Condiciones)
                 Titulo.Text = "Reporte de Cortes de Turno"
                 Titulo1.Text = "Cortes de Turno"
                 Titulo2.Text = "Total de Cortes de Turno"
             Case "7"
                 'Bitacora General
-                Reportes.ReporteBitacora(Condiciones)
+                Datos.DataSource = Reportes.ReporteBitacora(Condiciones)
                 Titulo.Text = "Bitacora General"
             Case "8"
-                Reportes.ReporteListadoEmpresas(Condiciones)
+                Datos.DataSource = Reportes.ReporteListadoEmpresas(Condiciones)
                 Titulo.Text = "Listado Empresas"
             Case "9"
                 'Movimientos Depurados
-                Reportes.ReporteMovimientosDepurados(Condiciones)
+                Datos.DataSource = Reportes.ReporteMovimientosDepurados(Condiciones)
                 Titulo.Text = "Movimientos Depurados"
             Case "10"
                 'Reporte de Cambio de Estado en Dispensarios
-                Reportes.ReporteAlarmaDispensarios(Condiciones)
+                Datos.DataSource = Reportes.ReporteAlarmaDispensarios(Condiciones)
                 Titulo.Text = "Reporte de Cambio de Estado en Dispensarios"
             Case "12"
                 'Ventas Archivos SAT
@@ -203,6 +203,9 @@ Partial Public Class reporte_dispensarios_op
                 'Reporte de Clientes Principales
                 Titulo.Text = "Reporte de Clientes Principales"
         End Select
+        ' The report results go to the grids.
+        Datos.DataBind()
+        Totales.DataBind()
 
         If Producto <> "" Then
             Select Case Request("TipoReporte")
