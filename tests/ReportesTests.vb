@@ -38,9 +38,9 @@ Public Class ReportesTests
         Return Respuesta.Content.ReadAsStringAsync().Result
     End Function
 
-    Private Shared Function Reporte(ByVal Tipo As String, Optional ByVal Extra As String = "") As String
+    Private Shared Function Reporte(ByVal Tipo As String, Optional ByVal Extra As String = "", Optional ByVal Desde As String = Ini, Optional ByVal Hasta As String = Fin) As String
         Dim R As HttpResponseMessage = Nothing
-        Dim Html As String = Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin) & Extra, R)
+        Dim Html As String = Abrir("/dispensarios/reporte_dispensarios.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Desde) & "&FechaFinal=" & Uri.EscapeDataString(Hasta) & Extra, R)
         Assert.Equal(Net.HttpStatusCode.OK, R.StatusCode)
         Return Texto(Html)
     End Function
@@ -117,10 +117,88 @@ Public Class ReportesTests
     End Sub
 
     <Fact>
-    Public Sub Archivos_ListaLaCarpetaDeControl()
+    Public Sub Archivos_ListaLaCarpetaDeControlYSusSubcarpetas()
         Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
         IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5prueba.txt"), "I5")
+        IO.Directory.CreateDirectory(IO.Path.Combine(Carpeta, "I5sub"))
+        IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5sub", "I5hijo.txt"), "I5")
         Dim Html As String = Abrir("/verarchivos/verarchivos.aspx", "Path=/garretec/archivos/")
         Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Html)
+        ' La liga de la subcarpeta lleva diagonales invertidas y se abre
+        Assert.Contains("Path=\garretec\archivos\I5sub'", Html)
+        Assert.Contains("href='/garretec/archivos/I5sub/I5hijo.txt'", Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString("\garretec\archivos\I5sub")))
+    End Sub
+
+    ' Columnas con punto o en blanco ('No. Tanque', ' ' = Cancelada...) se leen por su nombre completo
+    ' (sustituto de DataGrid en stubs/Rejilla). Datos propios del 7 de mayo de 2005.
+    <Fact>
+    Public Sub ColumnasConPuntoOEnBlanco_MuestranSusRenglones()
+        Sembrar()
+        Ejecutar("Delete TMovs Where Fecha >= '20050507' and Fecha < '20050508' Delete TRecepcion Where FechaRecepcion >= '20050507' and FechaRecepcion < '20050508' " & _
+                 "Delete TFacturas Where NumSerie = 55 Delete TCortesTurno Where NumEs = 1 and Descripcion = 'Corte I5' " & _
+                 "If Not Exists (Select * From TSeriesFact Where NumSerie = 55) Insert TSeriesFact (NumSerie, NumEs, Descripcion) Values (55, 1, 'I5B') " & _
+                 "If Not Exists (Select * From TEmpresas Where Siglas = 'I5B') Insert TEmpresas (RazonSocial, Siglas) Values ('Empresa I5', 'I5B') " & _
+                 "Update TPosCarga Set Producto1 = 501 Where NumEs = 1 and NumPosCarga = 51")
+        Dim F As New Date(2005, 5, 7, 10, 0, 0)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, Fecha, FechaIni, Volumen, Precio, Monto, Totalizador, TipoMov) Values (1, 51, 501, @p0, @p0, 40, 20, 800, 3040, 2)", F)
+        Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion) Values (1, 51, 'DR', 4321, @p0)", F)
+        Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, FolioDocumento, VolumenDocumentado, FechaRecepcion) Values (1, 51, '0', 5518, 3000, @p0)", F)
+        Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, TipoFactura, Cancelada) Select 5501, 55, NumEmpresa, @p0, 116, 1, 1 From TEmpresas Where Siglas = 'I5B'", F)
+        Ejecutar("Insert TCortesTurno (NumEs, Descripcion, FechaInicial, FechaFinal) Values (1, 'Corte I5', @p0, @p1) " & _
+                 "Insert TCortesTurnoDetalles (NumCorte, NumPosCarga, Producto1, TotalizadorInicial1, TotalizadorFinal1) Values (SCOPE_IDENTITY(), 51, 501, 3000, 3040)", F.AddHours(-2), F.AddHours(2))
+        Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
+        IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I51VTA20050507.txt"), "D|1|1|5507|1|2|32011|12.5|20|250|2005-05-07 10:00:00" & vbCrLf)
+        Dim Esperado As New Dictionary(Of String, String) From {
+            {"2", "No. Tanque Descripcion Producto Volumen Recepcion Fecha Recepcion"}, {"2 ", "51 Tanque I5 Magna I5 4321.000"},
+            {"14&Canceladas=1&TTFactura=1&Detallado=1", "I5B 5501"}, {"16", "Magna I5 40.00 40.00 0.00 $0.00 0.00 %"},
+            {"17&PosCarga=51", "Magna I5 40.00 3000 3040"}, {"18", "5518 3000.00"}, {"6&Ventas=1", "51 M 3000 3040 40"},
+            {"12&Detallado=1", "5507 1 2 Magna 12.50 $20.00 $250.00 07/05/2005 10:00:00"}}
+        For Each Caso In Esperado
+            Dim T As String = Reporte(Caso.Key.Trim(), "", "07/05/2005 06:00", "08/05/2005 06:00")
+            Assert.True(T.Contains(Caso.Value), Caso.Key & ": " & T)
+        Next
+    End Sub
+
+    ' Envia el formulario del lanzador con sus campos ocultos y los campos dados (nombre, valor...).
+    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Html As String, ByVal ParamArray Campos() As String) As HttpResponseMessage
+        Dim Datos As New Dictionary(Of String, String)
+        For Each M As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""[^>]*value=""([^""]*)""")
+            Datos(M.Groups(1).Value) = Net.WebUtility.HtmlDecode(M.Groups(2).Value)
+        Next
+        For i As Integer = 0 To Campos.Length - 1 Step 2
+            Datos(Campos(i)) = Campos(i + 1)
+        Next
+        Return C.PostAsync(Url & "/dispensarios/reporte_ventas.aspx", New FormUrlEncodedContent(Datos)).Result
+    End Function
+
+    <Fact>
+    Public Sub Lanzador_AbreElVisorYDescargaElReporteMensualFE()
+        Sembrar()
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Entrar(C, "/dispensarios/reporte_ventas.aspx").Content.ReadAsStringAsync().Result
+        Html = Enviar(C, Html, "__EVENTTARGET", "TipoReporte", "TipoReporte", "0").Content.ReadAsStringAsync().Result
+        Dim R As String = Enviar(C, Html, "TipoReporte", "0", "CFechaInicial", "05/05/2005", "CHoraInicial", "0600", "CFechaFinal", "06/05/2005", "CHoraFinal", "0600", "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
+        Dim M = Text.RegularExpressions.Regex.Match(R, "window.open\('([^']*)'")
+        Assert.True(M.Success, R)
+        Assert.Contains("Magna I5 100.000 $2,000.00 1", Texto(C.GetStringAsync("http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & Text.RegularExpressions.Regex.Unescape(M.Groups(1).Value)).Result))
+        ' Tipo 32: archivo mensual de facturas electronicas del mes pasado, luego su descarga
+        Dim Mes As Date = Now.AddMonths(-1)
+        Ejecutar("Delete TFacturas Where NumSerie = 55 and NumFactura = 5532 " & _
+                 "If Not Exists (Select * From TEmpresas Where Siglas = 'I5B') Insert TEmpresas (RazonSocial, Siglas) Values ('Empresa I5', 'I5B') " & _
+                 "Update TEmpresas Set RFC = 'EIC050505I5B' Where Siglas = 'I5B' " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, SerieElectronica, SerieE, NumFacturaE) Select 5532, 55, NumEmpresa, @p0, 116, 1, 'I5', 5532 From TEmpresas Where Siglas = 'I5B'", New Date(Mes.Year, Mes.Month, 2, 10, 0, 0))
+        Html = Enviar(C, Html, "__EVENTTARGET", "TipoReporte", "TipoReporte", "32").Content.ReadAsStringAsync().Result
+        Html = Enviar(C, Html, "TipoReporte", "32", "ddMesFE", Mes.Month.ToString, "ddAnoFE", Mes.Year.ToString, "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
+        Assert.Contains("btnDescargarArchivo", Html)
+        Dim Archivo As HttpResponseMessage = Enviar(C, Html, "TipoReporte", "32", "btnDescargarArchivo", "x")
+        Assert.EndsWith(Mes.ToString("MMyyyy") & ".txt", Archivo.Content.Headers.GetValues("Content-Disposition").First())
+        Assert.Contains("|EIC050505I5B|I5|5532|02/" & Mes.ToString("MM/yyyy") & " 10:00:00|116.00|", Archivo.Content.ReadAsStringAsync().Result)
+    End Sub
+
+    <Fact>
+    Public Sub ReporteOp_LlenaSusRejillasConLasConsultasDelVisor()
+        Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", "TipoReporte=0&PosCarga=0&Consumio=0&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)))
+        Assert.Contains("Magna I5 100.000 $2,000.00 1 Diesel I5 50.000 $1,100.00 1", T)
+        Assert.Contains("Magna I5 1 5,000.00", T)
     End Sub
 End Class
