@@ -27,28 +27,6 @@ Public Class BombasTests
                  "NumImpresora, TipoVenta, EstadoActual, Producto, Monto, Volumen) Values (1, 41, 'Posicion 41', 41, 1, 1, 2, 3, 1, 2, 0, 41, 1, @p0, 1, 123.45, 5.5)", EstadoActual)
     End Sub
 
-    ' Manda la forma de la pagina (campos ocultos, de texto, marcados y elegidos) con los cambios dados.
-    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Cambios As Dictionary(Of String, String)) As HttpResponseMessage
-        Dim Campos As New Dictionary(Of String, String)
-        For Each M As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
-            Dim Nombre = Regex.Match(M.Value, "name=""([^""]*)""").Groups(1).Value
-            Dim Tipo = Regex.Match(M.Value, "type=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value.ToLower()
-            If Nombre = "" OrElse {"submit", "image", "button"}.Contains(Tipo) Then Continue For
-            If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
-            Dim Valor = Regex.Match(M.Value, "value=""([^""]*)""")
-            Campos(Nombre) = If(Valor.Success, WebUtility.HtmlDecode(Valor.Groups(1).Value), If(Tipo = "text", "", "on"))
-        Next
-        For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
-            Dim Elegida = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""")
-            If Not Elegida.Success Then Elegida = Regex.Match(M.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
-            Campos(M.Groups(1).Value) = WebUtility.HtmlDecode(Elegida.Groups(1).Value)
-        Next
-        For Each Cambio In Cambios
-            Campos(Cambio.Key) = Cambio.Value
-        Next
-        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Campos)).Result
-    End Function
-
     ' Nombre del control Control (o destino de __doPostBack) en el renglon del grid que contiene Clave.
     Private Shared Function EnRenglon(ByVal Html As String, ByVal Clave As String, ByVal Control As String) As String
         For Each Renglon As String In Regex.Split(Html, "<tr", RegexOptions.IgnoreCase)

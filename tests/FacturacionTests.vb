@@ -43,27 +43,6 @@ Public Class FacturacionTests
     End Function
 
     ' --- Formularios de Web Forms: campos del HTML, post-back de un boton o de una liga ---
-    Private Shared Function Campos(ByVal Html As String) As Dictionary(Of String, String)
-        Dim D As New Dictionary(Of String, String)
-        For Each M As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
-            Dim Nombre As String = Atributo(M.Value, "name"), Tipo As String = Atributo(M.Value, "type").ToLower()
-            If Nombre = "" OrElse Tipo = "submit" OrElse Tipo = "button" OrElse Tipo = "image" Then Continue For
-            If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
-            D(Nombre) = If(Tipo = "checkbox" AndAlso Atributo(M.Value, "value") = "", "on", WebUtility.HtmlDecode(Atributo(M.Value, "value")))
-        Next
-        For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]+)""[^>]*>(.*?)</select>", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
-            Dim Opcion As Match = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""|<option[^>]*value=""([^""]*)""[^>]*selected")
-            If Not Opcion.Success Then Opcion = Regex.Match(M.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
-            If Opcion.Success Then D(M.Groups(1).Value) = WebUtility.HtmlDecode(Opcion.Groups(1).Value & Opcion.Groups(2).Value)
-        Next
-        Return D
-    End Function
-
-    Private Shared Function Atributo(ByVal Etiqueta As String, ByVal Nombre As String) As String
-        Dim M As Match = Regex.Match(Etiqueta, "\s" & Nombre & "=""([^""]*)""", RegexOptions.IgnoreCase)
-        Return If(M.Success, M.Groups(1).Value, "")
-    End Function
-
     ' Nombre (name) del control cuyo id termina en Id.
     Private Shared Function NombreDe(ByVal Html As String, ByVal Id As String) As String
         Return Regex.Match(Html, "name=""([^""]*\$" & Id & "|" & Id & ")""").Groups(1).Value
@@ -71,13 +50,10 @@ Public Class FacturacionTests
 
     ' Manda el formulario de Html a la pagina con los cambios; Boton es el name del boton o "" .
     Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Cambios As Dictionary(Of String, String), Optional ByVal Boton As String = "", Optional ByVal Liga As String = "") As HttpResponseMessage
-        Dim D As Dictionary(Of String, String) = Campos(Html)
-        For Each K As String In Cambios.Keys
-            If Cambios(K) Is Nothing Then D.Remove(K) Else D(K) = Cambios(K)
-        Next
+        Dim D As New Dictionary(Of String, String)(Cambios)
         If Boton <> "" Then D(Boton) = "x"
         If Liga <> "" Then D("__EVENTTARGET") = Liga : D("__EVENTARGUMENT") = ""
-        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(D)).Result
+        Return Sitio.Enviar(C, Pagina, Html, D)
     End Function
 
     ' Sigue las redirecciones y regresa el HTML final.

@@ -26,23 +26,9 @@ Public Class OperacionTests
         Return R.Content.ReadAsStringAsync().Result
     End Function
 
-    ' Devuelve la forma de Html a Ruta como el navegador: campos ocultos y de texto, la opcion
-    ' elegida de cada lista, mas los Campos "nombre=valor" dados.
+    ' Devuelve la forma de Html a Ruta como el navegador, mas los Campos "nombre=valor" dados.
     Private Function Enviar(ByVal C As HttpClient, ByVal Ruta As String, ByVal Html As String, ByVal ParamArray Campos() As String) As HttpResponseMessage
-        Dim Datos As New Dictionary(Of String, String)
-        For Each M As Match In Regex.Matches(Html, "<input[^>]*type=""(hidden|text)""[^>]*>")
-            Dim N = Regex.Match(M.Value, "name=""([^""]*)"""), V = Regex.Match(M.Value, "value=""([^""]*)""")
-            If N.Success Then Datos(WebUtility.HtmlDecode(N.Groups(1).Value)) = If(V.Success, WebUtility.HtmlDecode(V.Groups(1).Value), "")
-        Next
-        For Each M As Match In Regex.Matches(Html, "<select name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
-            Dim O = Regex.Match(M.Groups(2).Value, "selected=""selected"" value=""([^""]*)""")
-            If Not O.Success Then O = Regex.Match(M.Groups(2).Value, "value=""([^""]*)""")
-            If O.Success Then Datos(M.Groups(1).Value) = WebUtility.HtmlDecode(O.Groups(1).Value)
-        Next
-        For Each Campo In Campos
-            Datos(Campo.Substring(0, Campo.IndexOf("="))) = Campo.Substring(Campo.IndexOf("=") + 1)
-        Next
-        Return C.PostAsync(Url & Ruta, New FormUrlEncodedContent(Datos)).Result
+        Return Sitio.Enviar(C, Ruta, Html, Campos.ToDictionary(Function(Campo) Campo.Substring(0, Campo.IndexOf("=")), Function(Campo) Campo.Substring(Campo.IndexOf("=") + 1)))
     End Function
 
     ' Destino del enlace de postback numero N (0, 1...) del renglon de la tabla que contiene Texto.

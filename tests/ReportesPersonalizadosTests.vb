@@ -8,16 +8,9 @@ Imports Xunit
 Public Class ReportesPersonalizadosTests
     Private Const Carpeta As String = "/reportes/reportespersonalizados/"
 
-    ' Manda la forma de la pagina (Html) con sus campos ocultos y los valores dados.
-    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal ParamArray Pares() As String) As HttpResponseMessage
-        Dim Datos As New Dictionary(Of String, String)
-        For Each M As Match In Regex.Matches(Html, "<input[^>]*type=""hidden""[^>]*name=""(__[A-Z]+)""[^>]*value=""([^""]*)""")
-            Datos(M.Groups(1).Value) = Net.WebUtility.HtmlDecode(M.Groups(2).Value)
-        Next
-        For I As Integer = 0 To Pares.Length - 1 Step 2
-            Datos(Pares(I)) = Pares(I + 1)
-        Next
-        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Datos)).Result
+    ' Manda la forma de la pagina (Html) con los valores dados (nombre, valor...).
+    Private Shared Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal ParamArray Valores() As String) As HttpResponseMessage
+        Return Sitio.Enviar(C, Pagina, Html, Pares(Valores))
     End Function
 
     Private Shared Function NuevoFormato(ByVal Descripcion As String, ByVal Tipo As String, ByVal Procedimiento As String) As Integer

@@ -159,16 +159,9 @@ Public Class ReportesTests
         Next
     End Sub
 
-    ' Envia el formulario del lanzador con sus campos ocultos y los campos dados (nombre, valor...).
+    ' Envia el formulario del lanzador con los campos dados (nombre, valor...).
     Private Shared Function Enviar(ByVal C As HttpClient, ByVal Html As String, ByVal ParamArray Campos() As String) As HttpResponseMessage
-        Dim Datos As New Dictionary(Of String, String)
-        For Each M As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""[^>]*value=""([^""]*)""")
-            Datos(M.Groups(1).Value) = Net.WebUtility.HtmlDecode(M.Groups(2).Value)
-        Next
-        For i As Integer = 0 To Campos.Length - 1 Step 2
-            Datos(Campos(i)) = Campos(i + 1)
-        Next
-        Return C.PostAsync(Url & "/dispensarios/reporte_ventas.aspx", New FormUrlEncodedContent(Datos)).Result
+        Return Sitio.Enviar(C, "/dispensarios/reporte_ventas.aspx", Html, Pares(Campos))
     End Function
 
     <Fact>

@@ -26,6 +26,48 @@ Public Module Sitio
         Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Datos)).Result
     End Function
 
+    ' Campos de la forma de Html tal como los manda el navegador: ocultos, de texto, marcados y la
+    ' opcion elegida de cada lista.
+    Public Function Campos(ByVal Html As String) As Dictionary(Of String, String)
+        Dim D As New Dictionary(Of String, String)
+        For Each M As Match In Regex.Matches(Html, "<input[^>]*>", RegexOptions.IgnoreCase)
+            Dim Nombre As String = Atributo(M.Value, "name"), Tipo As String = Atributo(M.Value, "type").ToLower()
+            If Nombre = "" OrElse Tipo = "submit" OrElse Tipo = "button" OrElse Tipo = "image" Then Continue For
+            If (Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Not M.Value.Contains("checked") Then Continue For
+            D(WebUtility.HtmlDecode(Nombre)) = If((Tipo = "checkbox" OrElse Tipo = "radio") AndAlso Atributo(M.Value, "value") = "", "on", WebUtility.HtmlDecode(Atributo(M.Value, "value")))
+        Next
+        For Each M As Match In Regex.Matches(Html, "<select[^>]*name=""([^""]+)""[^>]*>(.*?)</select>", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+            Dim Opcion As Match = Regex.Match(M.Groups(2).Value, "<option[^>]*selected[^>]*value=""([^""]*)""|<option[^>]*value=""([^""]*)""[^>]*selected")
+            If Not Opcion.Success Then Opcion = Regex.Match(M.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
+            If Opcion.Success Then D(M.Groups(1).Value) = WebUtility.HtmlDecode(Opcion.Groups(1).Value & Opcion.Groups(2).Value)
+        Next
+        Return D
+    End Function
+
+    Private Function Atributo(ByVal Etiqueta As String, ByVal Nombre As String) As String
+        Dim M As Match = Regex.Match(Etiqueta, "\s" & Nombre & "=""([^""]*)""", RegexOptions.IgnoreCase)
+        Return If(M.Success, M.Groups(1).Value, "")
+    End Function
+
+    ' Manda la forma de Html a la pagina (ruta bajo /garretec) con los cambios; un cambio Nothing
+    ' quita el campo.
+    Public Function Enviar(ByVal C As HttpClient, ByVal Pagina As String, ByVal Html As String, ByVal Cambios As Dictionary(Of String, String)) As HttpResponseMessage
+        Dim D As Dictionary(Of String, String) = Campos(Html)
+        For Each K As String In Cambios.Keys
+            If Cambios(K) Is Nothing Then D.Remove(K) Else D(K) = Cambios(K)
+        Next
+        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(D)).Result
+    End Function
+
+    ' Los cambios como pares nombre, valor, nombre, valor...
+    Public Function Pares(ByVal ParamArray Valores() As String) As Dictionary(Of String, String)
+        Dim D As New Dictionary(Of String, String)
+        For i As Integer = 0 To Valores.Length - 1 Step 2
+            D(Valores(i)) = Valores(i + 1)
+        Next
+        Return D
+    End Function
+
     Public Function Texto(ByVal Html As String) As String
         Return WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(Html, "<[^>]*>", " "), "\s+", " "))
     End Function
