@@ -198,7 +198,49 @@ Insert TConfiguracion (Variable, Valor) Values ('CodigoProducto', 'GARRETEC-V100
 GO
 -- Combustibles (Tipo 1): 003/004 dibujan la manguera por producto 1 Magna, 2 Premium, 3 Diesel;
 -- 019 pide tres para las mangueras de la posicion de carga
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (1, 'MAG', 'Magna', 22.50, 1, '32011')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (2, 'PRE', 'Premium', 24.50, 1, '32012')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (3, 'DIE', 'Diesel', 23.90, 1, '34006')
+-- PrecioFact (precio con IVA e IEPS) e IEPS (cuota por litro) son los que usa la facturacion
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (1, 'MAG', 'Magna', 22.50, 22.50, 0.50, 1, '32011')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (2, 'PRE', 'Premium', 24.50, 24.50, 0.40, 1, '32012')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (3, 'DIE', 'Diesel', 23.90, 23.90, 0.45, 1, '34006')
+GO
+-- Productos que no son combustible (Tipo 0): piezas disponibles para facturar y su existencia en el
+-- exhibidor 1, del que descuenta la venta manual de contado (011)
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Disponibles, Tipo) Values (4, 'ACE', 'Aceite multigrado 1 L', 120, 120, 0, 50, 0)
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Disponibles, Tipo) Values (5, 'ADI', 'Aditivo para gasolina', 85, 85, 0, 50, 0)
+Insert TExistenciasProductos (NumEs, NumExhibidorProductos, Producto, Existencia) Values (1, 1, 4, 50)
+Insert TExistenciasProductos (NumEs, NumExhibidorProductos, Producto, Existencia) Values (1, 1, 5, 50)
+GO
+-- Equipo de la estacion 1: la impresora de tickets, un dispensario con dos posiciones de carga
+-- (manguera 1 Magna, manguera 2 Premium) y dos tanques
+Insert TImpresoras (NumEs, NumImpresora, Descripcion) Values (1, 1, 'Impresora 1')
+Insert TDispensarios (NumEs, NumDispensario, Descripcion, TipoDisp) Values (1, 1, 'Dispensario 1', 1)
+Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario, NumLadoDisp, Producto1, Producto2, NumManguera1, NumManguera2, NumImpresora, EstadoActual) Values (1, 1, 'Posicion 1', 1, 1, 1, 2, 1, 2, 1, 1)
+Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario, NumLadoDisp, Producto1, Producto2, NumManguera1, NumManguera2, NumImpresora, EstadoActual) Values (1, 2, 'Posicion 2', 1, 2, 1, 2, 1, 2, 1, 1)
+Insert TTanques (NumEs, NumTanque, Descripcion, Producto, Capacidad, VolumenFondaje, VolumenMinimo, NumTanqueVeederRoot) Values (1, 1, 'Tanque 1 Magna', 1, 40000, 500, 2000, 1)
+Insert TTanques (NumEs, NumTanque, Descripcion, Producto, Capacidad, VolumenFondaje, VolumenMinimo, NumTanqueVeederRoot) Values (1, 2, 'Tanque 2 Diesel', 3, 40000, 500, 2000, 2)
+GO
+-- Formato de factura 1 (renglon, columna, tamano y alineacion 1 izquierda 2 derecha de cada elemento;
+-- los articulos, del renglon 10 en adelante) y las dos series de la estacion de trabajo
+Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion, NumArtFact, TamañoFact, IVADesglosado) Values (1, 1, 'Carta', 10, 30, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 15, 1, 60, 12, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 6, 2, 60, 12, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 1, 3, 5, 50, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 2, 4, 5, 15, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 3, 5, 5, 50, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 4, 6, 5, 30, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 5, 7, 5, 40, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 7, 10, 1, 10, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 8, 10, 12, 30, 1)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 9, 10, 43, 12, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 10, 10, 56, 14, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 11, 22, 56, 14, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 12, 23, 56, 14, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 13, 24, 56, 14, 2)
+Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño, Alineacion) Values (1, 14, 26, 1, 70, 1)
+Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (1, 1, 'A', 1, 1)
+Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie, NumFormatoFactura) Values (2, 1, 'B', 1, 1)
+GO
+-- La estacion de trabajo: el nombre con que el programa ve al navegador de esta maquina (REMOTE_HOST
+-- de 127.0.0.1), con la serie 1 y la 2
+Insert TEstacionesTrabajo (NumEs, NombreMaquina, Descripcion, NumSerie1, NumSerie2) Values (1, 'localhost', 'Caja 1', 1, 2)
 GO
