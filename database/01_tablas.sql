@@ -485,7 +485,8 @@ Create Table dbo.TImpresionesPend (
   NumEs int not null,
   NumMov int not null,
   NumImpresora int not null,
-  Monto money not null default 0)
+  Monto money not null default 0,
+  primary key (NumEs, NumMov))
 GO
 -- 020
 Create Table dbo.TTransaccionesPagoElectronico (
