@@ -59,9 +59,11 @@ Public Module Facturas
                 Datos(ElemCiudad) = Trim(Dr("Ciudad") & "") & If(Trim(Dr("CodigoPostal") & "") <> "", " C.P. " & Trim(Dr("CodigoPostal") & ""), "")
             End Using
 
-            Dim Subtotal As Double = Monto / (1 + IVA / 100)
-            Datos(ElemSubtotal) = FormatNumber(Subtotal, 2)
-            Datos(ElemIVA) = FormatNumber(Monto - Subtotal, 2)
+            ' El IVA es el de los articulos (con IEPS no sale del monto con la tasa)
+            Cmd.CommandText = "Select IsNull(Sum(TotalIVA), 0) From TArticulosFactura Where NumFactura = @NumFactura and NumSerie = @NumSerie"
+            Dim IVAFactura As Double = CDbl(Cmd.ExecuteScalar())
+            Datos(ElemSubtotal) = FormatNumber(Monto - IVAFactura, 2)
+            Datos(ElemIVA) = FormatNumber(IVAFactura, 2)
             Datos(ElemTotal) = FormatNumber(Monto, 2)
             Datos(ElemImporteLetra) = ImporteConLetra(Monto)
 
