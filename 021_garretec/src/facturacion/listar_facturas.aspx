@@ -75,7 +75,7 @@
 								<asp:TemplateColumn HeaderText="Opcion">
 									<ItemTemplate><asp:DropDownList id="COpcion" runat="server"></asp:DropDownList><asp:Label id="lblCorreoEnviado" runat="server"></asp:Label></ItemTemplate>
 								</asp:TemplateColumn>
-								<asp:BoundColumn DataField="Adeudo" ItemStyle-CssClass="oculto" HeaderStyle-CssClass="oculto"></asp:BoundColumn>
+								<asp:BoundColumn DataField="Adeudo" DataFormatString="{0:0.##}" ItemStyle-CssClass="oculto" HeaderStyle-CssClass="oculto"></asp:BoundColumn>
 								<asp:BoundColumn DataField="Cancelada" ItemStyle-CssClass="oculto" HeaderStyle-CssClass="oculto"></asp:BoundColumn>
 								<asp:BoundColumn DataField="SerieElectronica" ItemStyle-CssClass="oculto" HeaderStyle-CssClass="oculto"></asp:BoundColumn>
 								<asp:BoundColumn DataField="VerificadaCFD" ItemStyle-CssClass="oculto" HeaderStyle-CssClass="oculto"></asp:BoundColumn>
