@@ -117,6 +117,9 @@ Public Class BombasTests
         Assert.Contains("document.forma.CNumPosCarga.value = 41;", Html)
         Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})
         Assert.Equal(41, CInt(Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows(0)(0)))
+        ' El mismo ticket otra vez: la cola no lo acepta (issue 15)
+        Assert.Contains("Esta Venta ya se Encuentra en la Cola de Impresion", Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})))
+        Assert.Equal(1, Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows.Count)
         ' El tablero de estado muestra la posicion y su estado.
         Assert.Contains("Posicion 41 Esperando", Texto(C.GetStringAsync(Url & "/dispensarios/estado_dispensarios.aspx").Result))
     End Sub

@@ -13,11 +13,12 @@ Public Class FacturacionTests
     Private Shared Preparado As Boolean
 
     ' La estacion de trabajo de quien llama (REMOTE_HOST) con las dos series, el formato de factura y los productos.
+    ' (las series, cada vez: la prueba de los catalogos sembrados le regresa las suyas).
     Private Shared Sub Preparar()
-        If Preparado Then Return
         Ejecutar("If Not Exists (Select * From TEstacionesTrabajo Where NombreMaquina = 'localhost' and NumEs = 1) " & _
                  "Insert TEstacionesTrabajo (NumEs, NombreMaquina, Descripcion) Values (1, 'localhost', 'Caja')")
         Ejecutar("Update TEstacionesTrabajo Set NumSerie1 = 7001, NumSerie2 = 7002 Where NombreMaquina = 'localhost'")
+        If Preparado Then Return
         Ejecutar("Delete TPosFactura Where NumFormatoFactura = 7001 Delete TTFormatoFactura Where NumFormatoFactura = 7001 " & _
                  "Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion, NumArtFact, TamañoFact, IVADesglosado) Values (7001, 1, 'F7 Carta', 10, 30, 0)")
         ' Razon social 1, RFC 2, Fecha 6, Cantidad 7, Descripcion 8, Importe 10, Total 13, Folio 15
@@ -69,12 +70,12 @@ Public Class FacturacionTests
         Return If(R.Headers.Location Is Nothing, "", R.Headers.Location.ToString())
     End Function
 
-    ' Entra a la pagina y elige la serie 7001 en selecciona_serie; regresa el HTML de la pagina.
-    Private Shared Function EntrarConSerie(ByVal C As HttpClient, ByVal Pagina As String) As String
+    ' Entra a la pagina y elige la serie (7001) en selecciona_serie, que tambien lista Otra; regresa el HTML de la pagina.
+    Private Shared Function EntrarConSerie(ByVal C As HttpClient, ByVal Pagina As String, Optional ByVal Serie As String = "7001", Optional ByVal Otra As String = "F7B") As String
         Dim R As HttpResponseMessage = Entrar(C, Pagina)
         Dim Html As String = Seguir(C, R)
-        Assert.Contains("F7B", Html)
-        Dim Liga As String = Regex.Match(Html, "7001</td>.*?__doPostBack\((?:'|&#39;)([^'&]+)", RegexOptions.Singleline).Groups(1).Value
+        Assert.Contains(Otra, Html)
+        Dim Liga As String = Regex.Match(Html, "<td>" & Serie & "</td>.*?__doPostBack\((?:'|&#39;)([^'&]+)", RegexOptions.Singleline).Groups(1).Value
         Return Seguir(C, Enviar(C, "/facturacion/selecciona_serie.aspx", Html, New Dictionary(Of String, String), Liga:=Liga))
     End Function
 
@@ -305,5 +306,73 @@ Public Class FacturacionTests
         Assert.Equal("1 0 0", String.Join(" ", From F In Consultar("Select Cancelada From TFacturas Where NumSerie = 7101 and NumFactura In (11, 12, @p0) Order By NumFactura", Folio).Rows.Cast(Of DataRow)() Select CStr(F(0))))
         Assert.Equal(Folio, CInt(Consultar("Select NumFactura From TArticulosFactura Where NumSerie = 7101 and Descripcion = '7B Articulo 11'").Rows(0)(0)))
         Assert.Equal(Folio + 1, CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0)))
+    End Sub
+    ' Issue 15: con solo los renglones de database/02_catalogos.sql (la estacion de trabajo de quien
+    ' llama con las series 1 "A" y 2 "B", Magna con IEPS y el aceite 4 con su existencia) se vende a
+    ' mano de contado y se factura en el mostrador.
+    <Fact>
+    Public Sub LosCatalogosSembradosBastanParaVentaManualYFacturaDeMostrador()
+        Ejecutar("Update TEstacionesTrabajo Set NumSerie1 = 1, NumSerie2 = 2 Where NombreMaquina = 'localhost' and NumEs = 1")
+        Dim C As HttpClient = Cliente()
+        Const Venta As String = "/gasolinera/operacion/ventascombustibles/ventas_manuales_contado.aspx"
+        Entrar(C, Venta)
+        Dim Html As String = C.GetStringAsync(Url & Venta).Result
+        Dim Existencia As Double = CDbl(Consultar("Select Existencia From TExistenciasProductos Where NumEs = 1 and NumExhibidorProductos = 1 and Producto = 4").Rows(0)(0))
+        Dim Antes As Integer = CInt(Consultar("Select IsNull(Max(NumMov), 0) From TMovs").Rows(0)(0))
+        Html = Sitio.Enviar(C, Venta, Html, Pares("CProducto", "4#0", "CVolumen", "2", "BtnAceptar", "Aceptar")).Content.ReadAsStringAsync().Result
+        Assert.Contains("Volumen:2, Producto:Aceite multigrado 1 L", Texto(Html))
+        Dim Mov As DataRow = Consultar("Select Monto, Totalizador From TMovs Where Producto = 4 and NumMov > @p0", Antes).Rows(0)
+        Assert.Equal(240D, CDec(Mov("Monto")))
+        Assert.Equal(Existencia - 2, CDbl(Mov("Totalizador")))
+        ' Factura de mostrador en la serie 1: Magna por $450 (20 L) y dos aceites
+        Dim NumEmpresa As Integer = Empresa("F15 Sembrados SA", 3)
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 1").Rows(0)(0))
+        Dim Pagina As String = "/facturacion/factura_rapida.aspx?NumEmpresa=" & NumEmpresa
+        Html = EntrarConSerie(C, Pagina, "1", "<td>B</td>")
+        Html = Agregar(C, Pagina, Html, "MAG", "450")
+        Html = Agregar(C, Pagina, Html, "ACE", "2")
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String), NombreDe(Html, "BtnRealizarFactura"))
+        Assert.Contains("listar_empresas_factura.aspx", Uri.UnescapeDataString(Ubicacion(R)))
+        Assert.Equal(690D, CDec(Consultar("Select Monto From TFacturas Where NumFactura = @p0 and NumSerie = 1 and NumEmpresa = @p1", Folio, NumEmpresa).Rows(0)(0)))
+        Assert.Equal(93.79, Math.Round(CDbl(Consultar("Select Sum(TotalIVA) From TArticulosFactura Where NumFactura = @p0 and NumSerie = 1", Folio).Rows(0)(0)), 2))
+    End Sub
+
+    ' Issue 15: el subtotal y el IVA del archivo de impresion son los de los articulos: con IEPS el IVA
+    ' no es el monto entre 1.16 (690 daria 95.17). Formato 1 sembrado: subtotal renglon 22, IVA 23.
+    <Fact>
+    Public Sub ElArchivoDeImpresionTomaElIVADeLosArticulosConIEPS()
+        Dim NumEmpresa As Integer = Empresa("F15 IEPS SA", 3)
+        Ejecutar("Delete TFacturas Where NumFactura = 9015 and NumSerie = 1 Delete TArticulosFactura Where NumFactura = 9015 and NumSerie = 1 " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Monto, MontoPagado) Values (9015, 1, @p0, GetDate(), 690, 690) " & _
+                 "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, IEPS, TotalIEPS, TotalIVA) Values (9015, 1, 'Magna', 20, 19.4, 450, 0.5, 10, 60.69) " & _
+                 "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (9015, 1, 'Aceite', 2, 103.45, 240, 33.10)", NumEmpresa)
+        Dim Lineas() As String = garretec.Facturas.ImprimirFactura(Conexion, 9015, 1, 16, Now, False, "", False, False).Split(New String() {vbCrLf}, StringSplitOptions.None)
+        Assert.EndsWith(" 596.21", Lineas(21))
+        Assert.EndsWith(" 93.79", Lineas(22))
+        Assert.EndsWith(" 690.00", Lineas(23))
+    End Sub
+
+    ' Issue 15: una factura pagada (Adeudo 0) ofrece ReImprimir en la lista de la empresa, y la liga
+    ' que arma el script de la lista la reimprime con su folio.
+    <Fact>
+    Public Sub UnaFacturaPagadaOfreceReImprimirYSeReimprime()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F15 Pagada SA", 3)
+        Ejecutar("Delete TFacturas Where NumFactura = 15 and NumSerie = 7002 Delete TArticulosFactura Where NumFactura = 15 and NumSerie = 7002 " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (15, 7002, @p0, GetDate(), 'F15 Concepto', 50, 50) " & _
+                 "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (15, 7002, 'F15 Magna', 2.5, 20, 50, 6.9)", NumEmpresa)
+        Dim C As HttpClient = Cliente()
+        EntrarConSerie(C, "/facturacion/listar_empresas_mantenimiento_facturas.aspx")
+        Dim Html As String = Seguir(C, C.GetAsync(Url & "/facturacion/listar_facturas.aspx?NumEmpresa=" & NumEmpresa).Result)
+        Dim Fila As String = Regex.Match(Html, "<tr[^>]*>(?:(?!</tr>).)*F15 Concepto.*?</tr>", RegexOptions.Singleline).Value
+        Assert.DoesNotContain("background-color:Red", Fila)
+        Assert.Contains("<option value=""83"">ReImprimir</option>", Fila)
+        ' combo(this, NumFactura, NumSerie, Cancelada, TipoBusqueda, Factura, NumEmpresa, Pagina, NumEs): opcion 83, sin otro folio
+        Dim A As GroupCollection = Regex.Match(WebUtility.HtmlDecode(Fila), "combo\(this,(\d+),(\d+),\d+,(\d+),'([^']*)',(\d+),").Groups
+        Dim R As HttpResponseMessage = C.GetAsync(Url & "/facturacion/reimpresion_factura.aspx?NumFactura=" & A(1).Value & "&NumSerie=" & A(2).Value & "&NumEmpresa=" & A(5).Value & _
+            "&TipoBusqueda=" & A(3).Value & "&Serie_Factura=" & Uri.EscapeDataString(A(4).Value) & "&NuevoFolio=0&FacturaInicial=&FacturaFinal=").Result
+        Assert.Contains("listar_facturas.aspx?CarpetaEnFE_PDF=", Ubicacion(R))
+        Assert.Matches("^ {59}F7B15\r\n", File.ReadAllText(Path.Combine(Temporales, "FF7B.txt")))
+        Assert.Equal(0, CInt(Consultar("Select Cancelada From TFacturas Where NumFactura = 15 and NumSerie = 7002").Rows(0)(0)))
     End Sub
 End Class
