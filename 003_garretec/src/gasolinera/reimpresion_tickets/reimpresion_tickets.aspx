@@ -19,9 +19,6 @@
 		<!--#include virtual="/garretec/comunes/arriba.asp"-->
 		<cc1:MsgBox id="Mensaje" runat="server"></cc1:MsgBox>
 		<form id="forma" name="forma" method="post" runat="server" onsubmit="subm();">
-			<input type="hidden" name="CSobreNombre" value="<%= System.Web.HttpUtility.HtmlAttributeEncode(Request("CSobreNombre")) %>">
-			<input type="hidden" name="CClave" value="<%= System.Web.HttpUtility.HtmlAttributeEncode(Request("CClave")) %>">
-			<input type="hidden" name="NumEs" value="<%= System.Web.HttpUtility.HtmlAttributeEncode(Request("NumEs")) %>">
 			<table class="TablaPrincipal" align="center">
 				<tr>
 					<td align="middle"><asp:label id="Titulo" runat="server">ReImpresion de Tickets</asp:label></td>
