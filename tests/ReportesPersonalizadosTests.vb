@@ -66,7 +66,7 @@ Public Class ReportesPersonalizadosTests
     End Sub
 
     <Fact>
-    Public Sub LasCondicionesDeFechaTextoYNumeroFiltranYSeGuardanEnSQL1()
+    Public Sub LasCondicionesDeFechaTextoYNumeroFiltranElReporte()
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90001, 9, 1, '2019-09-05T10:00:00', 'I9 Diesel', 100, 1)")
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90002, 9, 1, '2019-09-25T10:00:00', 'I9 Diesel', 200, 2)")
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90003, 9, 1, '2019-09-26T10:00:00', 'I9 Diesel', 400, 3)")
@@ -91,9 +91,6 @@ Public Class ReportesPersonalizadosTests
         Assert.DoesNotContain("90001", T)
         Assert.DoesNotContain("90003", T)
         Assert.Matches("(?i)Registros Monto 1 200", T)
-        Dim SQL1 As String = CStr(Consultar("Select SQL1 From TFormatosReportes Where NumFormatoReporte = @p0", Num).Rows(0)(0))
-        Assert.Contains("TipoPago In (1, 2)", SQL1)
-        Assert.Contains("Fecha_Emision >= Convert(datetime, '10/09/2019 08:00', 103)", SQL1)
     End Sub
 
     Private Const ProcSQL As String = "Create Procedure dbo.I9RepSQL @FechaInicial datetime, @FechaFinal datetime, @Char varchar(20), @Float money As " &

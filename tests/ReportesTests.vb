@@ -173,7 +173,8 @@ Public Class ReportesTests
         Dim R As String = Enviar(C, Html, "TipoReporte", "0", "CFechaInicial", "05/05/2005", "CHoraInicial", "0600", "CFechaFinal", "06/05/2005", "CHoraFinal", "0600", "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
         Dim M = Text.RegularExpressions.Regex.Match(R, "window.open\('([^']*)'")
         Assert.True(M.Success, R)
-        Assert.Contains("Magna I5 100.000 $2,000.00 1", Texto(C.GetStringAsync("http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & Text.RegularExpressions.Regex.Unescape(M.Groups(1).Value)).Result))
+        ' El visor recibe el tipo y el periodo capturados (su resultado lo prueba ResumenDeGasolinera).
+        Assert.StartsWith("/garretec/dispensarios/reporte_dispensarios.aspx?TipoReporte=0&FechaInicial=05/05/2005 06:00&FechaFinal=06/05/2005 06:00&Ventas=", Text.RegularExpressions.Regex.Unescape(M.Groups(1).Value))
         ' Tipo 32: archivo mensual de facturas electronicas del mes pasado, luego su descarga
         Dim Mes As Date = Now.AddMonths(-1)
         Ejecutar("Delete TFacturas Where NumSerie = 55 and NumFactura = 5532 " & _
