@@ -59,9 +59,6 @@ CREATE OR REPLACE FUNCTION tsql.datepart(p text, d timestamp) RETURNS int LANGUA
     WHEN 'week' THEN (extract(doy FROM d)::int + extract(dow FROM date_trunc('year', d))::int - 1) / 7 + 1
     WHEN 'weekday' THEN extract(dow FROM d) + 1 WHEN 'hour' THEN extract(hour FROM d) WHEN 'minute' THEN extract(minute FROM d)
     WHEN 'second' THEN floor(extract(second FROM d)) WHEN 'millisecond' THEN extract(milliseconds FROM d)::int % 1000 END)::int $$;
-CREATE OR REPLACE FUNCTION tsql.datename(p text, d timestamp) RETURNS text LANGUAGE sql IMMUTABLE AS $$
-  SELECT CASE tsql.dpart(p) WHEN 'month' THEN to_char(d, 'FMMonth') WHEN 'weekday' THEN to_char(d, 'FMDay')
-    ELSE tsql.datepart(p, d)::text END $$;
 
 -- money/smallmoney columns: numeric domains, so that the translator knows them; character data stored into
 -- them (or CAST/CONVERT to money) goes through tomoney, which takes a currency symbol and thousands separators
@@ -130,8 +127,6 @@ CREATE OR REPLACE FUNCTION tsql.left(text, int) RETURNS text LANGUAGE sql IMMUTA
 CREATE OR REPLACE FUNCTION tsql.left(numeric, int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT pg_catalog.left($1::text, greatest($2, 0))';
 CREATE OR REPLACE FUNCTION tsql.right(text, int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT pg_catalog.right($1, greatest($2, 0))';
 CREATE OR REPLACE FUNCTION tsql.right(numeric, int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT pg_catalog.right($1::text, greatest($2, 0))';
-CREATE OR REPLACE FUNCTION tsql.space(int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT repeat('' '', $1)';
-CREATE OR REPLACE FUNCTION tsql.replicate(text, int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT repeat($1, $2)';
 CREATE OR REPLACE FUNCTION tsql.charindex(s text, x text, st int DEFAULT 1) RETURNS int LANGUAGE sql IMMUTABLE AS $$
   SELECT CASE WHEN p = 0 THEN 0 ELSE p + greatest(st, 1) - 1 END
   FROM (SELECT strpos(lower(substr(x, greatest(st, 1))), lower(s)) AS p) q $$;

@@ -157,9 +157,9 @@ def split_commas(items):
 # ------------------------------------------------------------------------------------- parser
 STARTERS = {'SELECT', 'INSERT', 'UPDATE', 'DELETE', 'DECLARE', 'SET', 'IF', 'ELSE', 'WHILE', 'BEGIN', 'END', 'EXEC',
             'EXECUTE', 'PRINT', 'RETURN', 'CREATE', 'ALTER', 'DROP', 'TRUNCATE', 'USE', 'COMMIT', 'ROLLBACK', 'RAISERROR',
-            'OPEN', 'CLOSE', 'FETCH', 'DEALLOCATE', 'BREAK', 'CONTINUE', 'GOTO', 'THROW', 'SAVE', 'GRANT', 'DBCC'}
+            'OPEN', 'CLOSE', 'FETCH', 'DEALLOCATE', 'BREAK', 'CONTINUE', 'GOTO', 'SAVE', 'DBCC'}
 SIMPLE = {'DECLARE', 'SET', 'EXEC', 'EXECUTE', 'PRINT', 'RETURN', 'RAISERROR', 'USE', 'OPEN', 'CLOSE', 'FETCH',
-          'DEALLOCATE', 'THROW', 'GRANT', 'DBCC'}
+          'DEALLOCATE', 'DBCC'}
 
 
 class Parser:
@@ -261,13 +261,6 @@ class Parser:
                 self.i += 3 if n1 == 'DISTRIBUTED' else 2
                 self.skip_name()
                 return ('tran', 'begin')
-            if n1 == 'TRY':
-                self.i += 2
-                body = self.block('TRY')
-                if self.pu() != 'BEGIN' or self.pu(1) != 'CATCH':
-                    raise TsqlError(102, 'BEGIN CATCH expected.')
-                self.i += 2
-                return ('try', body, self.block('CATCH'))
             self.i += 1
             return ('block', self.block())
         if u in ('IF', 'WHILE'):
@@ -418,10 +411,10 @@ CLAUSES = {'FROM', 'WHERE', 'GROUP', 'HAVING', 'ORDER', 'INTO', 'FOR', 'OPTION'}
 FUNC_RENAME = {'ISNULL': 'coalesce', 'CHAR': 'chr', 'NCHAR': 'chr', 'LOG': 'ln', 'LOG10': 'log', 'COUNT_BIG': 'count',
                'NEWID': 'gen_random_uuid', 'RAND': 'random', 'UNICODE': 'ascii', 'ATN2': 'atan2', 'LEN': 'tsql.len',
                'STR': 'tsql.str', 'LEFT': 'tsql.left', 'RIGHT': 'tsql.right', 'ROUND': 'tsql.round',
-               'SPACE': 'tsql.space', 'SQUARE': 'tsql.square', 'OBJECT_ID': 'tsql.object_id', 'DATALENGTH': 'octet_length'}
+               'SQUARE': 'tsql.square', 'OBJECT_ID': 'tsql.object_id', 'DATALENGTH': 'octet_length'}
 NOT_CALL = {'INTO', 'TABLE', 'ON', 'REFERENCES', 'JOIN', 'FROM', 'UPDATE', 'EXEC', 'EXECUTE', 'PROCEDURE', 'PROC', 'FUNCTION'}
 JOINS = ('INNER', 'JOIN', 'LEFT', 'RIGHT', 'FULL', 'CROSS', 'OUTER')
-DATEPART_FUNCS = {'DATEADD', 'DATEDIFF', 'DATEPART', 'DATENAME'}
+DATEPART_FUNCS = {'DATEADD', 'DATEDIFF', 'DATEPART'}
 
 
 class Ctx:
@@ -546,8 +539,6 @@ class Translator:
             return '(CASE WHEN %s THEN %s ELSE %s END)' % tuple(self.tr(a, ctx) for a in args)
         if u == 'SCOPE_IDENTITY':
             return ctx.var('@@IDENTITY')
-        if u.startswith('ERROR_') and u[6:] in ('MESSAGE', 'NUMBER', 'SEVERITY', 'STATE', 'LINE', 'PROCEDURE'):
-            return ctx.var('@@' + u)
         name = FUNC_RENAME.get(u, u.lower() if u.isascii() else qi(u))
         if g and U(g[0]) == 'SELECT':
             return '%s(%s)' % (name, self.tr(g, ctx))
@@ -745,37 +736,6 @@ class Translator:
         defs = [self.tr_coldef(d, ctx, names) for d in split_commas(items[gi])]
         return 'CREATE %sTABLE %s (%s)' % ('TEMP ' if last.startswith('#') else '', name, ', '.join(defs)), names
 
-    def tr_alter_table(self, items, ctx):
-        name, k, last = self.name_chain(items, 2)
-        items = self.ddl_clean(items[k:])
-        names = []
-        if U(items[0]) == 'ADD':
-            parts = []
-            for d in split_commas(items[1:]):
-                c = self.tr_coldef(d, ctx, names)
-                parts.append('ADD ' + ('' if U(d[0]) in ('CONSTRAINT', 'PRIMARY', 'FOREIGN', 'UNIQUE', 'CHECK') else 'COLUMN ') + c)
-            return 'ALTER TABLE %s %s' % (name, ', '.join(parts)), names
-        if U(items[0]) == 'ALTER' and U(items[1]) == 'COLUMN':
-            spec, j = parse_type(items, 3)
-            sql = 'ALTER TABLE %s ALTER COLUMN %s TYPE %s' % (name, qi(items[2].v), pg_type(spec))
-            tail = ' '.join(x.u for x in items[j:] if isinstance(x, Tok))
-            if tail == 'NOT NULL':
-                sql += ', ALTER COLUMN %s SET NOT NULL' % qi(items[2].v)
-            elif tail == 'NULL':
-                sql += ', ALTER COLUMN %s DROP NOT NULL' % qi(items[2].v)
-            return sql, names
-        if U(items[0]) == 'CHECK':
-            return None, names
-        return 'ALTER TABLE %s %s' % (name, self.tr_plain(items, ctx)), names
-
-    def tr_create_index(self, items, ctx):
-        items = self.ddl_clean(items)
-        i = next(i for i, x in enumerate(items) if U(x) == 'INDEX')
-        on = next(i for i, x in enumerate(items) if U(x) == 'ON')
-        tname, k, last = self.name_chain(items, on + 1)
-        iname = qi(last.lstrip('#') + '_' + items[i + 1].v)
-        return '%s INDEX %s ON %s %s' % (' '.join(x.u for x in items[:i]), iname, tname, self.tr_plain(items[k:], ctx))
-
 
 # ------------------------------------------------------------------------------------- interpreter
 PROC_CACHE = {}
@@ -855,7 +815,7 @@ class Session(Translator):
         self.conn = pg_connect()
         self.cur = self.conn.cursor()
         self.nocount, self.trancount, self.identity, self.rowcount, self.error = False, 0, None, 0, 0
-        self.fetch_status, self.err_info, self.try_depth, self.nest, self.events = -1, {}, 0, 0, []
+        self.fetch_status, self.nest, self.events = -1, 0, []
         self.seqs, self.last_sql, self.last_insert, self.relnames = {}, '', None, {}
         self.login_catalog = catalog
         self.use(catalog, login=True)
@@ -1006,13 +966,10 @@ class Session(Translator):
 
     # ----------------------------------------------------------------- variables
     def sysvar(self, n):
-        e = self.err_info
         return {'identity': self.identity, 'rowcount': self.rowcount, 'error': self.error, 'trancount': self.trancount,
                 'fetch_status': self.fetch_status, 'spid': self.conn.get_backend_pid() % 32000, 'datefirst': 7,
                 'version': 'Microsoft SQL Server stand-in for garretec (TDS on PostgreSQL)', 'servername': 'GARRETEC',
-                'nestlevel': self.nest, 'langid': 0, 'language': 'us_english', 'error_message': e.get('msg'),
-                'error_number': e.get('number'), 'error_severity': e.get('cls'), 'error_state': 1 if e else None,
-                'error_line': 1 if e else None, 'error_procedure': None}.get(n)
+                'nestlevel': self.nest, 'langid': 0, 'language': 'us_english'}.get(n)
 
     def var_fn(self, frame):
         def var(name, cast=None):
@@ -1112,8 +1069,6 @@ class Session(Translator):
 
     def fail(self, e):
         self.error = e.number
-        if self.try_depth:
-            raise e
         self.events.append(('error', e.number, e.msg, e.cls))
         if e.fatal:
             raise Abort()
@@ -1149,20 +1104,6 @@ class Session(Translator):
 
     def x_continue(self, st, frame):
         raise ContinueSig()
-
-    def x_try(self, st, frame):
-        self.try_depth += 1
-        try:
-            self.exec_list(st[1], frame)
-        except TsqlError as e:
-            self.try_depth -= 1
-            self.err_info = {'msg': e.msg, 'number': e.number, 'cls': e.cls}
-            self.exec_list(st[2], frame)
-            return
-        except BaseException:
-            self.try_depth -= 1
-            raise
-        self.try_depth -= 1
 
     def x_tran(self, st, frame):
         what = st[1]
@@ -1241,20 +1182,12 @@ class Session(Translator):
         else:
             raise TsqlError(50000, msg, sev, False)
 
-    def x_throw(self, st, frame):
-        args = [self.eval_items(a, frame) for a in split_commas(group(st[1][1:]))]
-        if not args:
-            raise TsqlError(self.err_info.get('number', 50000), self.err_info.get('msg', ''))
-        raise TsqlError(int(args[0]), str(args[1]))
-
     def x_use(self, st, frame):
         self.use(st[1][1].v)
         self.events.append(('env', 'db'))
 
-    def x_grant(self, st, frame):
+    def x_dbcc(self, st, frame):
         pass
-
-    x_dbcc = x_grant
 
     def x_open(self, st, frame):
         c = frame.cursors[st[1][1].v.lower()]
@@ -1412,14 +1345,7 @@ class Session(Translator):
                 return self.save_names(names)
             if w == 'DATABASE':
                 return create_catalog(items[2].v, self.cur)
-            if 'INDEX' in [U(x) for x in items[:4]]:
-                return self.run_sql(self.tr_create_index(items, ctx), ctx, u)
-        if u == 'ALTER' and w == 'TABLE':
-            sql, names = self.tr_alter_table(items, ctx)
-            if sql:
-                self.run_sql(sql, ctx, u)
-            return self.save_names(names)
-        if u == 'DROP' and w in ('PROC', 'PROCEDURE', 'FUNCTION', 'DATABASE', 'INDEX'):
+        if u == 'DROP' and w in ('PROC', 'PROCEDURE', 'FUNCTION', 'DATABASE'):
             return self.drop(w, items[2:], ctx)
         if u == 'TRUNCATE':
             return self.run_sql(self.tr_plain(items, ctx) + ' RESTART IDENTITY', ctx, u)
@@ -1433,10 +1359,6 @@ class Session(Translator):
                 self.pg('DROP SCHEMA %s CASCADE' % qi(last))
                 self.cur.execute('DELETE FROM tsql.catalogs WHERE lname = %s; DELETE FROM tsql.procs WHERE catalog = %s; '
                                  'DELETE FROM tsql.names WHERE catalog = %s', (last.lower(),) * 3)
-                continue
-            if what == 'INDEX':
-                tbl = n[k + 1].v if k < len(n) and U(n[k]) == 'ON' else sql.split('.')[0]
-                self.pg('DROP INDEX %s%s' % ('IF EXISTS ' if ifx else '', qi(tbl.strip('"') + '_' + last)))
                 continue
             if what == 'FUNCTION':
                 self.pg('DROP FUNCTION %s%s' % ('IF EXISTS ' if ifx else '', sql))
