@@ -1354,7 +1354,7 @@ class Session(Translator):
     def drop(self, what, items, ctx):
         ifx = U(items[0]) == 'IF'
         for n in split_commas(items[2:] if ifx else items):
-            sql, k, last = self.name_chain(n, 0)
+            sql, _, last = self.name_chain(n, 0)
             if what == 'DATABASE':
                 self.pg('DROP SCHEMA %s CASCADE' % qi(last))
                 self.cur.execute('DELETE FROM tsql.catalogs WHERE lname = %s; DELETE FROM tsql.procs WHERE catalog = %s; '
