@@ -198,7 +198,7 @@ Insert TConfiguracion (Variable, Valor) Values ('CodigoProducto', 'GARRETEC-V100
 GO
 -- Combustibles (Tipo 1): 003/004 dibujan la manguera por producto 1 Magna, 2 Premium, 3 Diesel;
 -- 019 pide tres para las mangueras de la posicion de carga
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (1, 'MAG', 'Magna', 22.50, 1, '32011')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (2, 'PRE', 'Premium', 24.50, 1, '32012')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (3, 'DIE', 'Diesel', 23.90, 1, '34006')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (1, 'MAG', 'MAGNA', 22.50, 1, '32011')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (2, 'PRE', 'PREMIUM', 24.50, 1, '32012')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, Tipo, ClavePemex) Values (3, 'DIE', 'DIESEL', 23.90, 1, '34006')
 GO

@@ -57,6 +57,15 @@ Partial Public Class reporte_dispensarios_op
         Condiciones.Canceladas = Request("Canceladas")
         Condiciones.Consumio = CDbl(Request("Consumio"))
         Condiciones.TipoFactura = Request("TTFactura")
+        Condiciones.Ventas = Request("Ventas")
+
+        ' The station's IVA, read as reporte_dispensarios reads it; report 20 divides by it.
+        Using Conn As New SqlClient.SqlConnection(Conexion)
+            Dim Comm As New SqlClient.SqlCommand("Select IVA From TEstaciones Where NumEs = @NumEs", Conn)
+            Comm.Parameters.AddWithValue("@NumEs", CInt(Session("NumEs")))
+            Conn.Open()
+            LIVA.Text = Comm.ExecuteScalar()
+        End Using
 
         ' Shows the requested period. Report type "1" later replaces it with the dates in the
         ' first result row.

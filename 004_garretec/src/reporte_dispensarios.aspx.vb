@@ -1216,7 +1216,7 @@ Partial Class reporte_dispensarios
                     Dim i As Integer
 
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(7).Text = Fechas.FechaHora(Datos.Items(i).Cells(7).Text)
+                        Datos.Items(i).Cells(3).Text = Fechas.FechaHora(Datos.Items(i).Cells(3).Text)
                     Next
 
                 End If

@@ -171,7 +171,7 @@ Partial Class reporte_dispensarios_excel
                        "FROM TRecepcion INNER JOIN TTanques ON TRecepcion.NumEs = TTanques.NumEs AND TRecepcion.NumTanque = TTanques.NumTanque INNER JOIN " + _
                        "TProductos ON TTanques.Producto = TProductos.Producto " + _
                        "Where TRecepcion.FechaRecepcion Between @FechaInicio and @FechaFin and " & _
-                              "TRecepcion.NumEs = " + Session("NumEs") & _
+                              "TRecepcion.NumEs = " + Session("NumEs") & " and TRecepcion.TipoRegistro = 'DR' " & _
                        "Group By TProductos.Descripcion"
                 Titulo.Text = "Resumen de Gasolinera"
                 Titulo1.Text = "Total de Ventas"

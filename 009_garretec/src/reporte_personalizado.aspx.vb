@@ -268,7 +268,7 @@ Public Class reporte_personalizado
     End Sub
     Private Sub LinkTexto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkTexto.Click
         ' The file name is fixed, so every export rewrites the same file.
-        Dim Archivo As String = "\garretec\temporales\MovimientosGasolinera.txt"
+        Dim Archivo As String = "/garretec/temporales/MovimientosGasolinera.txt"
         Dim FileSys, VarFile As Object, RowCount, ColCount As Integer
 
         FileSys = CreateObject("Scripting.FileSystemObject") 'Crea el Objeto

@@ -34,7 +34,7 @@ namespace garretec
             string c;
             string d2;
             d = System.IO.Directory.GetParent(Server.MapPath(Path));
-            PathSuperior = Strings.Replace(d.FullName, Server.MapPath("/garretec"), "", 1, -1, CompareMethod.Binary);
+            PathSuperior = Strings.Replace(d.FullName, System.IO.Directory.GetParent(Server.MapPath("/garretec")).FullName, "", 1, -1, CompareMethod.Binary);
             PathSuperior = Strings.Replace(PathSuperior, "C:\\controlvolumetrico\\", "/garretec/archivos/", 1, -1, CompareMethod.Binary);
 
             try

@@ -61,7 +61,6 @@ Public Class classReportes
         Return Consulta("Select NoRec=NumRecepcion, Producto=isnull((Select Descripcion From TProductos Where Producto = (Select Producto From TTanques Where NumTanque = " & _
             "(Select Top 1 NumTanque From TRecepcion as TR1 Where(TR1.NumRelacion = TRecepcion.NumRecepcion)))), " & _
             "(Select Descripcion From TProductos Where Producto = (Select Producto From TTanques Where(NumTanque = TRecepcion.NumTanque)))), " & _
-            "'Folio Doc.'=Str(isnull((Select Top 1 FolioDocumento From TRecepcion as TR1 Where TR1.NumRelacion = TRecepcion.NumRecepcion and TR1.TipoRegistro = 'DD'),FolioDocumento), 9, 0), " & _
             "'Volumen Documentado'=Str(isnull((Select Sum(VolumenDocumentado) From TRecepcion as TR1 Where TR1.NumRelacion = TRecepcion.NumRecepcion and TR1.TipoRegistro = 'DD'),0)+VolumenDocumentado, 9, 2), " & _
             "'Volumen Recepcion'=Str(isnull((Select Sum(VolumenRecepcion) From TRecepcion as TR1 Where TR1.NumRelacion = TRecepcion.NumRecepcion and TR1.TipoRegistro = 'DR'),0)+VolumenRecepcion, 9, 2), " & _
             "Diferencia = 1, 'Fecha' = Convert(Char(16), FechaRecepcion, 21) From TRecepcion " & _
@@ -83,7 +82,7 @@ Public Class classReportes
 
     Public Function ReporteVentasGeneral(ByVal objReportes As RegReportes) As SqlDataReader
         Return Consulta("Select NoMov=NumMov, Fecha, NoEs=NumEs, PC=NumPosCarga, Producto=(Select Descripcion From TProductos Where Producto = TMovs.Producto), " & _
-            "TipoVenta=(Select Descripcion From TTipoVenta Where TipoVenta = TMovs.TipoVenta), Descripcion, Volumen=Str(Volumen, 9, 2), Monto=Str(Monto, 9, 2) From TMovs " & _
+            "Descripcion, Volumen=Str(Volumen, 9, 2), Monto=Str(Monto, 9, 2) From TMovs " & _
             "Where Fecha Between @FechaInicial and @FechaFinal and NumPosCarga > 0 and (@Ventas = '1' or Cancelado <= 1) and TipoVenta not in (6,7) and NumEs = @NumEs Order By Fecha", objReportes)
     End Function
 
@@ -137,14 +136,11 @@ Public Class classReportes
     End Function
 
     Public Function ReporteCortesTurno(ByVal objReportes As RegReportes) As SqlDataReader
-        Return Consulta(MovsCorte & "SELECT TCortesTurnoDetalles.NumCorte, PC = TPosCarga.NumPosCarga, Producto = TProductos.Descripcion, " & _
-            "ISNULL((SELECT SUM(Volumen) FROM #TMovsCorte WHERE ((@Ventas = '1' or Cancelado <= 1) and NumCorte = TCortesTurnoDetalles.NumCorte) AND (NumPosCarga = TPosCarga.NumPosCarga) AND (Producto = TProductos.Producto)), 0) AS Volumen, " & _
-            "ISNULL((SELECT SUM(Monto) FROM #TMovsCorte AS TMovs_1 WHERE ((@Ventas = '1' or Cancelado <= 1) and NumCorte = TCortesTurnoDetalles.NumCorte) AND (NumPosCarga = TPosCarga.NumPosCarga) AND (Producto = TProductos.Producto)), 0) AS Monto, " & _
-            "TCortesTurno.FechaInicial, TCortesTurno.FechaFinal FROM TPosCarga INNER JOIN TProductos ON TPosCarga.Producto1 = TProductos.Producto OR TPosCarga.Producto2 = TProductos.Producto OR " & _
-            "TPosCarga.Producto3 = TProductos.Producto INNER JOIN TCortesTurnoDetalles ON TPosCarga.NumPosCarga = TCortesTurnoDetalles.NumPosCarga INNER JOIN TCortesTurno ON TCortesTurnoDetalles.NumCorte = TCortesTurno.NumCorte " & _
-            "WHERE TCortesTurnoDetalles.NumCorte in (Select NumCorte From TCortesTurno Where FechaFinal Between @FechaInicial and @FechaFinal and NumEs = @NumEs) " & _
-            "GROUP BY TPosCarga.NumPosCarga, TProductos.Descripcion, TProductos.Producto, TCortesTurnoDetalles.NumCorte, TCortesTurno.FechaInicial, TCortesTurno.FechaFinal " & _
-            "HAVING (TPosCarga.NumPosCarga > 0) AND (TProductos.Producto > 0) ORDER BY TCortesTurnoDetalles.NumCorte, TPosCarga.NumPosCarga, TProductos.Producto", objReportes)
+        Return Consulta("Select NoEs=NumEs, PC=NumPosCarga, Monto=Str(TCortesTurnoDetalles.Monto, 14, 2), 'Desc'=Descripcion, " & _
+            "Prod1=(Select Descripcion From TProductos Where Producto = TCortesTurnoDetalles.Producto1), TotIni1=Str(TotalizadorInicial1, 14, 2), TotFin1=Str(TotalizadorFinal1, 14, 2), " & _
+            "Prod2=(Select Descripcion From TProductos Where Producto = TCortesTurnoDetalles.Producto2), TotIni2=Str(TotalizadorInicial2, 14, 2), TotFin2=Str(TotalizadorFinal2, 14, 2), " & _
+            "Fecha=convert(char(16),Fecha,20) From TCortesTurno, TCortesTurnoDetalles " & _
+            "Where TCortesTurno.NumCorte = TCortesTurnoDetalles.NumCorte and FechaFinal Between @FechaInicial and @FechaFinal and NumEs = @NumEs Order by Fecha", objReportes)
     End Function
 
     Public Function ReporteGlobalCortesTurno(ByVal objReportes As RegReportes) As SqlDataReader
@@ -187,7 +183,7 @@ Public Class classReportes
         Return dr
     End Function
 
-    ' Movements of the shift cuts of the period, for the two shift-cut reports.
+    ' Movements of the shift cuts of the period, for the shift-cut totals.
     Private Const MovsCorte As String = "Select Volumen, Monto, NumPosCarga, NumCorte, Producto, Cancelado into #TMovsCorte From TMovs " & _
         "WHERE NumCorte in (Select NumCorte From TCortesTurno Where FechaFinal Between @FechaInicial and @FechaFinal and NumEs = @NumEs) "
 

@@ -137,7 +137,7 @@
 									<td>Disponibles<br><asp:ListBox id="PosCargaDisp" runat="server" SelectionMode="Multiple" Rows="8"></asp:ListBox></td>
 									<td><input type="button" value="&gt;&gt;" onclick="Mover('PosCargaDisp','PosCargaAut');"><br>
 										<input type="button" value="&lt;&lt;" onclick="Mover('PosCargaAut','PosCargaDisp');"></td>
-									<td>Seleccionadas<br><asp:ListBox id="PosCargaAut" runat="server" SelectionMode="Multiple" Rows="8"></asp:ListBox>
+									<td>Seleccionadas<br><select id="PosCargaAut" name="PosCargaAut" multiple size="8"></select>
 										<asp:RequiredFieldValidator id="RequiredFieldValidator1" runat="server" ControlToValidate="PosCargaAut" ErrorMessage="Seleccione las posiciones de carga" Display="Dynamic" Visible="False"></asp:RequiredFieldValidator></td>
 								</tr>
 							</table>
