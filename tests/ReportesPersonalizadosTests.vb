@@ -63,6 +63,9 @@ Public Class ReportesPersonalizadosTests
         Assert.Matches("(?i)Fecha Producto Litros Importe 10/09/2019 I9 Magna 10 190[.,]5.* 20/09/2019 I9 Premium 20 420", T)
         Assert.DoesNotContain("999", T)
         Assert.Matches("(?i)Registros Litros Importe 2 30 610[.,]5", T)
+        ' La liga Texto escribe el reporte en un archivo y abre su descarga.
+        Dim Descarga As Match = Regex.Match(Enviar(C, Destino.Substring("/garretec".Length), Reporte, "__EVENTTARGET", "LinkTexto").Content.ReadAsStringAsync().Result, "window.open\('/garretec([^']*)'")
+        Assert.Contains("I9 Premium", C.GetStringAsync(Url & Descarga.Groups(1).Value).Result)
     End Sub
 
     <Fact>

@@ -27,6 +27,16 @@ Public Class ReportesTests
         Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion) Values (1, 51, 'DR', 5000, @p0)", New Date(2005, 5, 5, 8, 0, 0))
         Ejecutar("Insert TExistenciasTanques (NumEs, NumTanque, VolumenTotal, Fecha) Values (1, 51, 10000, @p0)", New Date(2005, 5, 5, 5, 0, 0))
         Ejecutar("Insert TExistenciasTanques (NumEs, NumTanque, VolumenTotal, Fecha) Values (1, 51, 14850, @p0)", New Date(2005, 5, 5, 23, 0, 0))
+        ' Tanque 57 de MAGNA (producto 1 del catalogo): documento de 2000 litros y su recepcion de 1990
+        Ejecutar("If Not Exists (Select * From TTanques Where NumEs = 1 and NumTanque = 57) Insert TTanques (NumEs, NumTanque, Descripcion, Producto) Values (1, 57, 'Tanque I5 M', 1) " & _
+                 "Insert TRecepcion (NumEs, NumTanque, TipoRegistro, FolioDocumento, VolumenDocumentado, FechaRecepcion) Values (1, 57, '0', 5701, 2000, @p0) " & _
+                 "Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion, NumRelacion) Values (1, 57, 'DR', 1990, @p0, SCOPE_IDENTITY())", New Date(2005, 5, 5, 9, 0, 0))
+        Ejecutar("Delete TCortesTurnoDetalles Where NumCorte in (Select NumCorte From TCortesTurno Where NumEs = 1 and Descripcion = 'Corte I5 5') " & _
+                 "Delete TCortesTurno Where NumEs = 1 and Descripcion = 'Corte I5 5' " & _
+                 "Insert TCortesTurno (NumEs, Descripcion, FechaInicial, FechaFinal, Fecha) Values (1, 'Corte I5 5', @p0, @p1, @p1) " & _
+                 "Insert TCortesTurnoDetalles (NumCorte, NumPosCarga, Monto, Producto1, TotalizadorInicial1, TotalizadorFinal1) Values (SCOPE_IDENTITY(), 51, 2000, 501, 1000, 1100)", New Date(2005, 5, 5, 6, 0, 0), New Date(2005, 5, 5, 14, 0, 0))
+        Ejecutar("Delete GARRETECBAK..TMovAuxiliar Where NumMov = 5509 " & _
+                 "Insert GARRETECBAK..TMovAuxiliar (NumEs, NumMov, NumPosCarga, Fecha, Descripcion, SiglasEmp, Volumen, Monto) Values (1, 5509, 51, @p0, 'Depurado I5', 'I5B', 12.5, 258.75)", New Date(2005, 5, 5, 10, 0, 0))
     End Sub
 
     ' Entra y abre la pagina con la cadena de consulta; regresa el texto de la respuesta.
@@ -87,6 +97,12 @@ Public Class ReportesTests
     End Sub
 
     <Fact>
+    Public Sub MovimientosDepuradosYDocumentosDeRecepcion()
+        Assert.Contains("1 5509 51 05/05/2005 10:00:00 Depurado I5 I5B 12.500 258.75", Reporte("9"))
+        Assert.Contains("MAGNA 1 2,000.00 1,990.00 10.00", Reporte("18"))
+    End Sub
+
+    <Fact>
     Public Sub Existencias_YPeriodoVacio()
         Assert.Contains("Tanque I5 Magna I5 14850.000", Reporte("10"))
         Dim R As HttpResponseMessage = Nothing
@@ -101,6 +117,7 @@ Public Class ReportesTests
         Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", "TipoReporte=2&NumEs=1&Consumio=0&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin), R))
         Assert.Equal("application/vnd.ms-excel", R.Content.Headers.ContentType.MediaType)
         Assert.Contains("51 Tanque I5 Magna I5 5000.000", T)
+        Assert.Contains("MAGNA 1 1,990.00", Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", "TipoReporte=0&NumEs=1&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin))))
     End Sub
 
     <Fact>
@@ -126,7 +143,11 @@ Public Class ReportesTests
         Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Html)
         ' La liga de la subcarpeta lleva diagonales invertidas y se abre
         Assert.Contains("Path=\garretec\archivos\I5sub'", Html)
-        Assert.Contains("href='/garretec/archivos/I5sub/I5hijo.txt'", Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString("\garretec\archivos\I5sub")))
+        Dim Sub1 As String = Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString("\garretec\archivos\I5sub"))
+        Assert.Contains("href='/garretec/archivos/I5sub/I5hijo.txt'", Sub1)
+        ' Y su liga a la carpeta de arriba
+        Dim Arriba As String = Text.RegularExpressions.Regex.Match(Sub1, "Path=([^']*)'").Groups(1).Value
+        Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString(Arriba)))
     End Sub
 
     ' Columnas con punto o en blanco ('No. Tanque', ' ' = Cancelada...) se leen por su nombre completo
@@ -156,6 +177,19 @@ Public Class ReportesTests
         For Each Caso In Esperado
             Dim T As String = Reporte(Caso.Key.Trim(), "", "07/05/2005 06:00", "08/05/2005 06:00")
             Assert.True(T.Contains(Caso.Value), Caso.Key & ": " & T)
+        Next
+    End Sub
+
+    ' Tipos 4 y 5 con la posicion pasada a las seleccionadas (">>"): la lista la llena el script de la pagina.
+    <Fact>
+    Public Sub Lanzador_PosicionesSeleccionadasLleganAlReporte()
+        Sembrar()
+        Dim C As HttpClient = Cliente()
+        Dim Html As String = Entrar(C, "/dispensarios/reporte_ventas.aspx").Content.ReadAsStringAsync().Result
+        For Each Tipo In {"4", "5"}
+            Dim Forma As String = Enviar(C, Html, "__EVENTTARGET", "TipoReporte", "TipoReporte", Tipo).Content.ReadAsStringAsync().Result
+            Dim R As String = Enviar(C, Forma, "TipoReporte", Tipo, "CFechaInicial", "05/05/2005", "CHoraInicial", "0600", "CFechaFinal", "06/05/2005", "CHoraFinal", "0600", "PosCargaAut", "51", "BtnAceptar", "Aceptar").Content.ReadAsStringAsync().Result
+            Assert.Contains("PosCargas=51", Text.RegularExpressions.Regex.Unescape(R))
         Next
     End Sub
 
@@ -193,5 +227,11 @@ Public Class ReportesTests
         Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", "TipoReporte=0&PosCarga=0&Consumio=0&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)))
         Assert.Contains("Magna I5 100.000 $2,000.00 1 Diesel I5 50.000 $1,100.00 1", T)
         Assert.Contains("Magna I5 1 5,000.00", T)
+        Dim Op = Function(Tipo As String) Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", "TipoReporte=" & Tipo & "&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)))
+        Assert.Contains("1 51 $2,000.00 Corte I5 5 Magna I5 1000.00 1100.00", Op("6&Ventas="))
+        Assert.Contains("MAGNA 1 2000 1990 10", Op("18"))
+        Assert.Matches("Magna I5 . 100\.00 \$2,000\.00", Op("3&Ventas="))
+        Assert.Matches("Magna I5 . 10\.00 \$200\.00", Op("3&Ventas=1"))     ' con la cancelada
+        Assert.Contains("Total 3,100.00", Op("20"))
     End Sub
 End Class
