@@ -234,5 +234,6 @@ Public Class ReportesTests
         Assert.Matches("Magna I5 . 100\.00 \$2,000\.00", Op("3&Ventas="))
         Assert.Matches("Magna I5 . 10\.00 \$200\.00", Op("3&Ventas=1"))     ' con la cancelada
         Assert.Contains("Total 3,100.00", Op("20"))
+        Assert.Contains("1 5509 51 05/05/2005 10:00:00 Depurado I5", Op("9"))
     End Sub
 End Class

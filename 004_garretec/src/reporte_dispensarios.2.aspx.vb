@@ -356,7 +356,7 @@ Partial Public Class reporte_dispensarios_op
                 Else
                     For Registros = 0 To Datos.Items.Count - 1
                         'Formato de Fecha
-                        Datos.Items(Registros).Cells(7).Text = Fechas.FechaHora(Datos.Items(Registros).Cells(7).Text)
+                        Datos.Items(Registros).Cells(3).Text = Fechas.FechaHora(Datos.Items(Registros).Cells(3).Text)
                     Next
                 End If
 
