@@ -54,7 +54,10 @@ Public Class BombasTests
         Dim Html = Leer(Entrar(C, Pagina))
         Dim Boton = EnRenglon(Html, "41", "BtnJarreos")
         Assert.NotEqual("", Boton)
-        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CTipoVenta", "6"}, {Boton & ".x", "3"}, {Boton & ".y", "3"}})
+        ' El script del boton pone el tipo en la forma que busca por su nombre (document.forma).
+        Assert.Matches("<form name=""forma""", Html)
+        Dim Tipo = Regex.Match(Html, "name=""" & Regex.Escape(Boton) & """[^>]*onclick=""document\.forma\.CTipoVenta\.value = &#39;(\d)&#39;").Groups(1).Value
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CTipoVenta", Tipo}, {Boton & ".x", "3"}, {Boton & ".y", "3"}})
         Assert.Equal(6, CInt(Consultar("Select TipoVenta From TPosCarga Where NumEs = 1 and NumPosCarga = 41").Rows(0)(0)))
         Assert.Equal(1, Consultar("Select Folio From TBitacoraGarretec Where NumPosCarga = 41 and Descripcion = 'Cambio Tipo Venta Jarreo' and Fecha > DateAdd(minute, -5, GetDate())").Rows.Count)
     End Sub

@@ -92,6 +92,33 @@ Public Class CortesTests
         Assert.Equal(Hora(12), CDate(Consultar("Select FechaCorte From TPosCarga Where NumEs = 1 and NumPosCarga = 662").Rows(0)(0)))
     End Sub
 
+    ' Nombre de la casilla de la posicion en la lista de corte_turno1.
+    Private Function Casilla(ByVal Html As String, ByVal Posicion As String) As String
+        Return Regex.Match(Html, "name=""([^""]+)""[^>]*><label for=""[^""]+"">" & Posicion & "</label>").Groups(1).Value
+    End Function
+
+    <Fact>
+    Public Sub ElCorteSeEligeEnCorteTurno1YAlAplicarloRegresaAElla()
+        Posicion(665, 661)
+        Venta(665, 661, Hora(2), 10, 200, 1010)
+        Dim C = Cliente(), Primera As String = Ruta & "corte_turno1.aspx"
+        Dim Html As String = Entrar(C, Primera).Content.ReadAsStringAsync().Result
+        Dim R = Enviar(C, Primera, Html, Pares(Casilla(Html, "Pos 665"), "on", "CFecha", "05/01/2026", "CHora", "18:00", "BtnSiguiente", "Siguiente"))
+        Dim Segunda As String = R.Headers.Location.ToString().Substring("/garretec".Length)
+        Assert.Equal(Ruta & "corte_turno2.aspx?PosAut=665&FechaHasta=05%2f01%2f2026+18%3a00", Segunda)
+        ' Atras regresa con la posicion marcada.
+        R = Enviar(C, Segunda, C.GetStringAsync(Url & Segunda).Result, Pares("BtnAtras", "Atras"))
+        Html = C.GetStringAsync(Url & R.Headers.Location.ToString().Substring("/garretec".Length)).Result
+        Assert.Matches("checked=""checked""[^>]*><label for=""[^""]+"">Pos 665<", Html)
+        R = Enviar(C, Primera, Html, Pares("CFecha", "05/01/2026", "CHora", "18:00", "BtnSiguiente", "Siguiente"))
+        Assert.Equal("/garretec" & Segunda, R.Headers.Location.ToString())
+        R = Enviar(C, Segunda, C.GetStringAsync(Url & Segunda).Result, Pares("CDescripcion", "Corte 665", "BtnAplicarCorte", "Aplicar Corte"))
+        Html = C.GetStringAsync(Url & R.Headers.Location.ToString().Substring("/garretec".Length)).Result
+        Assert.Equal("05/01/2026", Campo(Html, "CFecha"))
+        Assert.Equal("18:00", Campo(Html, "CHora"))
+        Assert.Equal(200D, CDec(Consultar("Select Monto From TCortesTurno Where Descripcion = 'Corte 665'").Rows(0)(0)))
+    End Sub
+
     <Fact>
     Public Sub ReporteInicialMuestraTotalizadoresYTotalesPorProductoSinCerrarElTurno()
         Posicion(663, 661, 662, 663)

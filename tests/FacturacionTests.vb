@@ -264,7 +264,7 @@ Public Class FacturacionTests
         Dim C As HttpClient = Cliente()
         Dim Html As String = Seguir(C, Entrar(C, "/facturacion/formatos.aspx"))
         ' El formato que usa una serie no se puede borrar
-        Assert.Contains("<a class=""aspNetDisabled"">Eliminar", Regex.Match(Html, "<td>7101</td>.*?</tr>", RegexOptions.Singleline).Value)
+        Assert.Contains("<a disabled=""disabled"">Eliminar", Regex.Match(Html, "<td>7101</td>.*?</tr>", RegexOptions.Singleline).Value)
         Dim Ligas As MatchCollection = Regex.Matches(Regex.Match(Html, "<td>7102</td>.*?</tr>", RegexOptions.Singleline).Value, "__doPostBack\(&#39;([^&]+)")
         Html = Enviar(C, "/facturacion/formatos.aspx", Html, New Dictionary(Of String, String), Liga:=Ligas(1).Groups(1).Value).Content.ReadAsStringAsync().Result
         Assert.Contains("Eliminar Este Formato de Factura: 7B Borrar", Html)

@@ -1,3 +1,4 @@
+Imports System.Net
 Imports Xunit
 Imports garretec
 
@@ -7,9 +8,8 @@ Public Class InicioTests
         Ejecutar("Delete TFavoritos Where Orden = 301")
         Ejecutar("Insert TFavoritos (Descripcion, URL, Orden) Values (@p0, @p1, 301)", "Favorito de Prueba", "/garretec/prueba.aspx")
         Dim C = Cliente()
-        Dim Inicio As String = C.GetStringAsync(Url & "/garretec.aspx").Result
-        Assert.Contains("action=""/garretec/index.aspx""", Inicio)
-        Dim Respuesta = Entrar(C, "/index.aspx")
+        Assert.Equal("/garretec/index.aspx", IniciarSesion(C).Headers.Location.ToString())
+        Dim Respuesta = C.GetAsync(Url & "/index.aspx").Result
         Dim T As String = Texto(Respuesta.Content.ReadAsStringAsync().Result)
         Dim Estacion = Consultar("Select RazonSocial, Siglas, Direccion, RFC From TEstaciones Where NumEs = 1").Rows(0)
         For Each Dato As String In {"RazonSocial", "Siglas", "Direccion", "RFC"}
@@ -19,14 +19,18 @@ Public Class InicioTests
     End Sub
 
     <Fact>
-    Public Sub UnaClaveEquivocadaYUnPrivilegioNegadoRegresanAlInicioConSuMensaje()
+    Public Sub LaPaginaDeInicioValidaLaClaveYSigueALaPaginaQueLoPidio()
         Const Pagina As String = "/facturacion/listar_empresas_factura.aspx?algo=0"
         Dim C = Cliente()
         Assert.EndsWith("/garretec/garretec.aspx?session=1", C.GetAsync(Url & "/facturacion/listar_empresas_factura.aspx").Result.Headers.Location.ToString())
-        Dim Inicio As String = C.GetStringAsync(Url & "/garretec.aspx?session=1").Result
-        Assert.Contains("la sesion termino", Inicio)
-        Assert.Contains("action=""/garretec" & Pagina & """", Inicio)
-        Assert.EndsWith("/garretec/garretec.aspx?session=1", Entrar(C, Pagina, "otra").Headers.Location.ToString())
+        Assert.Contains("la sesion termino", C.GetStringAsync(Url & "/garretec.aspx?session=1").Result)
+        For Each Intento In {IniciarSesion(C, "otra"), IniciarSesion(C, Clave, Usuario, "")}
+            Assert.Equal(HttpStatusCode.OK, Intento.StatusCode)
+            Assert.Contains("Usuario o clave incorrectos", Intento.Content.ReadAsStringAsync().Result)
+        Next
+        Assert.EndsWith("/garretec/garretec.aspx?session=1", C.GetAsync(Url & Pagina).Result.Headers.Location.ToString())
+        Assert.Equal("/garretec" & Pagina, IniciarSesion(C).Headers.Location.ToString())
+        Assert.Equal(HttpStatusCode.OK, C.GetAsync(Url & Pagina).Result.StatusCode)
 
         Ejecutar("Delete TUsuariosGarretec Where NumUsuarioGarretec = 301")
         Ejecutar("Insert TUsuariosGarretec (NumUsuarioGarretec, SobreNombre, Clave) Values (301, 'sinopciones', @p0)", encripta.encriptar("x3"))
@@ -34,6 +38,6 @@ Public Class InicioTests
         Assert.Contains("Privilegio Denegado: Facturacion", C.GetStringAsync(Url & "/garretec.aspx?mensaje=1").Result)
 
         C.GetStringAsync(Url & "/garretec.aspx?abandon=1").Wait()
-        Assert.Contains("action=""/garretec/index.aspx""", C.GetStringAsync(Url & "/garretec.aspx").Result)
+        Assert.Equal("/garretec/index.aspx", IniciarSesion(C).Headers.Location.ToString())
     End Sub
 End Class

@@ -182,9 +182,13 @@ Public Class OperacionTests
         Finally
             Ejecutar("Update TProductos Set PrecioFact = @p0 Where Producto = 3", Anterior("PrecioFact"))
         End Try
+        ' La lista de productos liga a cada uno, y a ella regresa el producto guardado.
+        Dim Lista = "/gasolinera/productos/listar_productos.aspx"
+        Assert.Contains("href=""/garretec/gasolinera/productos/manejo_productos.aspx?Producto=808"">Aceite 808</a>", Leer(C, Lista))
         Dim Ruta8 = "/gasolinera/productos/manejo_productos.aspx?Producto=808"
         Dim Aceite = Cuerpo(Enviar(C, Ruta8, Leer(C, Ruta8), "BtnModificar=Modificar"))
-        Assert.Equal(HttpStatusCode.Found, Enviar(C, Ruta8, Aceite, "CDescripcion=Aceite Ocho", "CPrecio=130", "BtnGuardar=Guardar").StatusCode)
+        Assert.Equal("/garretec" & Lista, Enviar(C, Ruta8, Aceite, "CDescripcion=Aceite Ocho", "CPrecio=130", "BtnGuardar=Guardar").Headers.Location.ToString())
+        Assert.Contains("Aceite Ocho", Leer(C, Lista))
         Assert.Equal("Aceite Ocho", CStr(Dato("Select Descripcion From TProductos Where Producto = 808")))
         Assert.Equal(130D, CDec(Dato("Select Precio From TProductos Where Producto = 808")))
         Assert.True(CInt(Dato("Select Count(*) From TBitacoraGarretec Where NumProducto = 808 and Descripcion = 'Modif de Producto'")) >= 1)

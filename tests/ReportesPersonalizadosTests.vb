@@ -122,7 +122,6 @@ Public Class ReportesPersonalizadosTests
     <Fact>
     Public Sub ElMetodoWebCorreUnProcedimientoConParametrosTipados()
         Ejecutar("Create Procedure dbo.I9Ws @Desde int, @Texto varchar(20) As Select Doble = @Desde * 2, Saludo = 'hola ' + @Texto")
-        Entrar(Cliente(), "/garretec.aspx") ' una sesion deja leidos el servidor y la base de datos
         Dim Soap As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema""><soap:Body>" &
             "<ReportePersonalizado xmlns=""http://tempuri.org/""><Procedimiento>{0}</Procedimiento><Parametros>" &
             "<Parametros><Nombre>@Desde</Nombre><Valor xsi:type=""xsd:int"">21</Valor><Tipo>Int</Tipo></Parametros>" &

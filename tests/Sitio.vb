@@ -20,10 +20,17 @@ Public Module Sitio
         Return New HttpClient(Manejador) With {.Timeout = TimeSpan.FromMinutes(5)}
     End Function
 
-    ' Entra con el usuario a la pagina (ruta bajo /garretec) como lo hace garretec.aspx.
+    ' Entra con el usuario en la pagina de inicio, como el navegador manda su forma, y abre la
+    ' pagina (ruta bajo /garretec) con esa sesion.
     Public Function Entrar(ByVal C As HttpClient, ByVal Pagina As String, Optional ByVal ClaveUsada As String = Clave, Optional ByVal UsuarioUsado As String = Usuario) As HttpResponseMessage
-        Dim Datos As New Dictionary(Of String, String) From {{"Bandera", "1"}, {"CSobreNombre", UsuarioUsado}, {"CClave", ClaveUsada}, {"NumEs", "1"}}
-        Return C.PostAsync(Url & Pagina, New FormUrlEncodedContent(Datos)).Result
+        IniciarSesion(C, ClaveUsada, UsuarioUsado)
+        Return C.GetAsync(Url & Pagina).Result
+    End Function
+
+    ' La forma de garretec.aspx enviada; responde a donde sigue o la misma pagina con su mensaje.
+    Public Function IniciarSesion(ByVal C As HttpClient, Optional ByVal ClaveUsada As String = Clave, Optional ByVal UsuarioUsado As String = Usuario, Optional ByVal NumEs As String = "1") As HttpResponseMessage
+        Dim Html As String = C.GetStringAsync(Url & "/garretec.aspx").Result
+        Return Enviar(C, "/garretec.aspx", Html, Pares("CSobreNombre", UsuarioUsado, "CClave", ClaveUsada, "NumEs", NumEs))
     End Function
 
     ' Campos de la forma de Html tal como los manda el navegador: ocultos, de texto, marcados y la

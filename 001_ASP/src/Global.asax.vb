@@ -8,6 +8,9 @@ Public Class global_asax
 
     Sub Application_Start(ByVal sender As Object, ByVal e As EventArgs)
         ' Se desencadena al iniciarse la aplicación
+        ' El servicio web lee la base de datos de Variables antes de que una pagina abra sesion.
+        NombreBD = Leer("BaseDatos").ToUpper()
+        ServidorSQL = Leer("ServidorSQL")
 
     End Sub
 

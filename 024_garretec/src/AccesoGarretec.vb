@@ -44,16 +44,20 @@ Public Class AccesoGarretec
     ' 1 si el usuario tiene la opcion, -1 si no la tiene, 0 si no se pudo consultar (Err queda
     ' con la descripcion del error).
     Public Function Permiso(ByVal Conexion As String, ByVal NumUsuario As Integer, ByVal Opcion As Integer) As Integer
+        Dim Descripcion As String
         Try
             Using Conn As New SqlConnection(Conexion)
-                    Conn.Open()
-                    Dim Cmd As New SqlCommand("Select Count(*) From TOpcionesAut Where NumUsuario = @NumUsuario and Opcion = @Opcion", Conn)
-                    Cmd.Parameters.AddWithValue("@NumUsuario", NumUsuario)
-                    Cmd.Parameters.AddWithValue("@Opcion", Opcion)
-                    Return If(CInt(Cmd.ExecuteScalar()) > 0, 1, -1)
+                Conn.Open()
+                Dim Cmd As New SqlCommand("Select Count(*) From TOpcionesAut Where NumUsuario = @NumUsuario and Opcion = @Opcion", Conn)
+                Cmd.Parameters.AddWithValue("@NumUsuario", NumUsuario)
+                Cmd.Parameters.AddWithValue("@Opcion", Opcion)
+                Return If(CInt(Cmd.ExecuteScalar()) > 0, 1, -1)
             End Using
         Catch ex As Exception
-            Return 0
+            Descripcion = ex.Message
         End Try
+        ' Al salir del Catch, Visual Basic limpia Err: la descripcion se pone despues.
+        Err.Description = Descripcion
+        Return 0
     End Function
 End Class
