@@ -147,11 +147,31 @@ Insert TFechasGarretec (NumEs, NumControl, Fecha) Values (1, 3, '20000101')
 Insert TFechasGarretec (NumEs, NumControl, Fecha) Values (1, 4, '20000101')
 Insert TFechasGarretec (NumEs, NumControl, Fecha) Values (1, 5, '20000101')
 GO
--- Ligas de la pagina de inicio
-Insert TFavoritos (Descripcion, URL, Orden) Values ('Estado Dispensarios', '/garretec/dispensarios/estado_dispensarios.aspx', 1)
-Insert TFavoritos (Descripcion, URL, Orden) Values ('Reporte de Ventas', '/garretec/dispensarios/reporte_ventas.aspx', 2)
-Insert TFavoritos (Descripcion, URL, Orden) Values ('Facturacion', '/garretec/facturacion/listar_empresas_factura.aspx', 3)
-Insert TFavoritos (Descripcion, URL, Orden) Values ('Reimpresion Tickets', '/garretec/gasolinera/reimpresion_tickets/reimpresion_tickets.aspx', 4)
+-- Ligas de la pagina de inicio: una por pagina donde empieza un trabajo
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Estado de Dispensarios', '/garretec/dispensarios/estado_dispensarios.aspx', 1)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Impresion de Tickets', '/garretec/gasolinera/impresion_tickets/impresion_Tickets.aspx', 2)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('ReImpresion Tickets', '/garretec/gasolinera/reimpresion_tickets/reimpresion_tickets.aspx', 3)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Cambio Modo Venta', '/garretec/gasolinera/modooperacion/listar_modo_venta.aspx', 4)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Dispensarios', '/garretec/gasolinera/config_dispensarios/listar_dispensarios.aspx', 5)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Tanques', '/garretec/tanques/admintanques/listar_tanques.aspx', 6)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Reportes Generales', '/garretec/dispensarios/reporte_ventas.aspx', 7)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Corte de Turno', '/garretec/gasolinera/corteturno/corte_turno1.aspx', 8)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Estaciones de Trabajo', '/garretec/gasolinera/estacionestrabajo/listar_estaciones_trabajo.aspx', 9)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Autoservicio', '/garretec/gasolinera/autoservicio/autoservicio_visual.aspx?Bandera=152', 10)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Productos', '/garretec/gasolinera/productos/listar_productos.aspx', 11)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Ventas Manuales', '/garretec/gasolinera/operacion/ventascombustibles/ventas_manuales_contado.aspx', 12)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Transaccion de Pago Electronico', '/garretec/gasolinera/operacion/transaccionespagoelectronico/estatus_transacciones_pagoelectronico.aspx', 13)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Consola de Tanques', '/garretec/veeder-root/config_veeder.aspx', 14)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Facturacion', '/garretec/facturacion/listar_empresas_factura.aspx?opcion=1', 15)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Mantenimiento Facturas por Empresa', '/garretec/facturacion/listar_empresas_mantenimiento_facturas.aspx', 16)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Mantenimiento Facturas', '/garretec/facturacion/listar_solo_facturas.aspx', 17)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Formato de Facturas', '/garretec/facturacion/formatos.aspx', 18)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('ReImpresion Facturas', '/garretec/facturacion/reimpresion.aspx', 19)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Reporte para Factura Mensual', '/garretec/facturacion/factura_mensual/factura_mensual.aspx', 20)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Reportes Personalizados', '/garretec/reportes/reportespersonalizados/reportes_personalizados.aspx', 21)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Sincronizar Reportes', '/garretec/reportes/reportespersonalizados/sincronziar_reportes_bd.aspx?BD=GARRETEC', 22)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Archivos de Control', '/garretec/verarchivos/verarchivos.aspx?Path=/garretec/archivos/', 23)
+Insert TFavoritos (Descripcion, URL, Orden) Values ('Subir Archivo', '/garretec/subirarchivo2.aspx', 24)
 GO
 -- Usuario admin; Clave = SHA-1 en hexadecimal de 'admin' (encripta.encriptar)
 Insert TUsuariosGarretec (NumUsuarioGarretec, SobreNombre, Nombre, Clave) Values (1, 'admin', 'Administrador', 'D033E22AE348AEB5660FC2140AEC35850C4DA997')
@@ -199,9 +219,9 @@ GO
 -- Combustibles (Tipo 1): 003/004 dibujan la manguera por producto 1 Magna, 2 Premium, 3 Diesel;
 -- 019 pide tres para las mangueras de la posicion de carga
 -- PrecioFact (precio con IVA e IEPS) e IEPS (cuota por litro) son los que usa la facturacion
-Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (1, 'MAG', 'Magna', 22.50, 22.50, 0.50, 1, '32011')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (2, 'PRE', 'Premium', 24.50, 24.50, 0.40, 1, '32012')
-Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (3, 'DIE', 'Diesel', 23.90, 23.90, 0.45, 1, '34006')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (1, 'MAG', 'MAGNA', 22.50, 22.50, 0.50, 1, '32011')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (2, 'PRE', 'PREMIUM', 24.50, 24.50, 0.40, 1, '32012')
+Insert TProductos (Producto, Codigo, Descripcion, Precio, PrecioFact, IEPS, Tipo, ClavePemex) Values (3, 'DIE', 'DIESEL', 23.90, 23.90, 0.45, 1, '34006')
 GO
 -- Productos que no son combustible (Tipo 0): piezas disponibles para facturar y su existencia en el
 -- exhibidor 1, del que descuenta la venta manual de contado (011)

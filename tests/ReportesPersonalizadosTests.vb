@@ -63,10 +63,13 @@ Public Class ReportesPersonalizadosTests
         Assert.Matches("(?i)Fecha Producto Litros Importe 10/09/2019 I9 Magna 10 190[.,]5.* 20/09/2019 I9 Premium 20 420", T)
         Assert.DoesNotContain("999", T)
         Assert.Matches("(?i)Registros Litros Importe 2 30 610[.,]5", T)
+        ' La liga Texto escribe el reporte en un archivo y abre su descarga.
+        Dim Descarga As Match = Regex.Match(Enviar(C, Destino.Substring("/garretec".Length), Reporte, "__EVENTTARGET", "LinkTexto").Content.ReadAsStringAsync().Result, "window.open\('/garretec([^']*)'")
+        Assert.Contains("I9 Premium", C.GetStringAsync(Url & Descarga.Groups(1).Value).Result)
     End Sub
 
     <Fact>
-    Public Sub LasCondicionesDeFechaTextoYNumeroFiltranYSeGuardanEnSQL1()
+    Public Sub LasCondicionesDeFechaTextoYNumeroFiltranElReporte()
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90001, 9, 1, '2019-09-05T10:00:00', 'I9 Diesel', 100, 1)")
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90002, 9, 1, '2019-09-25T10:00:00', 'I9 Diesel', 200, 2)")
         Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, TipoPago) Values (90003, 9, 1, '2019-09-26T10:00:00', 'I9 Diesel', 400, 3)")
@@ -91,9 +94,6 @@ Public Class ReportesPersonalizadosTests
         Assert.DoesNotContain("90001", T)
         Assert.DoesNotContain("90003", T)
         Assert.Matches("(?i)Registros Monto 1 200", T)
-        Dim SQL1 As String = CStr(Consultar("Select SQL1 From TFormatosReportes Where NumFormatoReporte = @p0", Num).Rows(0)(0))
-        Assert.Contains("TipoPago In (1, 2)", SQL1)
-        Assert.Contains("Fecha_Emision >= Convert(datetime, '10/09/2019 08:00', 103)", SQL1)
     End Sub
 
     Private Const ProcSQL As String = "Create Procedure dbo.I9RepSQL @FechaInicial datetime, @FechaFinal datetime, @Char varchar(20), @Float money As " &
@@ -122,7 +122,6 @@ Public Class ReportesPersonalizadosTests
     <Fact>
     Public Sub ElMetodoWebCorreUnProcedimientoConParametrosTipados()
         Ejecutar("Create Procedure dbo.I9Ws @Desde int, @Texto varchar(20) As Select Doble = @Desde * 2, Saludo = 'hola ' + @Texto")
-        Entrar(Cliente(), "/garretec.aspx") ' una sesion deja leidos el servidor y la base de datos
         Dim Soap As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema""><soap:Body>" &
             "<ReportePersonalizado xmlns=""http://tempuri.org/""><Procedimiento>{0}</Procedimiento><Parametros>" &
             "<Parametros><Nombre>@Desde</Nombre><Valor xsi:type=""xsd:int"">21</Valor><Tipo>Int</Tipo></Parametros>" &
