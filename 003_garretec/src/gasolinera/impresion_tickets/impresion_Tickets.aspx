@@ -46,9 +46,5 @@
 				</tr>
 			</table>
 		</form>
-		<script type="text/javascript">
-			// The form is rendered with its id only; the position images address it as document.forma.
-			if (!document.forma) { document.forma = document.getElementById('forma'); }
-		</script>
 	</body>
 </HTML>
