@@ -118,8 +118,10 @@ Public Class BombasTests
         Dim Html = Leer(Entrar(C, "/gasolinera/modooperacion/listar_modo_venta.aspx"))
         Html = C.GetStringAsync(Url & Pagina).Result
         Assert.Contains("document.forma.CNumPosCarga.value = 41;", Html)
-        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})
+        Dim Tras = Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}}))
         Assert.Equal(41, CInt(Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows(0)(0)))
+        ' Tras el clic cada posicion se dibuja una sola vez (issue 19)
+        Assert.Single(Regex.Matches(Tras, "CNumPosCarga.value = 41;"))
         ' El mismo ticket otra vez: la cola no lo acepta (issue 15)
         Assert.Contains("Esta Venta ya se Encuentra en la Cola de Impresion", Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})))
         Assert.Equal(1, Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows.Count)

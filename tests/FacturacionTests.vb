@@ -347,6 +347,8 @@ Public Class FacturacionTests
                  "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, IEPS, TotalIEPS, TotalIVA) Values (9015, 1, 'Magna', 20, 19.4, 450, 0.5, 10, 60.69) " & _
                  "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (9015, 1, 'Aceite', 2, 103.45, 240, 33.10)", NumEmpresa)
         Dim Lineas() As String = garretec.Facturas.ImprimirFactura(Conexion, 9015, 1, 16, Now, False, "", False, False).Split(New String() {vbCrLf}, StringSplitOptions.None)
+        ' Con el IVA desglosado el precio unitario del renglon tambien va sin IVA: 20 x 19.4655 = 389.31 (issue 19)
+        Assert.Matches(" 20\.00 +Magna +19\.4655 +389\.31$", Lineas(9))
         Assert.EndsWith(" 596.21", Lineas(21))
         Assert.EndsWith(" 93.79", Lineas(22))
         Assert.EndsWith(" 690.00", Lineas(23))

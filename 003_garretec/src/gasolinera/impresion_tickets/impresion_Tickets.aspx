@@ -38,11 +38,11 @@
 					</td>
 				</tr>
 				<tr>
-					<td vAlign="top"><asp:label id="Dispensarios1" runat="server"></asp:label></td>
-					<td vAlign="top"><asp:label id="Dispensarios2" runat="server"></asp:label></td>
-					<td vAlign="top"><asp:label id="Dispensarios3" runat="server"></asp:label></td>
-					<td vAlign="top"><asp:label id="Dispensarios4" runat="server"></asp:label></td>
-					<td vAlign="top"><asp:label id="Dispensarios5" runat="server"></asp:label></td>
+					<td vAlign="top"><asp:label id="Dispensarios1" runat="server" EnableViewState="False"></asp:label></td>
+					<td vAlign="top"><asp:label id="Dispensarios2" runat="server" EnableViewState="False"></asp:label></td>
+					<td vAlign="top"><asp:label id="Dispensarios3" runat="server" EnableViewState="False"></asp:label></td>
+					<td vAlign="top"><asp:label id="Dispensarios4" runat="server" EnableViewState="False"></asp:label></td>
+					<td vAlign="top"><asp:label id="Dispensarios5" runat="server" EnableViewState="False"></asp:label></td>
 				</tr>
 			</table>
 		</form>
