@@ -74,8 +74,10 @@ Public Module Facturas
                 While Dr.Read() And Articulos.Count < Math.Max(NumArtFact, 1)
                     Dim Precio As Double = If(IsDBNull(Dr("Precio")), 0, CDbl(Dr("Precio")))
                     Dim Importe As Double = If(IsDBNull(Dr("Monto")), 0, CDbl(Dr("Monto")))
-                    If IVADesglosado = 1 Then Importe = Importe - If(IsDBNull(Dr("TotalIVA")), 0, CDbl(Dr("TotalIVA")))
-                    If IVADesglosado = 1 AndAlso Not IsDBNull(Dr("Volumen")) AndAlso CDbl(Dr("Volumen")) <> 0 Then Precio = Importe / CDbl(Dr("Volumen"))
+                    If IVADesglosado = 1 Then
+                        Importe = Importe - If(IsDBNull(Dr("TotalIVA")), 0, CDbl(Dr("TotalIVA")))
+                        If Not IsDBNull(Dr("Volumen")) AndAlso CDbl(Dr("Volumen")) <> 0 Then Precio = Importe / CDbl(Dr("Volumen"))
+                    End If
                     Articulos.Add(New String() {If(IsDBNull(Dr("Volumen")), "", FormatNumber(Dr("Volumen"), 2)), Trim(Dr("Descripcion") & ""), _
                         If(IsDBNull(Dr("Precio")), "", FormatNumber(Precio, 4)), FormatNumber(Importe, 2)})
                 End While
