@@ -887,6 +887,8 @@ namespace garretec {
 				commandSQL.ExecuteNonQuery();
 			} catch (System.Exception exc) {
 				ProjectData.SetProjectError(exc);
+				transactionSQL.Rollback();
+				conectaBD.Close();
 				Response.Redirect((Conversions.ToString(Operators.AddObject(Operators.AddObject(Operators.AddObject(Operators.AddObject(Application["PaginaError"], "?back=-2&err=210&ref="), LDescripcion.Text), "&error="), encripta.QuitarCambioDeLinea(Information.Err().Description, consultaSQLrespaldo)))));
 				ProjectData.ClearProjectError();
 			}
@@ -899,6 +901,8 @@ namespace garretec {
 				commandSQL.ExecuteNonQuery();
 			} catch (System.Exception exc) {
 				ProjectData.SetProjectError(exc);
+				transactionSQL.Rollback();
+				conectaBD.Close();
 				Response.Redirect((Conversions.ToString(Operators.AddObject(Operators.AddObject(Operators.AddObject(Operators.AddObject(Application["PaginaError"], "?back=-2&err=118&ref=Eliminar Producto: "), LDescripcion.Text), "&error="), encripta.QuitarCambioDeLinea(Information.Err().Description, consultaSQLrespaldo)))));
 				ProjectData.ClearProjectError();
 			}
