@@ -236,6 +236,13 @@ Public Class FacturacionTests
         Assert.Matches("id=""LFacturadoTotal""[^>]*>100\.00<", Html)
         Assert.Matches("id=""LVentasJarreo""[^>]*>60\.00<", Html)
         Assert.Matches("id=""LSugerido""[^>]*>200\.00<", Html)
+        ' Cada busqueda devuelve su conexion: cinco mas no abren cinco conexiones nuevas en el servidor
+        Dim Abiertas As String = "Select count(*) From pg_stat_activity Where datname Is Not Null"
+        Dim Antes As Integer = CInt(Consultar(Abiertas).Rows(0)(0))
+        For i As Integer = 1 To 5
+            Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String), "BtnBuscarMovimientos").Content.ReadAsStringAsync().Result
+        Next
+        Assert.InRange(CInt(Consultar(Abiertas).Rows(0)(0)), 0, Antes + 1)
     End Sub
 
     ' Formatos 7101-7102, serie 7101 "7BA" con las facturas 7, 11 y 12

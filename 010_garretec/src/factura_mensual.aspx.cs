@@ -83,8 +83,8 @@ namespace garretec
                 case 1:
                     break;
             }
-            // This connection is only used on the first load. On a postback it is opened and never
-            // closed here.
+            // This connection is only used on the first load. On a postback it is opened and closed
+            // again unused.
             SqlConnection connection = null;
             SqlCommand command = new SqlCommand();
             SqlDataReader reader = null;
@@ -138,6 +138,10 @@ namespace garretec
                 // April. So the default range covers one full month.
                 this.CFechaFinal.Text = Strings.FormatDateTime(DateAndTime.DateAdd(DateInterval.Day, (double)(1 - DateAndTime.Day(DateAndTime.Now)), DateAndTime.DateAdd(DateInterval.Month, -1.0, DateAndTime.Now)), DateFormat.ShortDate);
                 this.CHoraFinal.Text = "0000";
+            }
+            else
+            {
+                connection.Close();
             }
         }
 
