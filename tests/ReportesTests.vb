@@ -148,6 +148,8 @@ Public Class ReportesTests
         ' Y su liga a la carpeta de arriba
         Dim Arriba As String = Text.RegularExpressions.Regex.Match(Sub1, "Path=([^']*)'").Groups(1).Value
         Assert.Contains("href='/garretec/archivos/I5prueba.txt'", Abrir("/verarchivos/verarchivos.aspx", "Path=" & Uri.EscapeDataString(Arriba)))
+        ' Otra carpeta del sitio no se lista
+        Assert.DoesNotContain(".dll", Abrir("/verarchivos/verarchivos.aspx", "Path=/garretec/bin/"))
     End Sub
 
     ' Columnas con punto o en blanco ('No. Tanque', ' ' = Cancelada...) se leen por su nombre completo

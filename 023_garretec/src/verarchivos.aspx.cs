@@ -1,4 +1,5 @@
 using System;
+using System.Web;
 using Microsoft.VisualBasic;
 
 namespace garretec
@@ -33,6 +34,13 @@ namespace garretec
             string[] Carpetas = null;
             string c;
             string d2;
+            string Raiz = Server.MapPath("/garretec/archivos").TrimEnd('\\', '/') + System.IO.Path.DirectorySeparatorChar;
+            string Completo = Server.MapPath(Path).TrimEnd('\\', '/') + System.IO.Path.DirectorySeparatorChar;
+            if (!Completo.StartsWith(Raiz, StringComparison.OrdinalIgnoreCase))
+            {
+                Response.StatusCode = 403;
+                return;
+            }
             d = System.IO.Directory.GetParent(Server.MapPath(Path));
             PathSuperior = Strings.Replace(d.FullName, System.IO.Directory.GetParent(Server.MapPath("/garretec")).FullName, "", 1, -1, CompareMethod.Binary);
             PathSuperior = Strings.Replace(PathSuperior, "C:\\controlvolumetrico\\", "/garretec/archivos/", 1, -1, CompareMethod.Binary);
@@ -46,7 +54,7 @@ namespace garretec
             {
                 Response.Redirect(Application["PaginaError"] + "?back=-1&err=10&ref=Base Datos: " + Application["BD"] + ", Servidor: " + Application["Servidor"] + "&error=" + encripta.QuitarCambioDeLinea(ex.Message, ""));
             }
-            if (PathSuperior != "C:\\")
+            if (PathSuperior != "C:\\" && !Completo.Equals(Raiz, StringComparison.OrdinalIgnoreCase))
             {
                 if (PathSuperior == "C:\\controlvolumetrico")
                 {
@@ -54,7 +62,7 @@ namespace garretec
                 }
                 PathSuperior = Strings.Replace(PathSuperior, "/", "\\", 1, -1, CompareMethod.Binary);
 
-                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + PathSuperior + "'>" + Flechitas(PathSuperior) + "</a><br><br>");
+                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + HttpUtility.HtmlAttributeEncode(PathSuperior) + "'>" + HttpUtility.HtmlEncode(Flechitas(PathSuperior)) + "</a><br><br>");
             }
             foreach (string Carpeta in Carpetas)
             {
@@ -62,14 +70,14 @@ namespace garretec
                 d2 = Strings.Replace(d2, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
                 d2 = Strings.Replace(d2, "/", "\\", 1, -1, CompareMethod.Binary);
 
-                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + d2 + "'>" + UltimaCarpeta(d2) + "</a>");
+                Response.Write("<br><a href='/garretec/verarchivos/verarchivos.aspx?Path=" + HttpUtility.HtmlAttributeEncode(d2) + "'>" + HttpUtility.HtmlEncode(UltimaCarpeta(d2)) + "</a>");
             }
             Response.Write("<br>");
             foreach (string Carpeta in Archivos)
             {
                 c = "/" + Strings.Replace(Carpeta, (System.IO.Directory.GetParent(Server.MapPath("/garretec")).FullName + "/"), "", 1, -1, CompareMethod.Binary);
                 c = Strings.Replace(c, "C:\\controlvolumetrico\\", "garretec/archivos/", 1, -1, CompareMethod.Binary);
-                Response.Write("<br><a href='" + c + "' target=_blank>" + UltimaCarpeta(c) + "</a>");
+                Response.Write("<br><a href='" + HttpUtility.HtmlAttributeEncode(c) + "' target=_blank>" + HttpUtility.HtmlEncode(UltimaCarpeta(c)) + "</a>");
             }
         }
 
