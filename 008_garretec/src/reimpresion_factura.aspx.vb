@@ -88,6 +88,7 @@ Public Class reimpresion_factura
                 CDescripcionSerie.Text = CStr(RS("Descripcion"))
                 RS.Close()
             Catch
+                Conexion.Close()
                 Session("Regresar") = "/garretec/facturacion/reimpresion_factura.aspx?NumEmpresa=" & Request("NumEmpresa") & "&NumFactura=" & NumFactura.ToString & "&NumSerie=" & NumSerie.ToString & "&NuevoFolio=" & Request("NuevoFolio") & "&TipoBusqueda=" & Request("TipoBusqueda")
                 Response.Redirect("/garretec/facturacion/selecciona_impresora.aspx")
             End Try
@@ -136,6 +137,7 @@ Public Class reimpresion_factura
                 Comando.Parameters.AddWithValue("@TipoFactura", TipoFactura)
                 Comando.ExecuteNonQuery()
             Catch
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=251&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 

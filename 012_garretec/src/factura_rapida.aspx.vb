@@ -331,6 +331,7 @@ Partial Class factura_rapida
         Else
             If TipoEmpresa <> 2 Then
                 Mensaje.ShowMessage("No puedes hacer una Factura de Credito si la Empresa no es de Credito")
+                DbConn.Close()
                 Exit Sub
             Else
                 If CVales.Text = "2" Then
@@ -348,12 +349,14 @@ Partial Class factura_rapida
                     CNumDepto.Visible = True
                     LNumDepto.Visible = True
                     Mensaje.ShowMessage("¿La Empresa es de Credito, desea cargar estas ventas a la cuenta de la Empresa, Seleccione un Departamento para Continuar?")
+                    DbConn.Close()
                     Exit Sub
                 End If
             End If
         End If
 
         If (DatosFactura.Items.Count - 1 > Session("NumArtFact")) And ChkComentarios.Checked = False Then
+            DbConn.Close()
             Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=912&error=Grid " + DatosFactura.Items.Count.ToString + "&sql=Session " + Session("NumArtFact").ToString, String))
         End If
 
@@ -433,6 +436,7 @@ Partial Class factura_rapida
                 SQLComm.Parameters.AddWithValue("@NumSerie", CNumSerie.Text)
                 SQLComm.ExecuteNonQuery()
             Catch
+                Tran.Rollback()
                 Response.Redirect(CType(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQLStmt), String))
             End Try
         Next

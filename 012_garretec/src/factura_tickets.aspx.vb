@@ -435,6 +435,7 @@ Public Class factura_tickets
         End Try
 
         If DatosFacturaAux.Items.Count - 1 > Session("NumArtFact") And Not ChkComentarios.Checked Then
+            Con.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=Grid " + DatosFacturaAux.Items.Count.ToString + "&sql=Session " + Session("NumArtFact").ToString)
         End If
 

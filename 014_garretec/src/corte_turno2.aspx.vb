@@ -151,6 +151,7 @@ Public Class corte_turno2
             Comando.CommandText = cmd
             Comando.ExecuteNonQuery()
         Catch
+            trans.Rollback()
             Response.Redirect(Application.Item("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(Err.Description, ""))
         End Try
 

@@ -186,6 +186,7 @@ Partial Class alta_empresa_facturacion
         If IsNumeric(Dr.Item("RazonSocial")) Then
             FalsoEmp = Dr.Item("Razonsocial")
             Dr.Close()
+            Conexion.Close()
             ' Response.Redirect ends the request, so nothing is inserted once a duplicate is
             ' found.
             Response.Redirect(Application("PaginaError") + "?back=-1&err=1&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
@@ -193,11 +194,13 @@ Partial Class alta_empresa_facturacion
         If IsNumeric(Dr.Item("Siglas")) Then
             FalsoEmp = Dr.Item("Siglas")
             Dr.Close()
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=2&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
         End If
         If IsNumeric(Dr.Item("RFC")) Then
             FalsoEmp = Dr.Item("RFC")
             Dr.Close()
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=3&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
         End If
 
