@@ -1877,6 +1877,7 @@ Partial Class reporte_dispensarios
 
         End Try
 
+        Conn.Close()
         dataview = New DataView(TableT)
         Resultado2 = dataview
         Return Resultado2

@@ -1397,6 +1397,7 @@ Partial Class reporte_dispensarios_excel
             Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=-1&ref=&error=" + QuitarCambioDeLinea(Err.Description, sql1))
         End Try
 
+        dc.Close()
         myView = New DataView(myTable)
         Lista = myView
         Return Lista

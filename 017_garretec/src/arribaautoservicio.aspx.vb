@@ -49,6 +49,7 @@ Public Class arribaautoservicio
             End While
         Catch
         End Try
+        cn.Close()
     End Sub
 
 End Class

@@ -42,6 +42,7 @@ Public Class clean
             cmd.ExecuteNonQuery()
         Catch
         End Try
+        cn.Close()
     End Sub
 
 End Class

@@ -486,6 +486,7 @@ Public Module corre_garretec
             myfile.Close()
             myfileStream.Close()
         End If
+        Connectioncoves.Close()
         GenerarArchivoGeneral = "ok"
     End Function
 

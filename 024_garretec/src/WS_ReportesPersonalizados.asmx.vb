@@ -79,6 +79,8 @@ Public Class WS_ReportesPersonalizados
             RespuestaWs.DS = DS
             RespuestaWs.Respuesta = ex.Message
             Return RespuestaWs
+        Finally
+            Cnn.Close()
         End Try
         RespuestaWs.DS = DS
         RespuestaWs.Respuesta = "OK"
