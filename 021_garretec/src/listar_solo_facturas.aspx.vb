@@ -23,9 +23,9 @@ Partial Class listar_solo_facturas
                 Dim Archivo As String
                 Archivo = Request("NombreArchivoFacturaElectronica").Trim.Replace("%0d", " ")
                 If Left(Request("NombreArchivoFacturaElectronica"), 7) = "MENSAJE" Then
-                    lblEjecutar.Text = "<script>window.open('/garretec/comunes/mensajes.asp?mensaje1=Mensaje Facturacion Electronica&Mensaje2=" & Archivo & "','Mensaje','scrollbars=yes,resizable=no,width=350,height=290,left=150,top=150;');</script>"
+                    lblEjecutar.Text = "<script>window.open('/garretec/comunes/mensajes.asp?mensaje1=Mensaje Facturacion Electronica&Mensaje2=" & System.Web.HttpUtility.JavaScriptStringEncode(Archivo) & "','Mensaje','scrollbars=yes,resizable=no,width=350,height=290,left=150,top=150;');</script>"
                 Else
-                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + Request("CarpetaEnFE_PDF").Trim + "/" + Request("NombreArchivoFacturaElectronica").Trim + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
+                    lblEjecutar.Text = "<script>window.open('/FE-PDF/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("CarpetaEnFE_PDF").Trim) + "/" + System.Web.HttpUtility.JavaScriptStringEncode(Request("NombreArchivoFacturaElectronica").Trim) + "','FacturaElectronica','" + Session("VentanaFE") + "');</script>"
                 End If
             Else
                 lblEjecutar.Text = ""
