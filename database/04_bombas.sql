@@ -1,4 +1,4 @@
--- Bombas, posiciones de carga y tanques (issue 4): funciones que llaman 003, 004, 016, 019 y 024.
+-- Bombas, posiciones de carga y tanques: funciones que llaman 003, 004, 016, 019 y 024.
 
 -- Manguera de la posicion de carga que despacha el producto: la primera de sus tres mangueras
 -- cuyo producto coincide; 0 si ninguna lo lleva.

@@ -1,4 +1,4 @@
--- Cortes de turno (issue 6): procedimientos que llaman las paginas de 014 (gasolinera/corteturno).
+-- Cortes de turno: procedimientos que llaman las paginas de 014 (gasolinera/corteturno).
 --
 -- Totalizadores de una posicion de carga y un producto: TMovs.Totalizador es la lectura del
 -- totalizador de la manguera despues de cada venta (TipoMov = 2). El totalizador inicial de un

@@ -1,4 +1,4 @@
--- Facturacion (issue 7): procedimientos y funciones que llaman las paginas de facturacion.
+-- Facturacion: procedimientos y funciones que llaman las paginas de facturacion.
 
 -- IEPS de un volumen: cuota por litro por litros (dbo.IEPS es la cuota del producto, 08_operacion.sql).
 Create Function dbo.IEPSVolumen (@Volumen float, @IEPS float)

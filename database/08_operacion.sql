@@ -1,4 +1,4 @@
--- Operacion de la estacion (issue 8): funciones y procedimientos que llaman 011 y 016.
+-- Operacion de la estacion: funciones y procedimientos que llaman 011 y 016.
 
 -- IEPS por litro del producto en la fecha (011, VentaManualContado la crea la pagina): la cuota
 -- vigente es la del catalogo de productos; 0 si el producto no existe.

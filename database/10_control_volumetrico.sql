@@ -1,4 +1,4 @@
--- Control volumetrico (issue 10): lo que llaman los archivos de corre_garretec (024).
+-- Control volumetrico: lo que llaman los archivos de corre_garretec (024).
 
 -- Antes del archivo EXI: completa las lecturas de existencias de la estacion en el rango
 -- (Fecha > @FechaInicial y <= @FechaFinal). FechaAnt es la lectura anterior del mismo tanque (la

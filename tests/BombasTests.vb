@@ -4,7 +4,7 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Issue 4: posiciones de carga, dispensarios, tickets y tanques (claves 41 a 49 de la estacion 1).
+' Posiciones de carga, dispensarios, tickets y tanques (claves 41 a 49 de la estacion 1).
 Public Class BombasTests
     Private Const Lista As String = "/gasolinera/config_dispensarios/listar_dispensarios.aspx"
 
@@ -120,9 +120,9 @@ Public Class BombasTests
         Assert.Contains("document.forma.CNumPosCarga.value = 41;", Html)
         Dim Tras = Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}}))
         Assert.Equal(41, CInt(Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows(0)(0)))
-        ' Tras el clic cada posicion se dibuja una sola vez (issue 19)
+        ' Tras el clic cada posicion se dibuja una sola vez
         Assert.Single(Regex.Matches(Tras, "CNumPosCarga.value = 41;"))
-        ' El mismo ticket otra vez: la cola no lo acepta (issue 15)
+        ' El mismo ticket otra vez: la cola no lo acepta
         Assert.Contains("Esta Venta ya se Encuentra en la Cola de Impresion", Leer(Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "41"}, {"BtnImprimir", "Imprimir"}})))
         Assert.Equal(1, Consultar("Select NumImpresora From TImpresionesPend Where NumEs = 1 and NumMov = @p0", NumMov).Rows.Count)
         ' El tablero de estado muestra la posicion y su estado.

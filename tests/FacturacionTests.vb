@@ -5,7 +5,7 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Facturacion (issue 7): clientes, factura de mostrador, de tickets, series, formato, reimpresion,
+' Facturacion: clientes, factura de mostrador, de tickets, series, formato, reimpresion,
 ' mantenimiento y reporte mensual, por el programa en marcha. Datos con prefijo 7 (series 7001,
 ' 7002, formato 7001, productos 7001-7003, empresas "F7 ...").
 Public Class FacturacionTests
@@ -246,11 +246,11 @@ Public Class FacturacionTests
     End Sub
 
     ' Formatos 7101-7102, serie 7101 "7BA" con las facturas 7, 11 y 12
-    Private Shared Preparado7B As Boolean
+    Private Shared PreparadoReimpresion As Boolean
 
-    Private Shared Sub Preparar7B()
+    Private Shared Sub PrepararReimpresion()
         Preparar()
-        If Preparado7B Then Return
+        If PreparadoReimpresion Then Return
         Ejecutar("Delete TPosFactura Where NumFormatoFactura = 7101 Delete TTFormatoFactura Where NumFormatoFactura = 7101 " & _
                  "Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion) Values (7101, 1, '7B Usado') " & _
                  "Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño) Values (7101, 15, 1, 60, 10), (7101, 1, 2, 5, 40), (7101, 8, 8, 10, 30)")
@@ -261,12 +261,12 @@ Public Class FacturacionTests
             Ejecutar("Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (@p0, 7101, @p1, '20260105 10:30', '7B Concepto', 50, 50) " & _
                      "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (@p0, 7101, @p2, 2.5, 20, 50, 6.9)", F, NumEmpresa, "7B Articulo " & F)
         Next
-        Preparado7B = True
+        PreparadoReimpresion = True
     End Sub
 
     <Fact>
     Public Sub FormatosBorraUnFormatoYLaVistaPreviaSeDescarga()
-        Preparar7B()
+        PrepararReimpresion()
         Ejecutar("Delete TTFormatoFactura Where NumFormatoFactura = 7102 Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion) Values (7102, 1, '7B Borrar') " & _
                  "Insert TPosFactura (NumFormatoFactura, NumElementoFact, Renglon, Columna, Tamaño) Values (7102, 1, 1, 1, 10)")
         Dim C As HttpClient = Cliente()
@@ -290,7 +290,7 @@ Public Class FacturacionTests
 
     <Fact>
     Public Sub ReimpresionConElMismoFolioYConOtroFolio()
-        Preparar7B()
+        PrepararReimpresion()
         Dim Archivo As String = Path.Combine(Temporales, "FF7A.txt")
         Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0))
         Dim C As HttpClient = Cliente()
@@ -314,7 +314,7 @@ Public Class FacturacionTests
         Assert.Equal(Folio, CInt(Consultar("Select NumFactura From TArticulosFactura Where NumSerie = 7101 and Descripcion = '7B Articulo 11'").Rows(0)(0)))
         Assert.Equal(Folio + 1, CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0)))
     End Sub
-    ' Issue 15: con solo los renglones de database/02_catalogos.sql (la estacion de trabajo de quien
+    ' Con solo los renglones de database/02_catalogos.sql (la estacion de trabajo de quien
     ' llama con las series 1 "A" y 2 "B", Magna con IEPS y el aceite 4 con su existencia) se vende a
     ' mano de contado y se factura en el mostrador.
     <Fact>
@@ -344,7 +344,7 @@ Public Class FacturacionTests
         Assert.Equal(93.79, Math.Round(CDbl(Consultar("Select Sum(TotalIVA) From TArticulosFactura Where NumFactura = @p0 and NumSerie = 1", Folio).Rows(0)(0)), 2))
     End Sub
 
-    ' Issue 15: el subtotal y el IVA del archivo de impresion son los de los articulos: con IEPS el IVA
+    ' El subtotal y el IVA del archivo de impresion son los de los articulos: con IEPS el IVA
     ' no es el monto entre 1.16 (690 daria 95.17). Formato 1 sembrado: subtotal renglon 22, IVA 23.
     <Fact>
     Public Sub ElArchivoDeImpresionTomaElIVADeLosArticulosConIEPS()
@@ -354,14 +354,14 @@ Public Class FacturacionTests
                  "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, IEPS, TotalIEPS, TotalIVA) Values (9015, 1, 'Magna', 20, 19.4, 450, 0.5, 10, 60.69) " & _
                  "Insert TArticulosFactura (NumFactura, NumSerie, Descripcion, Volumen, Precio, Monto, TotalIVA) Values (9015, 1, 'Aceite', 2, 103.45, 240, 33.10)", NumEmpresa)
         Dim Lineas() As String = garretec.Facturas.ImprimirFactura(Conexion, 9015, 1, 16, Now, False, "", False, False).Split(New String() {vbCrLf}, StringSplitOptions.None)
-        ' Con el IVA desglosado el precio unitario del renglon tambien va sin IVA: 20 x 19.4655 = 389.31 (issue 19)
+        ' Con el IVA desglosado el precio unitario del renglon tambien va sin IVA: 20 x 19.4655 = 389.31
         Assert.Matches(" 20\.00 +Magna +19\.4655 +389\.31$", Lineas(9))
         Assert.EndsWith(" 596.21", Lineas(21))
         Assert.EndsWith(" 93.79", Lineas(22))
         Assert.EndsWith(" 690.00", Lineas(23))
     End Sub
 
-    ' Issue 15: una factura pagada (Adeudo 0) ofrece ReImprimir en la lista de la empresa, y la liga
+    ' Una factura pagada (Adeudo 0) ofrece ReImprimir en la lista de la empresa, y la liga
     ' que arma el script de la lista la reimprime con su folio.
     <Fact>
     Public Sub UnaFacturaPagadaOfreceReImprimirYSeReimprime()

@@ -4,7 +4,7 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Operacion de la estacion (issue 8): estaciones de trabajo, consola de autoservicio, productos,
+' Operacion de la estacion: estaciones de trabajo, consola de autoservicio, productos,
 ' venta manual, pagos electronicos, consola de telemedicion, pagina de inicio y subida de archivos.
 ' Claves de prueba con 8 al frente (posicion 81, productos 808/809, series 801/802...).
 Public Class OperacionTests

@@ -3,7 +3,7 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Reportes personalizados (issue 9): la forma de parametros, el reporte, el servicio web y la
+' Reportes personalizados: la forma de parametros, el reporte, el servicio web y la
 ' sincronizacion a la base de datos de una estacion. Datos con el prefijo I9.
 Public Class ReportesPersonalizadosTests
     Private Const Carpeta As String = "/reportes/reportespersonalizados/"

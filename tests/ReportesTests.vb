@@ -1,7 +1,7 @@
 Imports System.Net.Http
 Imports Xunit
 
-' Reportes de ventas y tanques (issue 5): el visor reporte_dispensarios por tipo de reporte, su
+' Reportes de ventas y tanques: el visor reporte_dispensarios por tipo de reporte, su
 ' version Excel, la exportacion de ventas y el listado de archivos de control. Datos propios: NumEs 1,
 ' productos 501/502, tanque y posicion 51, fechas del 5 de mayo de 2005.
 Public Class ReportesTests
