@@ -35,17 +35,10 @@ Public Class WS_ReportesPersonalizados
         Dim i As Integer
 
         Dim DA As SqlDataAdapter
-        Dim DR As SqlDataReader = Nothing
 
         Dim strConnection As String
         Dim DS As DataSet
         Dim prm As SqlParameter
-
-        Dim Reqwrited As HttpWebResponse
-        Dim Parametro As String = ""
-
-        Dim Server, Username, Password, datab As String
-
 
         strConnection = "data source=" & Variables.ServidorSQL & ";" & _
                 "initial catalog=" & Variables.NombreBD & ";" & _
