@@ -125,7 +125,7 @@ Public Class ReportesTests
         Dim Html As String = Abrir("/exportar/exporta.aspx", "FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin))
         Dim M = Text.RegularExpressions.Regex.Match(Html, "location='([^']*)'")
         Assert.True(M.Success, Html)
-        Dim Archivo As String = Cliente().GetStringAsync("http://127.0.0.1:" & If(Environment.GetEnvironmentVariable("WEB_PORT"), "8080") & M.Groups(1).Value).Result
+        Dim Archivo As String = Cliente().GetStringAsync(New Uri(New Uri(Url), M.Groups(1).Value)).Result
         Dim Lineas = Archivo.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(L) L.StartsWith("2005-05-05")).ToList()
         Assert.Equal(3, Lineas.Count)   ' incluye la cancelada; la del dia 6 queda fuera
         Assert.Equal("2005-05-05 10:00:00", Lineas(0).Split(","c)(0))

@@ -92,7 +92,7 @@ def read_value(ti, b, p):
         if t in (0x29, 0x2A, 0x2B):
             tl = {0: 3, 1: 3, 2: 3, 3: 4, 4: 4, 5: 5, 6: 5, 7: 5}[ti['scale']]
             secs = int.from_bytes(v[:tl], 'little') / 10 ** ti['scale']
-            base = datetime.datetime(1, 1, 1) + datetime.timedelta(days=int.from_bytes(v[tl:tl + 3], 'little')) if t != 0x29 else datetime.datetime(1900, 1, 1)
+            base = datetime.datetime(1, 1, 1) + datetime.timedelta(days=int.from_bytes(v[tl:tl + 3], 'little')) if t != 0x29 else EPOCH
             return base + datetime.timedelta(seconds=secs), p
         return decode_fixed(t, v), p
     if ti.get('long'):
