@@ -28,10 +28,10 @@ Partial Class factura_rapida
         Session("Action") = "/garretec/facturacion/factura_rapida.aspx?algo=0"
 
         If Request("Bandera") = "1" Then ' ---Cuando venga de otra Pagina
-            Dim obj_obj As New AccesoGarretec
-            obj_obj.ValidarUsuarioGARRETEC(Application("Conexion"), Request("CSobreNombre"), Request("CClave"), Request("NumEs"))
-            Session("Usuario_GARRETEC") = obj_obj.NumUsuarioGARRETEC
-            Session("SobreNombre") = obj_obj.SobreNombre
+            Dim Acceso As New AccesoGarretec
+            Acceso.ValidarUsuarioGARRETEC(Application("Conexion"), Request("CSobreNombre"), Request("CClave"), Request("NumEs"))
+            Session("Usuario_GARRETEC") = Acceso.NumUsuarioGARRETEC
+            Session("SobreNombre") = Acceso.SobreNombre
             Session("NumEs") = Request("NumEs")
 
             LUsuario.Text = Session("SobreNombre")
@@ -239,12 +239,12 @@ Partial Class factura_rapida
                 CNumDepto.DataSource = DS.Tables("TDeptos").DefaultView
                 CNumDepto.DataBind()
 
-                Dim LActionro As ListItem = New ListItem
+                Dim ItemSeleccionar As ListItem = New ListItem
 
-                LActionro.Text = "Seleccionar Depto"
-                LActionro.Value = "0"
+                ItemSeleccionar.Text = "Seleccionar Depto"
+                ItemSeleccionar.Value = "0"
 
-                CNumDepto.Items.Insert(0, LActionro)
+                CNumDepto.Items.Insert(0, ItemSeleccionar)
             Catch
             End Try
 
@@ -287,7 +287,7 @@ Partial Class factura_rapida
         Dim MensajeWS As String
         Dim AnoMesEnCurso As String
         Dim DirLocalPDF As String
-        Dim Magnitud As Integer
+        Dim TipoFacturacion As Integer
         Dim swFacturaElectronica As Boolean
 
         Dim DRCarga As SqlDataReader = Nothing
@@ -372,17 +372,17 @@ Partial Class factura_rapida
 
             If ChkComentarios.Checked = False Then
                 If DatosFactura.Items(Renglon).Cells(6).Text = "1" Then
-                    AmbasFacturas &= FormatNumber(StrProducto, -1).ToString & " Litros de " & Trim(Producto) & " (" & FormatNumber((CDbl(ArtFactPrecio) * (1 + CDbl(CIVA.Text) / 100)), 4) & ") "
+                    AmbasFacturas &= FormatNumber(StrProducto, -1) & " Litros de " & Trim(Producto) & " (" & FormatNumber((CDbl(ArtFactPrecio) * (1 + CDbl(CIVA.Text) / 100)), 4) & ") "
                 Else
-                    AmbasFacturas &= FormatNumber(StrProducto, -1).ToString & " " & Trim(Producto) & " (" & FormatNumber((CDbl(ArtFactPrecio) * (1 + CDbl(CIVA.Text) / 100)), 4) & ") "
+                    AmbasFacturas &= FormatNumber(StrProducto, -1) & " " & Trim(Producto) & " (" & FormatNumber((CDbl(ArtFactPrecio) * (1 + CDbl(CIVA.Text) / 100)), 4) & ") "
                 End If
 
                 Try
                     SQLStmt = "Insert Into TArticulosFactura (NumFactura, NumSerie, Volumen, Descripcion, " _
                     & "Precio, Monto, IEPS, TotalIEPS, TotalIVA) " _
                     & "Values (@NumFactura, @NumSerie" _
-                    & "," & StrProducto.ToString & ",@Descripcion," _
-                    & ArtFactPrecio & "," & ArtFactIeps.ToString & ", " & ArtFactIEPSTotal.ToString & ", " & ArtFactIVATotal.ToString & ", " & ArtFactIVA.ToString & ")"
+                    & "," & StrProducto & ",@Descripcion," _
+                    & ArtFactPrecio & "," & ArtFactIeps & ", " & ArtFactIEPSTotal.ToString & ", " & ArtFactIVATotal.ToString & ", " & ArtFactIVA.ToString & ")"
 
                     SQLComm.CommandText = SQLStmt
                     SQLComm.Parameters.Clear()
@@ -423,8 +423,8 @@ Partial Class factura_rapida
             SQLStmt = "Insert Into TMovs (NumEs, NumEmpresa, NumUsuario, TipoMov, Fecha, Descripcion, SaldoAnt, Saldo, Monto, Producto, Volumen, NumFactura, NumSerie, PRECIO) " _
             & "Values(@NumEs,@NumEmpresa," & Session("Usuario_GARRETEC").ToString & " ," & TipoMov & ",GetDate(),'Venta Xostrador " _
             & Credito & "'," & Saldo2.ToString & "," & Saldo.ToString & "," & _
-            Replace(FormatNumber(ArtFactIeps, -1), ",", "").ToString & "," & DatosFactura.Items(Renglon).Cells(5).Text & "," & _
-            StrProducto.ToString & ",@NumFactura,@NumSerie, " & _
+            Replace(FormatNumber(ArtFactIeps, -1), ",", "") & "," & DatosFactura.Items(Renglon).Cells(5).Text & "," & _
+            StrProducto & ",@NumFactura,@NumSerie, " & _
             ArtFactPrecio & ")"
 
             Try
@@ -517,9 +517,9 @@ Partial Class factura_rapida
 
         AnoMesEnCurso = String.Format("{0}{1}", CDate(CFechaEmision.Text).Year.ToString(), CDate(CFechaEmision.Text).Month.ToString.PadLeft(2, "0"))
 
-        Magnitud = controlFacturacionElectronica.DameValor()
+        TipoFacturacion = controlFacturacionElectronica.DameValor()
 
-        If Magnitud = 2 Then
+        If TipoFacturacion = 2 Then
             swFacturaElectronica = True
         Else
             swFacturaElectronica = False
@@ -553,7 +553,7 @@ Partial Class factura_rapida
         End Try
         DbConn.Close()
 
-        If Magnitud = 3 Then
+        If TipoFacturacion = 3 Then
             NameFile = ""
         End If
 
@@ -632,42 +632,42 @@ Partial Class factura_rapida
             Str = Split(Trim(CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Value.ToString), "#")
             Dim CodProducto As Integer = Str(0)
 
-            Dim PrecioLt As Integer
-            Dim Tipo As String
+            Dim TipoProducto As Integer
+            Dim Descripcion As String
             Dim Cantidad As Double
             Dim Cantidad2 As Double
             Dim PrecioFact As Double
             Dim PrecioReal As Double
             Dim ProCodigo As Integer
-            Dim ProDesert As Integer
+            Dim FolioVales As Integer
             Dim Ieps As Double
 
             For Cont = 0 To CPrecioFact.Items.Count - 1
 
                 If CPrecioFact.Items(Cont).Cells(0).Text = CodProducto Then
-                    PrecioLt = CPrecioFact.Items(Cont).Cells(2).Text
+                    TipoProducto = CPrecioFact.Items(Cont).Cells(2).Text
                     PrecioFact = CPrecioFact.Items(Cont).Cells(3).Text
                     PrecioReal = CPrecioFact.Items(Cont).Cells(3).Text
                     ProCodigo = CPrecioFact.Items(Cont).Cells(0).Text
-                    ProDesert = CPrecioFact.Items(Cont).Cells(4).Text
+                    FolioVales = CPrecioFact.Items(Cont).Cells(4).Text
                     Ieps = CPrecioFact.Items(Cont).Cells(5).Text
                 End If
             Next
 
-            If PrecioLt = 1 Then
+            If TipoProducto = 1 Then
                 Cantidad2 = CDbl(FormatNumber((CDbl(CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text) / PrecioFact), 2))
                 Cantidad = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text
-                Tipo = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text
+                Descripcion = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text
                 CVales.Text = "0,1"
-            ElseIf PrecioLt = 0 Then
+            ElseIf TipoProducto = 0 Then
                 Cantidad2 = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text
                 Cantidad = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text * PrecioFact
-                Tipo = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text
+                Descripcion = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text
                 CVales.Text = "0,1"
-            ElseIf PrecioLt = 2 Then
+            ElseIf TipoProducto = 2 Then
                 Cantidad2 = CDbl(FormatNumber((CDbl(CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text) / PrecioFact), 2))
                 Cantidad = CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CCantidad"), TextBox).Text
-                Tipo = Trim((CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text)) & " (" & ProDesert.ToString & "-" & (ProDesert + Cantidad2 - 1).ToString & ")"
+                Descripcion = Trim((CType(DatosFactura.Items(DatosFactura.Items.Count - 1).FindControl("CProducto"), DropDownList).SelectedItem.Text)) & " (" & FolioVales.ToString & "-" & (FolioVales + Cantidad2 - 1).ToString & ")"
                 CVales.Text = "2"
                 If Matematicas.Entero(Cantidad2) = False Then
                     Mensaje.ShowMessage("Cantidad incorrecta de vales, el monto no coincide con una cantidad de vales")
@@ -696,11 +696,11 @@ Partial Class factura_rapida
             Dim totalIVALinea As Double = (Cantidad - importeIEPSLinea) / (1 + CDbl(CIVA.Text) / 100) * (CDbl(CIVA.Text) / 100)
 
             dr(0) = Cantidad2
-            dr(1) = Tipo
+            dr(1) = Descripcion
             dr(2) = FormatCurrency(PrecioFact, 4)
             dr(3) = FormatCurrency((((Cantidad - importeIEPSLinea) / (1 + CDbl(CIVA.Text) / 100)) + importeIEPSLinea), -1)
             dr(4) = ProCodigo
-            dr(5) = PrecioLt
+            dr(5) = TipoProducto
             dr(6) = Cantidad
             dr(7) = Ieps
             dr(8) = importeIEPSLinea
@@ -908,7 +908,7 @@ Renglon:
         CambioTipoPago()
     End Sub
     Protected Sub CambioTipoPago()
-        Dim Caso As String = CTipoPago.SelectedItem.Text.ToString.Trim.ToUpper
+        Dim Caso As String = CTipoPago.SelectedItem.Text.Trim.ToUpper
 
         Select Case Caso
             Case Is = "EFECTIVO"
