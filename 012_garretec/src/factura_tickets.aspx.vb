@@ -33,7 +33,7 @@ Public Class factura_tickets
         Dim Dr As SqlDataReader
         Dim SqlStr As String
         Dim Conx As String
-        Const ventaspos As Integer = 123
+        Const OpcionFechaEmision As Integer = 123
 
         If Request("Bandera") = "1" Then
             Dim Ac As New AccesoGarretec
@@ -49,8 +49,8 @@ Public Class factura_tickets
         LUsuario.Text = Session("SobreNombre")
 
         ' Validar que el programa (sub-aplicación) le toque a este usuario
-        Dim distintos As New AccesoGarretec
-        Select Case distintos.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), 75)
+        Dim Acceso As New AccesoGarretec
+        Select Case Acceso.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), 75)
             ' Facturacion consolidada
             Case 0 : Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + QuitarCambioDeLinea(Err.Description, ""))
             Case -1
@@ -61,7 +61,7 @@ Public Class factura_tickets
             Case 1
         End Select
 
-        Select Case distintos.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), ventaspos)
+        Select Case Acceso.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), OpcionFechaEmision)
             Case 0
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + QuitarCambioDeLinea(Err.Description, ""))
             Case -1
@@ -453,9 +453,9 @@ Public Class factura_tickets
             If Not ChkComentarios.Checked Then 'Si no hay comentarios entonces toca segun el articulo
 
                 SqlStr = "Insert Into TArticulosFactura (NumFactura, NumSerie, Volumen, Descripcion, Precio, Monto, IEPS, TotalIEPS, TotalIVA) " & _
-                    "Values (@NumFactura, @NumSerie," & Volumen.ToString & ",@Descripcion," & Precio.ToString & "," & Monto.ToString & ", " & IEPS.ToString & ", " & TotalIEPS.ToString & ", " & TotalIVA.ToString & ")"
+                    "Values (@NumFactura, @NumSerie," & Volumen & ",@Descripcion," & Precio & "," & Monto & ", " & IEPS.ToString & ", " & TotalIEPS.ToString & ", " & TotalIVA.ToString & ")"
 
-                TipoFactura = TipoFactura & FormatNumber(Volumen).ToString & " Litros de " & Trim(Descripcion) & " (" & FormatCurrency(Precio) & ") "
+                TipoFactura = TipoFactura & FormatNumber(Volumen) & " Litros de " & Trim(Descripcion) & " (" & FormatCurrency(Precio) & ") "
 
 
                 Try
@@ -918,7 +918,7 @@ Public Class factura_tickets
     Protected Sub CambioTipoPago()
         Dim TipoPago As String
 
-        TipoPago = CTipoPago.SelectedItem.Text.ToString.Trim.ToUpper
+        TipoPago = CTipoPago.SelectedItem.Text.Trim.ToUpper
 
         If TipoPago = "EFECTIVO" Then
             lblNumCtaPago.Visible = False
