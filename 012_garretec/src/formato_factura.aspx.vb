@@ -40,11 +40,11 @@ Partial Class formato_factura
         End If
 
         Me.LUsuario.Text = CStr(Session("SobreNombre"))
-        Dim Sit As New AccesoGarretec
+        Dim Acceso As New AccesoGarretec
 
         ' Permission 91 is checked here. 0 goes to the error page with the database details, -1
         ' goes back with a denial message, and 1 continues.
-        Select Case (Sit.Permiso(Application("Conexion"), CInt(Session("Usuario_GARRETEC")), 91))
+        Select Case (Acceso.Permiso(Application("Conexion"), CInt(Session("Usuario_GARRETEC")), 91))
             Case 0
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
             Case -1
