@@ -26,10 +26,10 @@ Public Class estacion_trabajo
         Session("Action") = "/garretec/gasolinera/estacionestrabajo/estacion_trabajo.aspx?algo=0"
         If Request("Bandera") = "1" Then
             'Loguear el Usuario
-            Dim lG As New AccesoGarretec
-            lG.ValidarUsuarioGARRETEC(Application("Conexion"), Request("CSobreNombre"), Request("CClave"), Request("NumEs"))
-            Session("Usuario_GARRETEC") = lG.NumUsuarioGARRETEC
-            Session("SobreNombre") = lG.SobreNombre
+            Dim Acceso As New AccesoGarretec
+            Acceso.ValidarUsuarioGARRETEC(Application("Conexion"), Request("CSobreNombre"), Request("CClave"), Request("NumEs"))
+            Session("Usuario_GARRETEC") = Acceso.NumUsuarioGARRETEC
+            Session("SobreNombre") = Acceso.SobreNombre
             Session("NumEs") = Request("NumEs")
             LUsuario.Text = Session("SobreNombre")
         End If
