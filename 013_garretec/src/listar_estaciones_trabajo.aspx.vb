@@ -173,12 +173,12 @@ Public Class listar_estaciones_trabajo
             Sql = "Delete From TEstacionesTrabajo Where NumEstacionTrabajo = @NumEstacionTrabajo and NumEs = @NumEs"
             comm.CommandText = Sql
             comm.Parameters.Clear()
-            comm.Parameters.AddWithValue("@NumEstacionTrabajo", Key.ToString())
+            comm.Parameters.AddWithValue("@NumEstacionTrabajo", Key)
             comm.Parameters.AddWithValue("@NumEs", CNumEs.Text)
             comm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
-            Response.Redirect(Application("PaginaError") & "?back=-2&err=200&ref=" & Key.ToString())
+            Response.Redirect(Application("PaginaError") & "?back=-2&err=200&ref=" & Key)
         End Try
         Try
             ' Grabando bitacora
@@ -190,7 +190,7 @@ Public Class listar_estaciones_trabajo
             ' "Usuario_GARRETEC".
             comm.Parameters.AddWithValue("@NumUsuarioGarretec", Session("Usuario_Garretec").ToString())
             comm.Parameters.AddWithValue("@NumEs", CNumEs.Text)
-            comm.Parameters.AddWithValue("@NumEstacionTrabajo", Key.ToString())
+            comm.Parameters.AddWithValue("@NumEstacionTrabajo", Key)
             comm.ExecuteNonQuery()
         Catch
             ' Rolling back here also undoes the delete above.
@@ -203,7 +203,7 @@ Public Class listar_estaciones_trabajo
             Tran.Commit()
         Catch
             Tran.Rollback()
-            Response.Redirect(Application("PaginaError") & "?back=-2&err=220&ref=" & Key.ToString() & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, Sql))
+            Response.Redirect(Application("PaginaError") & "?back=-2&err=220&ref=" & Key & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, Sql))
         Finally
             Con.Close()
         End Try
