@@ -68,8 +68,8 @@ Public Class reporte_personalizado
         Dim CS As String = Application("Conexion")
         Dim Procedimiento As String
         Dim Tipo As String
-        Dim RHC_ As New ArrayList
-        Dim DT_ As New ArrayList
+        Dim ColumnasFormato As New ArrayList
+        Dim FormatosFecha As New ArrayList
         Dim I As Integer
         Dim J As Integer
 
@@ -144,10 +144,10 @@ Public Class reporte_personalizado
             Cmd.CommandText = SQL
             Dr = Cmd.ExecuteReader()
             While Dr.Read
-                ' RHC_ and DT_ are filled together, so index J refers to the same column in both
-                ' lists.
-                RHC_.Add(Dr("OrdenColumna"))
-                DT_.Add(Trim(Dr("FormatoDateTime")))
+                ' ColumnasFormato and FormatosFecha are filled together, so index J refers to the same
+                ' column in both lists.
+                ColumnasFormato.Add(Dr("OrdenColumna"))
+                FormatosFecha.Add(Trim(Dr("FormatoDateTime")))
             End While
             Dr.Close()
         Catch
@@ -220,12 +220,12 @@ Public Class reporte_personalizado
             Datos.DataBind()
 
             For I = 0 To Datos.Items.Count - 1
-                For J = 0 To RHC_.Count - 1
+                For J = 0 To ColumnasFormato.Count - 1
                     ' Only columns with a format string are changed. The cell text is parsed with
                     ' CDate in the current culture and written back with that format, e.g.
                     ' "dd/MM/yyyy".
-                    If DT_(J) <> "" Then
-                        Datos.Items(I).Cells(RHC_(J)).Text = CDate(Datos.Items(I).Cells(RHC_(J)).Text).ToString(DT_(J))
+                    If FormatosFecha(J) <> "" Then
+                        Datos.Items(I).Cells(ColumnasFormato(J)).Text = CDate(Datos.Items(I).Cells(ColumnasFormato(J)).Text).ToString(FormatosFecha(J))
                     End If
                 Next
             Next
