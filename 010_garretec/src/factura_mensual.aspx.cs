@@ -169,7 +169,7 @@ namespace garretec
             string newValue = "";
             string FechaFin = "";
             SqlDataReader reader = null;
-            string str4 = "";
+            string Sql = "";
             string connectionString = Conversions.ToString(this.Application["Conexion"]);
             // The start time is dropped here, so the length check on CHoraInicial changes nothing.
             if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(Strings.Len(RuntimeHelpers.GetObjectValue(this.CHoraInicial.Text)), 4, false)))
@@ -211,8 +211,8 @@ namespace garretec
                 // "Set DateFormat dmy" makes the server read the date strings as day/month/year,
                 // so the short-date text from the boxes must be in that order. The dates are
                 // passed as strings, not as DateTime values.
-                str4 = "Set DateFormat dmy Exec dbo.DameFacturaMensual2 @FechaInicial, @FechaFinal, @Producto";
-                command.CommandText = str4;
+                Sql = "Set DateFormat dmy Exec dbo.DameFacturaMensual2 @FechaInicial, @FechaFinal, @Producto";
+                command.CommandText = Sql;
                 // Each method builds a new command, so parameter names never clash between
                 // searches.
                 command.Parameters.AddWithValue("@FechaInicial", newValue);
@@ -249,7 +249,7 @@ namespace garretec
             string newValue = "";
             string FechaFin = "";
             SqlDataReader reader = null;
-            string str4 = "";
+            string Sql = "";
             string connectionString = Conversions.ToString(this.Application["Conexion"]);
             if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(Strings.Len(RuntimeHelpers.GetObjectValue(this.CHoraInicial.Text)), 4, false)))
             {
@@ -281,8 +281,8 @@ namespace garretec
             }
             try
             {
-                str4 = "Set DateFormat dmy Exec dbo.DameFacturaMensual @FechaInicial, @FechaFinal, @Producto";
-                command.CommandText = str4;
+                Sql = "Set DateFormat dmy Exec dbo.DameFacturaMensual @FechaInicial, @FechaFinal, @Producto";
+                command.CommandText = Sql;
                 command.Parameters.AddWithValue("@FechaInicial", newValue);
                 command.Parameters.AddWithValue("@FechaFinal", FechaFin);
                 command.Parameters.AddWithValue("@Producto", this.CProducto.SelectedItem.Value.ToString());
@@ -321,7 +321,7 @@ namespace garretec
             SqlDataReader reader = null;
             string str = "";
             string connectionString = Conversions.ToString(this.Application["Conexion"]);
-            double num4 = 0.0;
+            double MontoTiposVenta = 0.0;
             if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(Strings.Len(RuntimeHelpers.GetObjectValue(this.CHoraInicial.Text)), 4, false)))
             {
                 newValue = this.CFechaInicial.Text + " " + Strings.Left(this.CHoraInicial.Text, 2) + ":" + Strings.Right(this.CHoraInicial.Text, 2);
@@ -371,24 +371,24 @@ namespace garretec
                     if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(leftObject, "6", false)))
                     {
                         this.LVentasJarreo.Text = Strings.FormatNumber(RuntimeHelpers.GetObjectValue(reader["Monto"]), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault);
-                        // num4 adds up the amounts of types 6, 7 and 8 only. If a type repeats
-                        // over several rows, its label shows the last row, but every row is added
-                        // to the sum.
-                        num4 = Conversions.ToDouble(Operators.AddObject((double)num4, reader["Monto"]));
+                        // MontoTiposVenta adds up the amounts of types 6, 7 and 8 only. If a type
+                        // repeats over several rows, its label shows the last row, but every row is
+                        // added to the sum.
+                        MontoTiposVenta = Conversions.ToDouble(Operators.AddObject(MontoTiposVenta, reader["Monto"]));
                     }
                     else if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(leftObject, "7", false)))
                     {
                         this.LVentasAutoJarreo.Text = Strings.FormatNumber(RuntimeHelpers.GetObjectValue(reader["Monto"]), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault);
-                        num4 = Conversions.ToDouble(Operators.AddObject((double)num4, reader["Monto"]));
+                        MontoTiposVenta = Conversions.ToDouble(Operators.AddObject(MontoTiposVenta, reader["Monto"]));
                     }
                     else if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(leftObject, "8", false)))
                     {
                         this.LVentasConsignacion.Text = Strings.FormatNumber(RuntimeHelpers.GetObjectValue(reader["Monto"]), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault);
-                        num4 = Conversions.ToDouble(Operators.AddObject((double)num4, reader["Monto"]));
+                        MontoTiposVenta = Conversions.ToDouble(Operators.AddObject(MontoTiposVenta, reader["Monto"]));
                     }
                 }
                 // This sum goes into LVentasTipoVenta, which the suggested-amount step subtracts.
-                this.LVentasTipoVenta.Text = Strings.FormatNumber((double)num4, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault);
+                this.LVentasTipoVenta.Text = Strings.FormatNumber(MontoTiposVenta, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault);
             }
             catch (Exception exception2)
             {
