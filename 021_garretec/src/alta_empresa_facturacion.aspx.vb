@@ -149,7 +149,7 @@ Partial Class alta_empresa_facturacion
         Dim Comando As New SqlCommand
         Dim Cadena As String = ""
         Dim StrConexion As String = Application("Conexion")
-        Dim FalsoEmp As String
+        Dim NumEmpresaExistente As String
 
         'Unir el RFC
 
@@ -184,24 +184,24 @@ Partial Class alta_empresa_facturacion
         ' Si la razon social del usuario es numero quiere decir que en la comparación razon social = razonsocial del usuario,
         ' entonces si existe esa razon social
         If IsNumeric(Dr.Item("RazonSocial")) Then
-            FalsoEmp = Dr.Item("Razonsocial")
+            NumEmpresaExistente = Dr.Item("Razonsocial")
             Dr.Close()
             Conexion.Close()
             ' Response.Redirect ends the request, so nothing is inserted once a duplicate is
             ' found.
-            Response.Redirect(Application("PaginaError") + "?back=-1&err=1&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=1&ref=" + NumEmpresaExistente + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
         End If
         If IsNumeric(Dr.Item("Siglas")) Then
-            FalsoEmp = Dr.Item("Siglas")
+            NumEmpresaExistente = Dr.Item("Siglas")
             Dr.Close()
             Conexion.Close()
-            Response.Redirect(Application("PaginaError") + "?back=-1&err=2&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=2&ref=" + NumEmpresaExistente + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
         End If
         If IsNumeric(Dr.Item("RFC")) Then
-            FalsoEmp = Dr.Item("RFC")
+            NumEmpresaExistente = Dr.Item("RFC")
             Dr.Close()
             Conexion.Close()
-            Response.Redirect(Application("PaginaError") + "?back=-1&err=3&ref=" + FalsoEmp + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=3&ref=" + NumEmpresaExistente + "&error=" + QuitarCambioDeLinea(Err.Description, Cadena))
         End If
 
         Dr.Close()
