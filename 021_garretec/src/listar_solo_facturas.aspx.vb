@@ -250,9 +250,9 @@ Partial Class listar_solo_facturas
         End Try
 
         Try
-            Dim Command As New SqlDataAdapter(Sql, Connection)
+            Dim Adaptador As New SqlDataAdapter(Sql, Connection)
             dsPageData = New DataSet()
-            Command.Fill(dsPageData, "TFacturas")
+            Adaptador.Fill(dsPageData, "TFacturas")
 
             DatosFacturas.DataSource = dsPageData.Tables("TFacturas").DefaultView
             Try
