@@ -883,7 +883,7 @@ namespace garretec {
 			try {
 				consultaSQLrespaldo = "Delete From TProductos Where Producto = @Producto";
 				commandSQL.CommandText = consultaSQLrespaldo;
-				commandSQL.Parameters.AddWithValue("@Producto", CProducto.Text.ToString());
+				commandSQL.Parameters.AddWithValue("@Producto", CProducto.Text);
 				commandSQL.ExecuteNonQuery();
 			} catch (System.Exception exc) {
 				ProjectData.SetProjectError(exc);
@@ -897,7 +897,7 @@ namespace garretec {
 				commandSQL.CommandText = consultaSQLrespaldo;
 				commandSQL.Parameters.Clear();
 				commandSQL.Parameters.AddWithValue("@Usuario", Session["Usuario_Garretec"].ToString());
-				commandSQL.Parameters.AddWithValue("@Producto", CProducto.Text.ToString());
+				commandSQL.Parameters.AddWithValue("@Producto", CProducto.Text);
 				commandSQL.ExecuteNonQuery();
 			} catch (System.Exception exc) {
 				ProjectData.SetProjectError(exc);
