@@ -904,14 +904,14 @@ Partial Class reporte_dispensarios
         'Fin de SelectD
 
         Dim dataset As DataSet
-        Dim Datatable As SqlDataAdapter
+        Dim Adaptador As SqlDataAdapter
 
         If Not Cadena = "" Then
 
             Try
-                Datatable = New SqlDataAdapter(Cadena, Conn)
+                Adaptador = New SqlDataAdapter(Cadena, Conn)
                 dataset = New DataSet
-                Datatable.Fill(dataset, "TABLA")
+                Adaptador.Fill(dataset, "TABLA")
                 Datos.DataSource = dataset.Tables("TABLA").DefaultView
                 Datos.DataBind()
             Catch
@@ -924,10 +924,10 @@ Partial Class reporte_dispensarios
         If Not Instruccion = "" Then
 
             Try
-                Datatable.SelectCommand.CommandText = Instruccion
+                Adaptador.SelectCommand.CommandText = Instruccion
                 dataset = New DataSet
 
-                Datatable.Fill(dataset, "TABLA2")
+                Adaptador.Fill(dataset, "TABLA2")
                 Totales.DataSource = dataset.Tables("TABLA2").DefaultView
                 Totales.DataBind()
             Catch
@@ -1083,10 +1083,10 @@ Partial Class reporte_dispensarios
             End Select
 
             Try
-                Datatable.SelectCommand.CommandText = Instruccion
+                Adaptador.SelectCommand.CommandText = Instruccion
                 dataset = New DataSet
 
-                Datatable.Fill(dataset, "TABLA2")
+                Adaptador.Fill(dataset, "TABLA2")
                 Totales.DataSource = dataset.Tables("TABLA2").DefaultView
                 Totales.DataBind()
             Catch
@@ -1503,9 +1503,7 @@ Partial Class reporte_dispensarios
         Dim TableT As DataTable
         Dim Archivo As StreamReader
         Dim historial As New ArrayList
-        Dim dataview As DataView
         Dim i As Integer
-        Dim Resultado As System.Collections.ICollection
 
         TableT = New DataTable
 
@@ -1577,10 +1575,7 @@ Partial Class reporte_dispensarios
             Archivo.Close()
 
         Next
-        dataview = New DataView(TableT)
-
-        Resultado = dataview
-        Return Resultado
+        Return New DataView(TableT)
 
     End Function
 
@@ -1592,9 +1587,7 @@ Partial Class reporte_dispensarios
         Dim TableT As DataTable
         Dim Archivo As StreamReader
         Dim historial As New ArrayList
-        Dim dataview As DataView
         Dim i As Integer
-        Dim Resultado As System.Collections.ICollection
 
         TableT = New DataTable
 
@@ -1655,10 +1648,7 @@ Partial Class reporte_dispensarios
             Archivo.Close()
 
         Next
-        dataview = New DataView(TableT)
-
-        Resultado = dataview
-        Return Resultado
+        Return New DataView(TableT)
 
     End Function
 
@@ -1743,12 +1733,10 @@ Partial Class reporte_dispensarios
 
     Protected Function ObtenerFecha(ByVal FileName As String) As String
         Dim Pos As Integer
-        Dim Fecha As String
 
         Pos = InStr(FileName, ".")
 
-        Fecha = Mid(FileName, Pos - 8, 8)
-        Return Fecha
+        Return Mid(FileName, Pos - 8, 8)
     End Function
 
     Protected Function TotalesArchivos() As System.Collections.ICollection
@@ -1793,11 +1781,7 @@ Partial Class reporte_dispensarios
         rowT(4) = "1"
         rowT(5) = "1"
         TableT.Rows.Add(rowT)
-        Dim dataview As DataView
-        dataview = New DataView(TableT)
-        Dim Resultado As System.Collections.ICollection
-        Resultado = dataview
-        Return Resultado
+        Return New DataView(TableT)
     End Function
 
     Protected Function ResumenVentas(ByVal FechaInicial As String, ByVal FechaFinal As String) As System.Collections.ICollection
@@ -1807,8 +1791,6 @@ Partial Class reporte_dispensarios
         Dim Resultado As SqlDataReader = Nothing
         Dim rowT As DataRow
         Dim TableT As DataTable
-        Dim dataview As DataView
-        Dim Resultado2 As System.Collections.ICollection
 
         Dim Cadena As String = ""
 
@@ -1878,9 +1860,7 @@ Partial Class reporte_dispensarios
         End Try
 
         Conn.Close()
-        dataview = New DataView(TableT)
-        Resultado2 = dataview
-        Return Resultado2
+        Return New DataView(TableT)
 
     End Function
 
