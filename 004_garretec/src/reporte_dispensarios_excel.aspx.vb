@@ -719,7 +719,7 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA VENTA EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(2).Text = FormatCurrency(CStr(Datos.Items(i).Cells(2).Text), 2)
+                        Datos.Items(i).Cells(2).Text = FormatCurrency(Datos.Items(i).Cells(2).Text, 2)
                     Next
                 End If
                 'Miramos a ver si hubo recepciones en ese Periodo
@@ -739,8 +739,8 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA EXISTENCIA EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(0).Text = FechaHora(CStr(Datos.Items(i).Cells(0).Text))
-                        Datos.Items(i).Cells(1).Text = FechaHora(CStr(Datos.Items(i).Cells(1).Text))
+                        Datos.Items(i).Cells(0).Text = FechaHora(Datos.Items(i).Cells(0).Text)
+                        Datos.Items(i).Cells(1).Text = FechaHora(Datos.Items(i).Cells(1).Text)
                     Next
                     ' For report 1 the period shown is replaced with the first row's own start and
                     ' end.
@@ -756,16 +756,16 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA RECEPCION EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1 'Arreglamos el Formato de la Fecha
-                        Datos.Items(i).Cells(6).Text = FechaHora(CStr(Datos.Items(i).Cells(6).Text))
+                        Datos.Items(i).Cells(6).Text = FechaHora(Datos.Items(i).Cells(6).Text)
                         ' Fecha Documento and Fecha Registro keep their raw text when FechaHora
                         ' fails on them.
                         Try
-                            Datos.Items(i).Cells(7).Text = FechaHora(CStr(Datos.Items(i).Cells(7).Text))
+                            Datos.Items(i).Cells(7).Text = FechaHora(Datos.Items(i).Cells(7).Text)
                         Catch
 
                         End Try
                         Try
-                            Datos.Items(i).Cells(8).Text = FechaHora(CStr(Datos.Items(i).Cells(8).Text))
+                            Datos.Items(i).Cells(8).Text = FechaHora(Datos.Items(i).Cells(8).Text)
                         Catch
 
                         End Try
@@ -789,7 +789,7 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA EXISTENCIA EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(7).Text = FechaHora(CStr(Datos.Items(i).Cells(7).Text))
+                        Datos.Items(i).Cells(7).Text = FechaHora(Datos.Items(i).Cells(7).Text)
                     Next
                 End If
 
@@ -810,8 +810,8 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA VENTA EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(1).Text = FechaHora(CStr(Datos.Items(i).Cells(1).Text))
-                        Datos.Items(i).Cells(7).Text = FormatCurrency(CStr(Datos.Items(i).Cells(7).Text), 2)
+                        Datos.Items(i).Cells(1).Text = FechaHora(Datos.Items(i).Cells(1).Text)
+                        Datos.Items(i).Cells(7).Text = FormatCurrency(Datos.Items(i).Cells(7).Text, 2)
                     Next
                 End If
 
@@ -838,9 +838,9 @@ Partial Class reporte_dispensarios_excel
                 Else
                     For i = 0 To Datos.Items.Count - 1
                         ' Cells(10) is Fecha, the last column of report 6's select.
-                        Datos.Items(i).Cells(10).Text = FechaHora(CStr(Datos.Items(i).Cells(10).Text))
+                        Datos.Items(i).Cells(10).Text = FechaHora(Datos.Items(i).Cells(10).Text)
                         'cells(2) es la columna de Monto
-                        Datos.Items(i).Cells(2).Text = FormatCurrency(CStr(Datos.Items(i).Cells(2).Text), 2)
+                        Datos.Items(i).Cells(2).Text = FormatCurrency(Datos.Items(i).Cells(2).Text, 2)
                     Next
                 End If
 
@@ -895,9 +895,9 @@ Partial Class reporte_dispensarios_excel
                     LArriba.Text = "NO SE ENCONTRO NINGUNA FACTURA EN ESE PERIODO"
                 Else
                     For i = 0 To Datos.Items.Count - 1
-                        Datos.Items(i).Cells(5).Text = FormatCurrency(CStr(Datos.Items(i).Cells(5).Text), 2)
-                        Datos.Items(i).Cells(6).Text = FormatCurrency(CStr(Datos.Items(i).Cells(6).Text), 2)
-                        Datos.Items(i).Cells(7).Text = FormatCurrency(CStr(Datos.Items(i).Cells(7).Text), 2)
+                        Datos.Items(i).Cells(5).Text = FormatCurrency(Datos.Items(i).Cells(5).Text, 2)
+                        Datos.Items(i).Cells(6).Text = FormatCurrency(Datos.Items(i).Cells(6).Text, 2)
+                        Datos.Items(i).Cells(7).Text = FormatCurrency(Datos.Items(i).Cells(7).Text, 2)
                     Next
                 End If
 
@@ -923,9 +923,9 @@ Partial Class reporte_dispensarios_excel
                         Faltantes = Faltantes + CDbl(Datos.Items(i).Cells(5).Text)
                         Sobrantes = Sobrantes + CDbl(Datos.Items(i).Cells(6).Text)
                         Volumen = Volumen + CDbl(Datos.Items(i).Cells(7).Text)
-                        Datos.Items(i).Cells(5).Text = FormatCurrency(CStr(Datos.Items(i).Cells(5).Text), 2)
-                        Datos.Items(i).Cells(6).Text = FormatCurrency(CStr(Datos.Items(i).Cells(6).Text), 2)
-                        Datos.Items(i).Cells(7).Text = FormatCurrency(CStr(Datos.Items(i).Cells(7).Text), 2)
+                        Datos.Items(i).Cells(5).Text = FormatCurrency(Datos.Items(i).Cells(5).Text, 2)
+                        Datos.Items(i).Cells(6).Text = FormatCurrency(Datos.Items(i).Cells(6).Text, 2)
+                        Datos.Items(i).Cells(7).Text = FormatCurrency(Datos.Items(i).Cells(7).Text, 2)
                     Next
                 End If
         End Select
@@ -1265,13 +1265,9 @@ Partial Class reporte_dispensarios_excel
     ''' </summary>
     Protected Function ObtenerFecha(ByVal FileName As String) As String
         Dim PosInicial As Integer
-        Dim FechaTemp, Resultado As String
 
         PosInicial = InStr(FileName, ".")
-        FechaTemp = Mid(FileName, PosInicial - 8, 8)
-        Resultado = FechaTemp
-
-        Return Resultado
+        Return Mid(FileName, PosInicial - 8, 8)
 
     End Function
 
@@ -1339,11 +1335,9 @@ Partial Class reporte_dispensarios_excel
         Dim sql1 As String
         Dim reader As SqlDataReader = Nothing
         Dim DBase As String
-        Dim Lista As ICollection
 
         sql1 = ""
         DBase = Application.Item("Conexion")
-        Dim myView As DataView
         Dim myTable As DataTable
         Dim myRow As DataRow
 
@@ -1398,9 +1392,7 @@ Partial Class reporte_dispensarios_excel
         End Try
 
         dc.Close()
-        myView = New DataView(myTable)
-        Lista = myView
-        Return Lista
+        Return New DataView(myTable)
 
     End Function
 
