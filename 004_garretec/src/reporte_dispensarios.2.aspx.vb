@@ -824,15 +824,10 @@ Partial Public Class reporte_dispensarios_op
     ''' before it, Mid gets a start below 1 and raises an error.
     ''' </summary>
     Protected Function ObtenerFecha(ByVal FileName As String) As String
-        Dim Resultado As String
-        Dim FechaArchivo As String
         Dim Posicion1 As Integer
 
         Posicion1 = InStr(FileName, ".", CompareMethod.Binary)
-        FechaArchivo = Mid(FileName, Posicion1 - 8, 8)
-        Resultado = FechaArchivo
-
-        Return Resultado
+        Return Mid(FileName, Posicion1 - 8, 8)
     End Function
 
     ''' <summary>
