@@ -179,8 +179,7 @@ Public Class classReportes
     End Function
 
     Public Function ReporteAlarmaDispensarios(ByVal objReportes As RegReportes) As SqlDataReader
-        Dim dr As SqlDataReader = Nothing
-        Return dr
+        Return Nothing
     End Function
 
     ' Movements of the shift cuts of the period, for the shift-cut totals.
