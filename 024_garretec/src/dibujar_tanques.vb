@@ -16,7 +16,6 @@ Public Module dibujar_tanques
         Dim AnchoTanque, AltoTanque As Integer
         Dim PosTanqueX, PosTanqueY As Integer
         Dim Volumen, VolumenG, VolumenA, VolumenF As Double
-        Dim Retorno As String
         Dim AnchoLetra As Integer = 8
 
 
@@ -141,8 +140,7 @@ Public Module dibujar_tanques
         Pinceles.Dispose()
         graph.Dispose()
         bmp.Dispose()
-        Retorno = "OK"
-        Return Retorno
+        Return "OK"
 
     End Function
 
@@ -152,7 +150,6 @@ Public Module dibujar_tanques
         Dim ObjetoBrush As SolidBrush
         Dim ColorFondo As String
         Dim Pinceles As Pen
-        Dim Retorno As String
 
         Dim Volumen, VolumenG, VolumenA, VolumenF As Double
         Dim AnchoLetra As Integer = 8
@@ -236,8 +233,7 @@ Public Module dibujar_tanques
         Pinceles.Dispose()
         graph.Dispose()
         bmp.Dispose()
-        Retorno = "OK"
-        Return Retorno
+        Return "OK"
     End Function
 
     Public Function BorrarGraficos(ByVal Folder As String) As String
