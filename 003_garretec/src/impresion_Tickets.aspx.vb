@@ -447,12 +447,7 @@ Public Class impresion_tickets
     End Function
 
     Protected Function FormatoNumero(ByVal Numero As Double, ByVal Decimales As Integer) As String
-        Dim Formato As String
-
-        Formato = FormatNumber(Numero, 2)
-        Formato = Replace(Formato, ",", "")
-
-        Return Formato
+        Return Replace(FormatNumber(Numero, 2), ",", "")
     End Function
 
     Private Sub BtnImprimir_Click(sender As Object, e As EventArgs) Handles BtnImprimir.Click
