@@ -166,7 +166,7 @@ Partial Class autoservicio_visual
                     Case "1"
                         StrEstadoPC = "Esperando"
                         If Registro("Prepago") > 0 Then
-                            StrEstadoPC += "<br>PrePago:" & FormatCurrency(Registro("Prepago"), 2).ToString
+                            StrEstadoPC += "<br>PrePago:" & FormatCurrency(Registro("Prepago"), 2)
                         Else
                             StrEstadoPC += "<br>&nbsp;"
                         End If
@@ -174,9 +174,9 @@ Partial Class autoservicio_visual
                         StrEstadoPC = "Despachando<br>&nbsp;"
                     Case "8"
                         If Registro("Prepago") > 0 Then
-                            StrEstadoPC = "Regresar Cambio:<br><font color='#FF0000'>" & FormatCurrency(Registro("Prepago"), 2).ToString & "</font>"
+                            StrEstadoPC = "Regresar Cambio:<br><font color='#FF0000'>" & FormatCurrency(Registro("Prepago"), 2) & "</font>"
                         ElseIf Registro("Prepago") < 0 Then
-                            StrEstadoPC = "SE PASO:<br><font color='#FF0000'>" & FormatCurrency(Registro("Prepago"), 2).ToString & "</font>"
+                            StrEstadoPC = "SE PASO:<br><font color='#FF0000'>" & FormatCurrency(Registro("Prepago"), 2) & "</font>"
                         Else
                             StrEstadoPC = "Fin de Despacho<br>&nbsp;"
                         End If
@@ -357,10 +357,7 @@ Partial Class autoservicio_visual
     End Function
 
     Protected Function FormatoNumero(ByVal Numero As Double, ByVal Decimales As Integer) As String
-        Dim cadena As String
-        cadena = FormatNumber(Numero, 2)
-        cadena = Replace(cadena, ",", "")
-        Return cadena
+        Return Replace(FormatNumber(Numero, 2), ",", "")
     End Function
 
     Protected Function Manguera(ByVal Producto As Integer, ByVal EstadoPC As Integer) As String
