@@ -163,14 +163,14 @@ Public Class listar_dispensarios
             Sql = "Delete From TDispensarios Where NumDispensario = @NumDispensario and NumEs = @NumEs"
             Sqlcommand.CommandText = Sql
             Sqlcommand.Parameters.Clear()
-            Sqlcommand.Parameters.AddWithValue("@NumDispensario", Key.ToString)
+            Sqlcommand.Parameters.AddWithValue("@NumDispensario", Key)
             Sqlcommand.Parameters.AddWithValue("@NumEs", CNumEs.Text)
             Sqlcommand.ExecuteNonQuery()
 
         Catch
             Transaccion.Rollback()
             ' Response.Redirect ends the request, so after a rollback the later steps never run.
-            Response.Redirect(Application("PaginaError") + "?back=-2&err=200&ref=" + Key.ToString)
+            Response.Redirect(Application("PaginaError") + "?back=-2&err=200&ref=" + Key)
         End Try
 
         Try
@@ -179,7 +179,7 @@ Public Class listar_dispensarios
             Sqlcommand.Parameters.Clear()
             Sqlcommand.Parameters.AddWithValue("@NumUsuarioGarretec", Session("Usuario_Garretec").ToString)
             Sqlcommand.Parameters.AddWithValue("@NumEs", CNumEs.Text)
-            Sqlcommand.Parameters.AddWithValue("@NumDispensario", Key.ToString)
+            Sqlcommand.Parameters.AddWithValue("@NumDispensario", Key)
             Sqlcommand.ExecuteNonQuery()
 
         Catch
@@ -191,7 +191,7 @@ Public Class listar_dispensarios
             Transaccion.Commit()
         Catch
             Transaccion.Rollback()
-            Response.Redirect(Application("PaginaError") + "?back=-2&err=220&ref=" + Key.ToString + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
+            Response.Redirect(Application("PaginaError") + "?back=-2&err=220&ref=" + Key + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         Finally
             SQLConexion.Close()
         End Try

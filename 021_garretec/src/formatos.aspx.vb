@@ -194,7 +194,7 @@ Public Class formatos
             strSQL = "Delete TPosFactura Where NumFormatoFactura = @NumFormatoFactura"
             ' This parameter is added once and reused by all three statements, so Cmd.Parameters
             ' must not be cleared between them.
-            Cmd.Parameters.AddWithValue("@NumFormatoFactura", Key.ToString())
+            Cmd.Parameters.AddWithValue("@NumFormatoFactura", Key)
             Cmd.CommandText = strSQL
             Cmd.ExecuteNonQuery()
         Catch
