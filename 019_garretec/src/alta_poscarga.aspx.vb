@@ -219,7 +219,7 @@ Public Class alta_poscarga
             sSql = ("Select ClavePemex From TProductos Where Producto = @Producto")
             cmdIng.CommandText = sSql
             cmdIng.Parameters.Clear()
-            cmdIng.Parameters.AddWithValue("@Producto", CProducto1.SelectedItem.Value.ToString)
+            cmdIng.Parameters.AddWithValue("@Producto", CProducto1.SelectedItem.Value)
             drIng = cmdIng.ExecuteReader
             drIng.Read()
             stsPemex1 = drIng("ClavePemex")
@@ -233,7 +233,7 @@ Public Class alta_poscarga
             sSql = ("Select ClavePemex From TProductos Where Producto = @Producto")
             cmdIng.CommandText = sSql
             cmdIng.Parameters.Clear()
-            cmdIng.Parameters.AddWithValue("@Producto", CProducto2.SelectedItem.Value.ToString)
+            cmdIng.Parameters.AddWithValue("@Producto", CProducto2.SelectedItem.Value)
             drIng = cmdIng.ExecuteReader
             drIng.Read()
             stsPemex2 = drIng("ClavePemex")
@@ -247,7 +247,7 @@ Public Class alta_poscarga
             sSql = ("Select ClavePemex From TProductos Where Producto = @Producto")
             cmdIng.CommandText = sSql
             cmdIng.Parameters.Clear()
-            cmdIng.Parameters.AddWithValue("@Producto", CProducto3.SelectedItem.Value.ToString)
+            cmdIng.Parameters.AddWithValue("@Producto", CProducto3.SelectedItem.Value)
             drIng = cmdIng.ExecuteReader
             drIng.Read()
             stsPemex3 = drIng("ClavePemex")
@@ -270,14 +270,14 @@ Public Class alta_poscarga
             cmdIng.Parameters.AddWithValue("@NumEs", CNumEs.Text)
             cmdIng.Parameters.AddWithValue("@NumPosCarga", CNumPosCarga.Text)
             cmdIng.Parameters.AddWithValue("@Descripcion", CDescripcion.Text)
-            cmdIng.Parameters.AddWithValue("@ModoOperacion", CModoOperacion.SelectedItem.Value.ToString)
-            cmdIng.Parameters.AddWithValue("@Producto1", CProducto1.SelectedItem.Value.ToString)
-            cmdIng.Parameters.AddWithValue("@Producto2", CProducto2.SelectedItem.Value.ToString)
-            cmdIng.Parameters.AddWithValue("@Producto3", CProducto3.SelectedItem.Value.ToString)
+            cmdIng.Parameters.AddWithValue("@ModoOperacion", CModoOperacion.SelectedItem.Value)
+            cmdIng.Parameters.AddWithValue("@Producto1", CProducto1.SelectedItem.Value)
+            cmdIng.Parameters.AddWithValue("@Producto2", CProducto2.SelectedItem.Value)
+            cmdIng.Parameters.AddWithValue("@Producto3", CProducto3.SelectedItem.Value)
             cmdIng.Parameters.AddWithValue("@NumDispensario", CNumDispensario.Text)
             cmdIng.Parameters.AddWithValue("@NumLadoDisp", CNumLadoDisp.Text)
-            cmdIng.Parameters.AddWithValue("@ModoActual", CModoOperacion.SelectedItem.Value.ToString)
-            cmdIng.Parameters.AddWithValue("@NumImpresora", CNumImpresora.SelectedItem.Value.ToString)
+            cmdIng.Parameters.AddWithValue("@ModoActual", CModoOperacion.SelectedItem.Value)
+            cmdIng.Parameters.AddWithValue("@NumImpresora", CNumImpresora.SelectedItem.Value)
             cmdIng.Parameters.AddWithValue("@NumManguera1", CNumManguera1.Text)
             cmdIng.Parameters.AddWithValue("@NumManguera2", CNumManguera2.Text)
             cmdIng.Parameters.AddWithValue("@NumManguera3", CNumManguera3.Text)
