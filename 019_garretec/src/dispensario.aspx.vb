@@ -47,7 +47,7 @@ Partial Class dispensario
         End Select
         Dim Conn As SqlConnection = Nothing
         Dim Comm As SqlCommand = New SqlCommand
-        Dim DS As SqlDataReader = Nothing
+        Dim Lector As SqlDataReader = Nothing
         Dim Sql As String = ""
         Dim ConnectionString As String = CStr(Application("Conexion"))
         Try
@@ -63,12 +63,12 @@ Partial Class dispensario
             Try
                 Sql = "Select * From TTipoDisp Order by Descripcion "
                 Comm.CommandText = Sql
-                DS = Comm.ExecuteReader()
-                CTipoDisp.DataSource = DS
+                Lector = Comm.ExecuteReader()
+                CTipoDisp.DataSource = Lector
                 CTipoDisp.DataBind()
             Catch ex As Exception
             Finally
-                DS.Close()
+                Lector.Close()
             End Try
 
             Try
@@ -76,19 +76,19 @@ Partial Class dispensario
                 Comm.CommandText = Sql
                 Comm.Parameters.AddWithValue("@NumDispensario", CNumDispensarioAnt.Text)
                 Comm.Parameters.AddWithValue("@NumEs", CNumEs.Text)
-                DS = Comm.ExecuteReader()
-                DS.Read()
-                CNumDispensario.Text = Trim(CStr(DS.Item("NumDispensario")))
-                LNumEs.Text = Trim(CStr(DS.Item("NumEs")))
-                CDescripcion.Text = Trim(CStr(DS.Item("Descripcion")))
-                CDireccionIP.Text = Trim(CStr(DS.Item("DireccionIP")))
-                CMAC.Text = Trim(CStr(DS.Item("Mac")))
-                CEstadoConexion.SelectedIndex = CEstadoConexion.Items.IndexOf(CEstadoConexion.Items.FindByValue(CStr(DS.Item("EstadoConexion"))))
-                CTipoDisp.SelectedIndex = CTipoDisp.Items.IndexOf(CTipoDisp.Items.FindByValue(CStr(DS.Item("TipoDisp"))))
+                Lector = Comm.ExecuteReader()
+                Lector.Read()
+                CNumDispensario.Text = Trim(CStr(Lector.Item("NumDispensario")))
+                LNumEs.Text = Trim(CStr(Lector.Item("NumEs")))
+                CDescripcion.Text = Trim(CStr(Lector.Item("Descripcion")))
+                CDireccionIP.Text = Trim(CStr(Lector.Item("DireccionIP")))
+                CMAC.Text = Trim(CStr(Lector.Item("Mac")))
+                CEstadoConexion.SelectedIndex = CEstadoConexion.Items.IndexOf(CEstadoConexion.Items.FindByValue(CStr(Lector.Item("EstadoConexion"))))
+                CTipoDisp.SelectedIndex = CTipoDisp.Items.IndexOf(CTipoDisp.Items.FindByValue(CStr(Lector.Item("TipoDisp"))))
             Catch ex As Exception
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
-                DS.Close()
+                Lector.Close()
             End Try
 
             Try
@@ -135,7 +135,6 @@ Partial Class dispensario
     Private Sub BtnAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAceptar.Click
         Dim Conn As SqlConnection = Nothing
         Dim Comm As SqlCommand = New SqlCommand
-        Dim DS As SqlDataReader = Nothing
         Dim Trans As SqlTransaction = Nothing
         Dim Sql As String = ""
         Dim ConnectionString As String = CStr(Application("Conexion"))
