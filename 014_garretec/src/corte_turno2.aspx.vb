@@ -59,7 +59,7 @@ Public Class corte_turno2
     Protected Sub DoDataBind()
 
         Dim SourceConn As SqlClient.SqlConnection = Nothing
-        Dim SourceCmd As SqlClient.SqlDataAdapter
+        Dim Adaptador As SqlClient.SqlDataAdapter
         Dim Conexion As String = Application.Item("Conexion")
         Dim datasetSource As New DataSet
         Dim Comando As String = ""
@@ -83,9 +83,9 @@ Public Class corte_turno2
                       "and  Movs.Fecha < @FechaHasta and PosC.NumEs = " & Session.Item("NumEs").ToString & " Where 	PosC.NumPosCarga in (" & Regex.Replace(Request.Item("PosAut") & "", "[^0-9,]", "") & ") " & _
                       "Group By PosC.NumPosCarga, PosC.Descripcion Order By PosC.NumPosCarga"
 
-            SourceCmd = New SqlClient.SqlDataAdapter(Comando, SourceConn)
-            SourceCmd.SelectCommand.Parameters.AddWithValue("@FechaHasta", Request.Item("FechaHasta") & "")
-            SourceCmd.Fill(datasetSource, "TPosCarga")
+            Adaptador = New SqlClient.SqlDataAdapter(Comando, SourceConn)
+            Adaptador.SelectCommand.Parameters.AddWithValue("@FechaHasta", Request.Item("FechaHasta") & "")
+            Adaptador.Fill(datasetSource, "TPosCarga")
 
             DatosPosCargas.DataSource = datasetSource.Tables("TPosCarga").DefaultView()
             DatosPosCargas.DataBind()
