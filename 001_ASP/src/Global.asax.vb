@@ -61,7 +61,11 @@ Public Class global_asax
         If Not IsNothing(regKey) Then
             ' DirectCast needs the registry value to be a string; a numeric value raises
             ' InvalidCastException.
-            Leer = DirectCast(regKey.GetValue(NombreClave, ""), String)
+            Try
+                Leer = DirectCast(regKey.GetValue(NombreClave, ""), String)
+            Finally
+                regKey.Close()
+            End Try
         End If
     End Function
 
