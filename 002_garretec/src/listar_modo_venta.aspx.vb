@@ -91,6 +91,7 @@ Public Class listar_modo_venta
             LRazonSocialES.Text = DR("RazonSocial")
             DR.Close()
         Catch
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Consulta))
         End Try
 
@@ -219,9 +220,10 @@ Public Class listar_modo_venta
             LeerA.Read()
             iEstadoActual = LeerA("EstadoActual")
         Catch
+            ConexionA.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Consulta))
         Finally
-            LeerA.Close()
+            If Not LeerA Is Nothing Then LeerA.Close()
         End Try
 
         If iEstadoActual = 7 Then 'DESPACHANDO
@@ -235,6 +237,7 @@ Public Class listar_modo_venta
                 ComandoA.Parameters.Add("@TipoVenta", SqlDbType.Int).Value = CTipoVenta.Value
                 ComandoA.ExecuteNonQuery()
             Catch
+                ConexionA.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Consulta))
             End Try
 
@@ -245,6 +248,7 @@ Public Class listar_modo_venta
                 ComandoA.CommandText = Consulta
                 ComandoA.ExecuteNonQuery()
             Catch
+                ConexionA.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Consulta))
             End Try
         End If
