@@ -1149,6 +1149,7 @@ Public Class gasolinera_reimpresion_tickets_reimpresion_tickets_aspx
             rs.Find("opcion=67", 0, 1, 1)
             If Not rs.eof Then
                 op67 = True
+                PumpNumberEnabler = rs("PumpNumberEnabler").Value
             End If
             rs.Find("opcion=69", 0, 1, 1)
             If Not rs.eof Then
