@@ -18,9 +18,9 @@ Public Class impresion_tickets
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not Page.IsPostBack Then
             If CNumEs.Text = "" Then CNumEs.Text = CType(Session("NumEs"), String)
-            LlenarImpresoras()
         End If
         DoDataBindGarretec()
+        If Not Page.IsPostBack Then LlenarImpresoras()
     End Sub
 
     Protected Sub DoDataBindGarretec()
@@ -73,14 +73,20 @@ Public Class impresion_tickets
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=Existen mas de una Estacion de Servicio, debe especificar el Numero de Estacion")
                 Else
                     NumEs = DrComando("NumEs")
+                    CNumEs.Text = NumEs.ToString
                     DrComando.Close()
                 End If
-            Catch
+            Catch ex As Exception When Not TypeOf ex Is System.Threading.ThreadAbortException
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=No se encontro ninguna Estacion de Servicio&Error=" _
                 + Err.Description + "&Sql=" + SQLCmd)
             End Try
-        Catch
+        Catch ex As Exception When Not TypeOf ex Is System.Threading.ThreadAbortException
             Response.Redirect(Application("PaginaError") + "?back=-1&err=18")
+        Finally
+            If Response.IsRequestBeingRedirected Then
+                If DrComando IsNot Nothing Then DrComando.Close()
+                DBConexion.Close()
+            End If
         End Try
 
         Try
@@ -105,7 +111,6 @@ Public Class impresion_tickets
                 NumPosCarga = DrComando("NumPosCarga")
                 CamposCarga = LlenarCeros(FormatoNumero(DrComando("Monto"), 2), 7).ToCharArray
                 CamposVolumen = LlenarCeros(FormatoNumero(DrComando("Volumen"), 2), 7).ToCharArray
-                CamposVolumen = LlenarCeros(Math.Round(DrComando("Volumen"), 2), 7).ToCharArray
 
                 Select Case CodigoDisp
                     Case 1
@@ -492,9 +497,19 @@ Public Class impresion_tickets
             End While
             DrComando.Close()
         Catch
+            Mensaje.ShowMessage("No se encontro la Venta en la Posicion de Carga")
+            DBConexion.Close()
+            Exit Sub
         End Try
 
-        If Not ChkMismaImpresora.Checked Then IDImpresora = CImpresora.SelectedItem.Value
+        If Not ChkMismaImpresora.Checked Then
+            If CImpresora.SelectedItem Is Nothing Then
+                Mensaje.ShowMessage("No hay Impresoras para la Estacion de Servicio")
+                DBConexion.Close()
+                Exit Sub
+            End If
+            IDImpresora = CImpresora.SelectedItem.Value
+        End If
 
         Try
             SQLCmd = "Insert Into TImpresionesPend (NumEs, NumMov, NumImpresora, Monto) " _
@@ -506,8 +521,10 @@ Public Class impresion_tickets
             Comando.Parameters.AddWithValue("@NumImpresora", IDImpresora)
             Comando.Parameters.AddWithValue("@Monto", Monto)
             Comando.ExecuteNonQuery()
-        Catch
+        Catch ex As SqlClient.SqlException When ex.Number = 2627 OrElse ex.Number = 2601
             Mensaje.ShowMessage("Esta Venta ya se Encuentra en la Cola de Impresion")
+        Catch
+            Mensaje.ShowMessage("No se pudo enviar la Venta a la Cola de Impresion: " + Err.Description)
         Finally
             DBConexion.Close()
         End Try
