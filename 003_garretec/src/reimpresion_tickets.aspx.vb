@@ -121,6 +121,7 @@ Public Class reimpresion_tickets
             CNumEs.Text = Reader("NumEs")
             Reader.Close()
         Catch
+            con.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
@@ -181,7 +182,7 @@ Public Class reimpresion_tickets
         Catch
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & encripta.QuitarCambioDeLinea(Err.Description, Sql))
         Finally
-            Reader.Close()
+            If Reader IsNot Nothing Then Reader.Close()
             con.Close()
         End Try
     End Sub
