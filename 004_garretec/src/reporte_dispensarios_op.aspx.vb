@@ -651,6 +651,7 @@ Partial Public Class reporte_dispensarios_op
                     ' Any failure on a line, such as too few fields or non-numeric text, sends the
                     ' user to the error page with code 1106. Response.Redirect ends the request,
                     ' so the remaining lines and files are not read.
+                    Archivo.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=1106&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
                 End Try
             Loop
@@ -719,7 +720,8 @@ Partial Public Class reporte_dispensarios_op
                         End If
                     End If
                 Catch
-                    Response.Redirect(Application("PaginaError") + "?back=-1&err=1106&error=" + encripta.QuitarCambioDeLinea(Err.Description, Left(Info(15), 16)))
+                    Archivo.Close()
+                    Response.Redirect(Application("PaginaError") + "?back=-1&err=1106&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
                 End Try
             Loop
             Archivo.Close()
