@@ -86,9 +86,10 @@ Partial Public Class reporte_ventas
                 LSiglasEs.Text = Registro.Item("Siglas")
                 LRFCEs.Text = Registro.Item("RFC")
             Catch
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=" & Session("adaptador") & "&error=" & QuitarCambioDeLinea(Err.Description, SQL))
             Finally
-                Registro.Close()
+                If Registro IsNot Nothing Then Registro.Close()
             End Try
 
             Try
@@ -121,6 +122,8 @@ Partial Public Class reporte_ventas
                 PosCargaDisp.DataValueField = "NumPosCarga"
                 PosCargaDisp.DataBind()
             Catch
+                Conexion.Close()
+                Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=" & Session("adaptador") & "&error=" & QuitarCambioDeLinea(Err.Description, SQL))
             Finally
                 Registro.Close()
             End Try
@@ -372,6 +375,7 @@ Partial Public Class reporte_ventas
             RutaArchivoTXT = "/garretec/temporales/" & NombreArchivo
             Registro.Close()
         Catch ex As Exception
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(ex.Message, SQL2))
         End Try
 
@@ -384,6 +388,8 @@ Partial Public Class reporte_ventas
             Comando.ExecuteNonQuery()
 
         Catch ex As Exception
+            filetoread.close()
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(ex.Message, SQL2))
         End Try
 
@@ -395,6 +401,8 @@ Partial Public Class reporte_ventas
                 filetoread.writeLine(Registro("Datos"))
             End While
         Catch ex As Exception
+            filetoread.close()
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(ex.Message, SQL2))
         End Try
 
