@@ -92,6 +92,8 @@ Public Class reimpresion
             CNumEs.Text = SDR("NumEs")
             SDR.Close()
         Catch
+            ConnGarretec.Close()
+            Response.Redirect("/garretec/gasolinera/estacionestrabajo/alta_estacion_trabajo.aspx")
         End Try
 
         'buscar si existe el NumFacturaSerie Original
@@ -112,6 +114,7 @@ Public Class reimpresion
                 CDescripcionSerie.Text = SDR("Descripcion")
                 SDR.Close()
             Catch
+                ConnGarretec.Close()
                 Session.Item("Regresar") = "/garretec/facturacion/reimpresion.aspx?opcion=1&NumEmpresa=" & Request.Item("NumEmpresa")
                 Response.Redirect("/garretec/facturacion/selecciona_serie.aspx")
             End Try
@@ -127,6 +130,7 @@ Public Class reimpresion
                 CSerie.DataBind()
                 CSerie.SelectedIndex = CSerie.Items.IndexOf(CSerie.Items.FindByValue(CNumSerie.Text))
             Catch
+                ConnGarretec.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=59&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
             Finally
                 SDR.Close()
@@ -175,6 +179,7 @@ Public Class reimpresion
             DatosFacturas.DataBind()
             SDR.Close()
         Catch
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
         Finally
             ConnGarretec.Close()
         End Try
@@ -224,6 +229,7 @@ Public Class reimpresion
         Dim StrConn As String = Application("Conexion")
         Dim ListaFacturas As New ArrayList
         Dim ListaFacturasFE As New ArrayList
+        Dim ListaFechas As New ArrayList
         Dim Fecha_Emision, Fecha_Pago, Concepto, TextoFacturas, InfoAdicional, ArchivoT, RutaArchivo, _
          Mensaje As String
         Dim Monto, MontoPagado As Double
@@ -243,7 +249,7 @@ Public Class reimpresion
             Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + QuitarCambioDeLinea(Err.Description, ""))
         End Try
         'obtener y actualizar el Numero de Factura
-        Sentencia = "Select NumFacturaSerie From TSeriesFact Where NumSerie = @NumSerie"
+        Sentencia = "Select NumFacturaSerie From TSeriesFact With (UpdLock) Where NumSerie = @NumSerie"
         Cmd.Parameters.Clear()
         Cmd.Parameters.AddWithValue("@NumSerie", CNumSerie.Text)
         Try
@@ -254,6 +260,8 @@ Public Class reimpresion
             SDR.Close()
         Catch
             Trans.Rollback()
+            ConnGarretec.Close()
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
         End Try
 
         'Volver a Imprimir las Facturas Seleccionadas
@@ -295,6 +303,7 @@ Public Class reimpresion
                     SDR.Close()
                 Catch
                     Trans.Rollback()
+                    ConnGarretec.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=45&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
@@ -337,6 +346,7 @@ Public Class reimpresion
                     Cmd.ExecuteNonQuery()
                 Catch
                     Trans.Rollback()
+                    ConnGarretec.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=918&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
@@ -353,6 +363,8 @@ Public Class reimpresion
                     Cmd.ExecuteNonQuery()
                 Catch
                     Trans.Rollback()
+                    ConnGarretec.Close()
+                    Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
                 If SerieElectronica = 1 Then
@@ -374,6 +386,7 @@ Public Class reimpresion
                     Cmd.ExecuteNonQuery()
                 Catch
                     Trans.Rollback()
+                    ConnGarretec.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=919&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
@@ -392,11 +405,13 @@ Public Class reimpresion
                     Cmd.ExecuteNonQuery()
                 Catch
                     Trans.Rollback()
+                    ConnGarretec.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=920&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
 
                 ListaFacturas.Add(CNumFactura.Text)
+                ListaFechas.Add(Fecha_Emision)
                 CNumFactura.Text = CNumFactura.Text + 1
             End If
         Next
@@ -414,6 +429,8 @@ Public Class reimpresion
             Cmd.ExecuteNonQuery()
         Catch
             Trans.Rollback()
+            ConnGarretec.Close()
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
         End Try
 
         ' Para el Procedimiento
@@ -421,6 +438,7 @@ Public Class reimpresion
             Trans.Commit()
         Catch
             Trans.Rollback()
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
         Finally
             ConnGarretec.Close()
         End Try
@@ -438,6 +456,8 @@ Public Class reimpresion
 
         Mensaje = ""
         For i = 0 To ListaFacturas.Count - 1
+            Fecha_Emision = ListaFechas.Item(i).ToString
+            Periodo = String.Format("{0}{1}", CDate(Fecha_Emision).Year.ToString, CDate(Fecha_Emision).Month.ToString.PadLeft(2, "0"))
             Dim temp As String = Facturas.ImprimirFactura(StrConn, CInt(ListaFacturas.Item(i).ToString), CInt(CNumSerie.Text), CDbl(CIVA.Text), CDate(Fecha_Emision), True, Application.Item("BD_FEC"), False, False)
             TextoFacturas = TextoFacturas & temp
             If Left(temp, 2) = "00" Then
@@ -513,6 +533,7 @@ Public Class reimpresion
                     DR.Read()
                     DR.Close()
                 Catch
+                    Conn.Close()
                     Response.Redirect(Application("PaginaError") + "?back=-1&err=45&error=" + QuitarCambioDeLinea(Err.Description, Sentencia))
                 End Try
 
@@ -549,8 +570,9 @@ Public Class reimpresion
             End Select
         Catch
             Response.Redirect(Application("PaginaError") + "?back=-1&err=911&error=" + QuitarCambioDeLinea(Err.Description, ""))
+        Finally
+            Conn.Close()
         End Try
-        Conn.Close()
         lblEjecutar.Text = Mensaje
     End Sub
 
