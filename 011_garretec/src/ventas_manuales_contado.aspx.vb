@@ -119,6 +119,9 @@ Partial Class gasolinera_operacion_ventascombustibles_ventas_manuales_contado
             NumEs = Trim(Lector.Item("NumEs"))
             Lector.Close()
         Catch
+            If Lector IsNot Nothing Then Lector.Close()
+            Trans.Rollback()
+            cnConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=19&ref=" & Session("adaptador") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -200,6 +203,7 @@ Partial Class gasolinera_operacion_ventascombustibles_ventas_manuales_contado
             ' Rolling back undoes the stock change, the movement, the print entry and any
             ' procedure created in this request together.
             Trans.Rollback()
+            cnConexion.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=923&error=" & encripta.QuitarCambioDeLinea(Err.Description, SqlString))
         End Try
         Try
