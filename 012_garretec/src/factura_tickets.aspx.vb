@@ -139,9 +139,10 @@ Public Class factura_tickets
 
         Try
             SqlStr = "Select NumEs, IVA=(Select IVA From TEstaciones Where NumEs = TEstacionesTrabajo.NumEs) " &
-                     "From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina and NumEs = " & Session("NumEs").ToString
+                     "From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina and NumEs = @NumEs"
             Cmd.CommandText = SqlStr
             Cmd.Parameters.AddWithValue("@NombreMaquina", Request.ServerVariables("REMOTE_HOST"))
+            Cmd.Parameters.AddWithValue("@NumEs", Session("NumEs").ToString)
             Dr = Cmd.ExecuteReader
             Dr.Read()
             CIVA.Text = Dr("IVA")
@@ -231,6 +232,7 @@ Public Class factura_tickets
                     Session("mensaje1") = "No se Puede Facturar"
                     Session("mensaje2") = "No se Encontro el Movimiento"
                     Session("mensaje3") = "Libre de Facturarse"
+                    Con.Close()
                     If Request("operacion") = "1" Then
                         Response.Redirect("/garretec/gasolinera/operacion/ventascombustibles/ventas_tarjetas_garretec.aspx?Bandera=152")
                     Else
@@ -435,6 +437,7 @@ Public Class factura_tickets
         End Try
 
         If DatosFacturaAux.Items.Count - 1 > Session("NumArtFact") And Not ChkComentarios.Checked Then
+            tran.Rollback()
             Con.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=Grid " + DatosFacturaAux.Items.Count.ToString + "&sql=Session " + Session("NumArtFact").ToString)
         End If
@@ -502,12 +505,14 @@ Public Class factura_tickets
 
         Try
             SqlStr = "Update TMovs Set   NumFactura = @NumFactura, NumSerie = " & _
-                    "@NumSerie Where NumMov in (" & ListaNumerica(CTickets.Text) & ")"
+                    "@NumSerie Where NumMov in (" & ListaNumerica(CTickets.Text) & ") and NumFactura = 0"
             Cmd.CommandText = SqlStr
             Cmd.Parameters.Clear()
             Cmd.Parameters.AddWithValue("@NumFactura", CLng(CNumFactura.Text))
             Cmd.Parameters.AddWithValue("@NumSerie", CLng(CNumSerie.Text))
-            Cmd.ExecuteNonQuery()
+            If Cmd.ExecuteNonQuery() <> Split(ListaNumerica(CTickets.Text), ",").Length Then
+                Throw New Exception("Estos Movimientos Ya estan Facturados")
+            End If
         Catch
             tran.Rollback()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + QuitarCambioDeLinea(Err.Description, SqlStr))
@@ -576,7 +581,8 @@ Public Class factura_tickets
                     'no va a mostrar el archivo PDF de salida dando un mensaje en pantalla.
                     If Left(RetVal, 2) = "00" Then NombreArchivoFacturaElectronica = Right(RetVal, RetVal.Length - 2)
 
-                    If Left(RetVal, 2) = "01" Or Left(RetVal, 7) = "MENSAJE" Then NombreArchivoFacturaElectronica = "MENSAJE " & Right(RetVal, RetVal.Length - 2)
+                    If Left(RetVal, 2) = "01" Then NombreArchivoFacturaElectronica = "MENSAJE " & Right(RetVal, RetVal.Length - 2)
+                    If Left(RetVal, 7) = "MENSAJE" Then NombreArchivoFacturaElectronica = "MENSAJE " & Right(RetVal, RetVal.Length - 7)
 
 
                     GenerarArchivoFactura(FolderPath, Trim(CDescripcionSerie.Text), RetVal, Request.ServerVariables("REMOTE_ADDR"))
@@ -710,10 +716,11 @@ Public Class factura_tickets
     Private Sub DatosTickets_DeleteCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DatosTickets.DeleteCommand
         TipoBusqueda.Text = "1"
         If e.Item.Cells(2).Text > "0" Then
-            BuscarTickets(e.Item.Cells(2).Text)
-            DoDataBindTicketsFactura(e.Item.Cells(2).Text)
-            PanelBusquedaRapida.Visible = False
-            PanelFactura.Visible = True
+            If BuscarTickets(e.Item.Cells(2).Text) Then
+                DoDataBindTicketsFactura(e.Item.Cells(2).Text)
+                PanelBusquedaRapida.Visible = False
+                PanelFactura.Visible = True
+            End If
         End If
     End Sub
 
