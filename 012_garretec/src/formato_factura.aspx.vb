@@ -157,6 +157,8 @@ Partial Class formato_factura
             End If
             dr.Close()
         Catch
+            If dr IsNot Nothing Then dr.Close()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sqlCmd))
         End Try
 
@@ -289,6 +291,7 @@ Partial Class formato_factura
             cmd.ExecuteNonQuery()
         Catch
             tranSql.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=130&error=" + encripta.QuitarCambioDeLinea(Err.Description, cmdStr))
         End Try
 
@@ -328,6 +331,7 @@ Partial Class formato_factura
                         cmd.ExecuteNonQuery()
                     Catch
                         tranSql.Rollback()
+                        Conn.Close()
                         Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, cmdStr))
                     End Try
                 End Try
@@ -353,6 +357,7 @@ Partial Class formato_factura
                 cmd.ExecuteNonQuery()
             Catch
                 tranSql.Rollback()
+                Conn.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, cmdStr))
             End Try
         End If
@@ -369,6 +374,7 @@ Partial Class formato_factura
             cmd.ExecuteNonQuery()
         Catch
             tranSql.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=118&ref=Modificacion de Formato de Factura: " + _
             Me.CFormatoFactura.Text + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, cmdStr))
         End Try
@@ -403,7 +409,7 @@ Partial Class formato_factura
             Conn.Close()
         End Try
 
-        If IsNumeric(NumFactura) And IsNumeric(NumSerie) Then
+        If NumFactura > 0 And NumSerie > 0 Then
             Dim strHTML As String
             strHTML = Facturas.ImprimirFactura(cnStr, NumFactura.ToString, NumSerie.ToString, CDbl(Me.CIVA.Text), Now(), False, Application("BD_FEC"), False, False)
 
