@@ -75,6 +75,7 @@ Public Class listar_empresas_mantenimiento_facturas
                 CNumEs.Text = Dr.Item("NumEs")
                 Dr.Close()
             Catch
+                Cn.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             End Try
 
@@ -93,6 +94,7 @@ Public Class listar_empresas_mantenimiento_facturas
                 NumSerie = Dr.Item("NumSerie")
                 Dr.Close()
             Catch
+                Cn.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-2&err=19&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             End Try
 
@@ -110,6 +112,7 @@ Public Class listar_empresas_mantenimiento_facturas
                 CNumSerie.DataBind()
                 CNumSerie.SelectedIndex = CNumSerie.Items.IndexOf(CNumSerie.Items.FindByValue((NumSerie)))
             Catch
+                Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 Cn.Close()
             End Try
@@ -195,11 +198,15 @@ Public Class listar_empresas_mantenimiento_facturas
         End Try
 
         Sql = "Select NumFactura From TFacturas Where NumFactura Between @FacturaInicial and @FacturaFinal and NumSerie = @NumSerie"
-        Cm.Parameters.AddWithValue("@FacturaInicial", CFacturaInicial.Text)
-        Cm.Parameters.AddWithValue("@FacturaFinal", CFacturaFinal.Text)
-        Cm.Parameters.AddWithValue("@NumSerie", CNumSerie.SelectedItem.Value)
 
         Try
+            If CNumSerie.SelectedItem Is Nothing Then
+                Mensaje.ShowMessage("No se Encontro Ninguna Factura")
+                Exit Sub
+            End If
+            Cm.Parameters.AddWithValue("@FacturaInicial", CFacturaInicial.Text)
+            Cm.Parameters.AddWithValue("@FacturaFinal", CFacturaFinal.Text)
+            Cm.Parameters.AddWithValue("@NumSerie", CNumSerie.SelectedItem.Value)
             Cm.CommandText = Sql
             Dr = Cm.ExecuteReader()
             If Dr.Read() Then
@@ -207,8 +214,9 @@ Public Class listar_empresas_mantenimiento_facturas
             Else
                 Mensaje.ShowMessage("No se Encontro Ninguna Factura")
             End If
+        Catch ex As System.Threading.ThreadAbortException
         Catch
-            Mensaje.ShowMessage("No se Encontro Ninguna Factura")
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         Finally
             Cn.Close()
         End Try
