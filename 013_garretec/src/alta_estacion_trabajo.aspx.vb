@@ -95,6 +95,7 @@ Public Class alta_estacion_trabajo
                 CNumEs.DataBind()
                 Dr.Close()
             Catch
+                cn.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=" + "&error=" + QuitarCambioDeLinea(Err.Description, SQLString))
             End Try
             Try
@@ -103,8 +104,8 @@ Public Class alta_estacion_trabajo
                 SQLString = "Select NumSerie, Descripcion=Descripcion+Str(NumFacturaSerie) From TSeriesFact " & _
                 "Where NumEs = 0 "
                 ' Series with NumEs 0 are offered for every station. The first listed station's
-                ' own series are added only when more than one station is listed.
-                If CNumEs.Items.Count > 1 Then
+                ' own series are added whenever at least one station is listed.
+                If CNumEs.Items.Count > 0 Then
                     SQLString = SQLString & " or NumEs = @NumEs"
                     Cmd.Parameters.AddWithValue("@NumEs", CNumEs.Items.Item(0).Value.ToString)
                 End If
@@ -121,6 +122,7 @@ Public Class alta_estacion_trabajo
                 CNumSerie2.DataBind()
                 Dr.Close()
             Catch
+                cn.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=" + "&error=" + QuitarCambioDeLinea(Err.Description, SQLString))
             End Try
         End If
@@ -154,6 +156,7 @@ Public Class alta_estacion_trabajo
             Cmd.Connection = Cnn
             Cmd.Transaction = Tran
         Catch
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=" + "Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + QuitarCambioDeLinea(Err.Description, ""))
         End Try
         Try
             SQLString = "Insert Into TEstacionesTrabajo (NumEs, NombreMaquina, Descripcion, " & _
@@ -169,6 +172,7 @@ Public Class alta_estacion_trabajo
             Cmd.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cnn.Close()
             ' Response.Redirect ends the request, so after a rollback none of the later steps run.
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=" + "&error=" + QuitarCambioDeLinea(Err.Description, SQLString))
         End Try
@@ -184,7 +188,9 @@ Public Class alta_estacion_trabajo
             NumCuenta = Dr.Item("ident")
             Dr.Close()
         Catch
+            If Dr IsNot Nothing Then Dr.Close()
             Tran.Rollback()
+            Cnn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + QuitarCambioDeLinea(Err.Description, SQLString))
         End Try
 
@@ -205,6 +211,7 @@ Public Class alta_estacion_trabajo
             Cmd.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Cnn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=" + "&error=" + QuitarCambioDeLinea(Err.Description, SQLString))
         End Try
         'commitea la transacción
