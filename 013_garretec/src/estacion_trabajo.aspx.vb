@@ -79,6 +79,7 @@ Public Class estacion_trabajo
                 CNumEs.DataBind()
                 lrs.Close()
             Catch
+                lConn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & QuitarCambioDeLinea(Err.Description, lQuery))
             End Try
 
@@ -97,6 +98,7 @@ Public Class estacion_trabajo
                 CNumSerie2.DataBind()
                 lrs.Close()
             Catch
+                lConn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & QuitarCambioDeLinea(Err.Description, lQuery))
             End Try
 
@@ -114,6 +116,7 @@ Public Class estacion_trabajo
                 CNumSerie2.SelectedIndex = CNumSerie2.Items.IndexOf(CNumSerie2.Items.FindByValue(lrs("NumSerie2")))
                 CNumEs.SelectedIndex = CNumEs.Items.IndexOf(CNumEs.Items.FindByValue(CNumEsAnt.Text))
             Catch
+                lConn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & QuitarCambioDeLinea(Err.Description, lQuery))
             End Try
         End If
@@ -136,6 +139,8 @@ Public Class estacion_trabajo
             lCmd.Connection = lConn ' una conexion debe existir. 
             lCmd.Transaction = lTran
         Catch
+            If lConn IsNot Nothing Then lConn.Close()
+            Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
         Try
@@ -158,6 +163,7 @@ Public Class estacion_trabajo
             lCmd.ExecuteNonQuery()
         Catch
             lTran.Rollback()
+            lConn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & QuitarCambioDeLinea(Err.Description, lQuery))
         End Try
 
@@ -175,6 +181,7 @@ Public Class estacion_trabajo
         Catch
 
             lTran.Rollback()
+            lConn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & QuitarCambioDeLinea(Err.Description, lQuery))
         End Try
 
