@@ -60,6 +60,8 @@ Partial Public Class corte_turno_consulta
             ' The reader must be closed before the next ExecuteReader on this connection.
             Lector.Close()
         Catch
+            If Lector IsNot Nothing Then Lector.Close()
+            Puerto.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -93,6 +95,8 @@ Partial Public Class corte_turno_consulta
             LUsuarioGarretec.Text = Lector.Item("UsuarioGarretec")
             Lector.Close()
         Catch
+            If Lector IsNot Nothing Then Lector.Close()
+            Puerto.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -113,6 +117,8 @@ Partial Public Class corte_turno_consulta
             DatosCorte.DataBind()
             Lector.Close()
         Catch
+            If Lector IsNot Nothing Then Lector.Close()
+            Puerto.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -163,6 +169,8 @@ Partial Public Class corte_turno_consulta
             DatosPosCargas.DataBind()
             Lector.Close()
         Catch
+            If Lector IsNot Nothing Then Lector.Close()
+            Puerto.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
