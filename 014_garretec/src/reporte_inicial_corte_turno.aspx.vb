@@ -65,6 +65,7 @@ Partial Class reporte_inicial_corte_turno
       Tabla.Close()
 
     Catch
+      cn.Close()
       Response.Redirect(CStr(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql)))
     End Try
 
@@ -98,6 +99,7 @@ Partial Class reporte_inicial_corte_turno
 
     Catch
       Tr.Rollback()
+      cn.Close()
       Response.Redirect(CStr(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql)))
     End Try
 
@@ -113,7 +115,9 @@ Partial Class reporte_inicial_corte_turno
       Tabla.Close()
 
     Catch
+      If Tabla IsNot Nothing Then Tabla.Close()
       Tr.Rollback()
+      cn.Close()
       Response.Redirect(CStr(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql)))
     End Try
 
@@ -143,7 +147,9 @@ Partial Class reporte_inicial_corte_turno
       Tabla.Close()
 
     Catch
+      If Tabla IsNot Nothing Then Tabla.Close()
       Tr.Rollback()
+      cn.Close()
       Response.Redirect(CStr(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql)))
     End Try
 
@@ -159,6 +165,7 @@ Partial Class reporte_inicial_corte_turno
       Totales.Columns(1).FooterText = FormatNumber(TotalDeVolumen, 2)
 
     Catch
+      cn.Close()
       Response.Redirect(CStr(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql)))
     End Try
 
