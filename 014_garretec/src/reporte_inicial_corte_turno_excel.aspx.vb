@@ -63,6 +63,7 @@ Partial Class reporte_inicial_corte_turno_excel
             DataReader.Close()
         Catch
             'Regreso a la página de error
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
 
@@ -93,6 +94,7 @@ Partial Class reporte_inicial_corte_turno_excel
             Comando.ExecuteNonQuery()
         Catch
             Transaccion.Rollback()
+            Conexion.Close()
             'Regreso a la página de error
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
@@ -107,7 +109,9 @@ Partial Class reporte_inicial_corte_turno_excel
             Datos.DataBind()
             DataReader.Close()
         Catch
+            If DataReader IsNot Nothing Then DataReader.Close()
             Transaccion.Rollback()
+            Conexion.Close()
             'Regreso a la página de error
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
@@ -142,8 +146,10 @@ Partial Class reporte_inicial_corte_turno_excel
             Totales.DataBind()
             DataReader.Close()
         Catch
+            If DataReader IsNot Nothing Then DataReader.Close()
             Transaccion.Rollback()
             'Regreso a la página de error
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
 
@@ -160,6 +166,7 @@ Partial Class reporte_inicial_corte_turno_excel
             Totales.Columns(2).FooterText = FormatCurrency(VolumenTotal, 2)
             Totales.Columns(1).FooterText = FormatNumber(MontoTotal, 2)
         Catch
+            Conexion.Close()
             'Regreso a la página de error
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
         End Try
