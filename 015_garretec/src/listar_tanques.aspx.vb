@@ -100,6 +100,7 @@ Partial Public Class listar_tanques
             DatosTanques.DataSource = msTanques.Tables("TTanques").DefaultView
             DatosTanques.DataBind()
         Catch
+            dbTM1.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
