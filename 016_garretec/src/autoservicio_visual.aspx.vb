@@ -70,6 +70,7 @@ Partial Class autoservicio_visual
             Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
+        Try
         If Not Page.IsPostBack Then
             DoDataBindPosiciones()
             CNumPosCarga.Attributes.Add("onkeypress", "javascript: changeFocus('CMontoPrepago');")
@@ -86,8 +87,9 @@ Partial Class autoservicio_visual
                     BtnCapturarVenta.Visible = False
             End Select
         End If
-
+        Finally
         Conn.Close()
+        End Try
     End Sub
 
     Protected Sub DoDataBindPosiciones()
@@ -161,6 +163,7 @@ Partial Class autoservicio_visual
                 cadena3 = LlenarCeros(Math.Round(Registro("Volumen"), 2), 7).ToCharArray
 
                 Color = ""
+                StrEstadoPC = ""
 
                 Select Case Registro("EstadoActual")
                     Case "1"
@@ -434,7 +437,8 @@ Partial Class autoservicio_visual
             End If
             Registro.Close()
         Catch
-
+            RegistraScript("alert('No se puede hacer un Prepago a esta Posicion de Carga')")
+            Necesita_Prepago = True
         End Try
 
         If Not Necesita_Prepago Then
@@ -895,7 +899,7 @@ Partial Class autoservicio_visual
 
             Registro.Close()
         Catch
-
+            Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&error=" & encripta.QuitarCambioDeLinea(Err.Description, SQLStr))
         Finally
             Conn.Close()
         End Try
@@ -984,6 +988,7 @@ Partial Class autoservicio_visual
             Comm.ExecuteNonQuery()
         Catch
             Transaction.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=923&error=" & encripta.QuitarCambioDeLinea(Err.Description, SQLStr))
         End Try
 
@@ -998,6 +1003,7 @@ Partial Class autoservicio_visual
 
         Catch
             Transaction.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=" & Session("adaptador") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -1008,7 +1014,7 @@ Partial Class autoservicio_visual
                 Comm.CommandText = SQLStr
                 Comm.ExecuteNonQuery()
             Catch
-
+                RegistraScript("alert('No se pudo enviar la Nota a la Cola de Impresion');")
             Finally
 
             End Try
