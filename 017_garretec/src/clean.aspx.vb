@@ -41,6 +41,8 @@ Public Class clean
             cmd.Parameters.AddWithValue("@NumEs", Request("NumEs"))
             cmd.ExecuteNonQuery()
         Catch
+            cn.Close()
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
         End Try
         cn.Close()
     End Sub
