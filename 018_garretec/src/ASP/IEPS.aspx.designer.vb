@@ -86,6 +86,8 @@ Public Class ieps_aspx
             Response.Write("<input name='Producto' type=radio id='" + rs("Producto").value.ToString() + "' value='" + rs("Precio").value.ToString() + "'>" + rs("Descripcion").value + "<br>")
             rs.MoveNext()
         Loop
+        rs.Close()
+        conexion.Close()
         __w.Write("</b></font>" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & "</td>" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & "<td>" & vbCrLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab)
         fechaInicio = "01-07-2009 00:00"
         fechaFin = "01-08-2009 00:00"
