@@ -58,6 +58,8 @@ Partial Public Class index
             DR.Close()
 
         Catch
+            If DR IsNot Nothing Then DR.Close()
+            Cnn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-2&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
@@ -83,6 +85,8 @@ Partial Public Class index
             DR.Close()
 
         Catch
+            If DR IsNot Nothing Then DR.Close()
+            Cnn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-2&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
