@@ -32,7 +32,9 @@ Partial Class subirarchivo2
             extension = LCase(Path.GetExtension(NombreArchivo)).TrimStart("."c)
             Dim noPermitidos As String() = {"exe", "com", "bat", "cmd", "sys", "dll", "inf", "ini", _
                 "asp", "aspx", "ascx", "ashx", "asmx", "asax", "axd", "master", "config", "cshtml", "vbhtml", _
-                "svc", "soap", "rem", "shtml", "shtm", "stm", "cer", "asa", "cdx", "idc", "htr", "printer", "cs", "vb"}
+                "svc", "soap", "rem", "shtml", "shtm", "stm", "cer", "asa", "cdx", "idc", "htr", "printer", "cs", "vb", _
+                "htm", "html", "xhtml", "xht", "svg", "svgz", "js", "mjs", "xml", "xsl", "xslt", "hta", "mht", "mhtml", _
+                "swf", "vbs", "wsf", "php", "jsp", "pl", "py", "cgi"}
             If Array.IndexOf(noPermitidos, extension) >= 0 Then
                 Label1.Text = "Tipo de Archivo no Permitido"
             ElseIf Archivo.PostedFile.ContentLength > 1048576 Then
