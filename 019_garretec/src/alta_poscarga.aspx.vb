@@ -136,6 +136,8 @@ Public Class alta_poscarga
                 CProducto2.SelectedIndex = 0
                 CProducto3.SelectedIndex = 0
             Catch
+                If drBuscar IsNot Nothing Then drBuscar.Close()
+                cnBuscar.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
             End Try
 
@@ -152,6 +154,8 @@ Public Class alta_poscarga
                 cmdBuscar.Parameters.Clear()
 
             Catch
+                If drBuscar IsNot Nothing Then drBuscar.Close()
+                cnBuscar.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
             End Try
 
@@ -194,6 +198,9 @@ Public Class alta_poscarga
             cmdIng.Connection = cnIng
             cmdIng.Transaction = trans
         Catch
+            If cnIng IsNot Nothing Then cnIng.Close()
+            Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=" & "Base Datos: " & Application("BD") & _
+                                ", Servidor: " & Application("Servidor") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
         If CNumManguera1.Text = "" Then CNumManguera1.Text = "0"
@@ -211,7 +218,9 @@ Public Class alta_poscarga
             NumEs = drIng("ClavePemex")
             drIng.Close()
         Catch
+            If drIng IsNot Nothing Then drIng.Close()
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
@@ -225,7 +234,9 @@ Public Class alta_poscarga
             stsPemex1 = drIng("ClavePemex")
             drIng.Close()
         Catch
+            If drIng IsNot Nothing Then drIng.Close()
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
@@ -239,7 +250,9 @@ Public Class alta_poscarga
             stsPemex2 = drIng("ClavePemex")
             drIng.Close()
         Catch
+            If drIng IsNot Nothing Then drIng.Close()
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
@@ -253,7 +266,9 @@ Public Class alta_poscarga
             stsPemex3 = drIng("ClavePemex")
             drIng.Close()
         Catch
+            If drIng IsNot Nothing Then drIng.Close()
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
@@ -286,6 +301,7 @@ Public Class alta_poscarga
             cmdIng.ExecuteNonQuery()
         Catch
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
@@ -304,6 +320,7 @@ Public Class alta_poscarga
             cmdIng.ExecuteNonQuery()
         Catch
             trans.Rollback()
+            cnIng.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=118&ref=&error=" & encripta.QuitarCambioDeLinea(Err.Description, sSql))
         End Try
 
