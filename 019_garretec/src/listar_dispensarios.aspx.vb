@@ -63,10 +63,10 @@ Public Class listar_dispensarios
             Sql = "Select NumDispensario, NumEs, Descripcion, DireccionIP, Mac, VersionDISP, VersionCodi, " _
                   + " TipoDisp = (Select Descripcion From TTipoDisp Where TipoDisp = TDispensarios.TipoDisp), " _
                   + "PosCargas=(Select Count(*) From TPosCarga Where NumDispensario = TDispensarios.NumDispensario and NumEs = TDispensarios.NumEs), " _
-                  + "Impresoras = (Case When (Select Count(*)  From TImpresoras  Where NumImpresora in (Select NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario))=2 then  " _
-                  + "(Select Descripcion From TImpresoras  Where NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario))+ " _
-                  + "(Select Descripcion From TImpresoras  Where NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario Order By NumPosCarga Desc))  " _
-                  + "Else (Select Descripcion From TImpresoras  Where NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario)) End) " _
+                  + "Impresoras = (Case When (Select Count(*)  From TImpresoras  Where NumEs = TDispensarios.NumEs and NumImpresora in (Select NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario and NumEs = TDispensarios.NumEs))=2 then  " _
+                  + "(Select Descripcion From TImpresoras  Where NumEs = TDispensarios.NumEs and NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario and NumEs = TDispensarios.NumEs))+ " _
+                  + "(Select Descripcion From TImpresoras  Where NumEs = TDispensarios.NumEs and NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario and NumEs = TDispensarios.NumEs Order By NumPosCarga Desc))  " _
+                  + "Else (Select Descripcion From TImpresoras  Where NumEs = TDispensarios.NumEs and NumImpresora in (Select Top 1 NumImpresora From TPosCarga Where NumDispensario = TDispensarios.NumDispensario and NumEs = TDispensarios.NumEs)) End) " _
                   + "From TDispensarios Where NumDispensario > 0  Order By NumEs, NumDispensario "
 
             ' The query is kept in session so the grid can be rebound after a delete, since
@@ -169,6 +169,7 @@ Public Class listar_dispensarios
 
         Catch
             Transaccion.Rollback()
+            SQLConexion.Close()
             ' Response.Redirect ends the request, so after a rollback the later steps never run.
             Response.Redirect(Application("PaginaError") + "?back=-2&err=200&ref=" + Key)
         End Try
