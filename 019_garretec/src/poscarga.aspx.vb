@@ -101,6 +101,7 @@ Partial Public Class poscarga
 
 
             Catch
+                MiConexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
             End Try
 
@@ -117,6 +118,7 @@ Partial Public Class poscarga
                 MiDataReader.Close()
 
             Catch
+                MiConexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
             End Try
 
@@ -133,6 +135,7 @@ Partial Public Class poscarga
                 CModoOperacion.SelectedIndex = CModoOperacion.Items.IndexOf(CModoOperacion.Items.FindByValue("2"))
 
             Catch
+                MiConexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
             End Try
 
@@ -244,6 +247,8 @@ Partial Public Class poscarga
             MiComando.Connection = MiConexion
             MiComando.Transaction = MiTransaccion
         Catch
+            If MiConexion IsNot Nothing Then MiConexion.Close()
+            Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
         Try
@@ -258,7 +263,9 @@ Partial Public Class poscarga
 
             MiDataReader.Close()
         Catch
+            If MiDataReader IsNot Nothing Then MiDataReader.Close()
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -275,7 +282,9 @@ Partial Public Class poscarga
             ClavePemex1 = CStr(MiDataReader("ClavePemex"))
             MiDataReader.Close()
         Catch
+            If MiDataReader IsNot Nothing Then MiDataReader.Close()
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -289,7 +298,9 @@ Partial Public Class poscarga
             ClavePemex2 = CStr(MiDataReader("ClavePemex"))
             MiDataReader.Close()
         Catch
+            If MiDataReader IsNot Nothing Then MiDataReader.Close()
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -304,7 +315,9 @@ Partial Public Class poscarga
             ClavePemex3 = CStr(MiDataReader("ClavePemex"))
             MiDataReader.Close()
         Catch
+            If MiDataReader IsNot Nothing Then MiDataReader.Close()
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -370,7 +383,9 @@ Partial Public Class poscarga
             EstadoPemex = CStr(MiDataReader("Siglas"))
             MiDataReader.Close()
         Catch
+            If MiDataReader IsNot Nothing Then MiDataReader.Close()
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -413,6 +428,7 @@ Partial Public Class poscarga
 
         Catch
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
@@ -436,6 +452,7 @@ Partial Public Class poscarga
             MiComando.ExecuteNonQuery()
         Catch
             MiTransaccion.Rollback()
+            MiConexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=118&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Cadena_SQL))
         End Try
 
