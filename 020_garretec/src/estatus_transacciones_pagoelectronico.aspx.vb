@@ -132,7 +132,7 @@ Partial Class gasolinera_operacion_transaccionespagoelectronico_estatus_transacc
         ' A negative Minutes value moves the start back. For example, -5 gives the range from five
         ' minutes ago until now.
         Dim DTMenos As Date = DateAdd(DateInterval.Minute, Minutos, Now())
-        Dim DTAhora As Date = Now()
+        Dim DTAhora As Date = DateAdd(DateInterval.Minute, 1, Now())
 
         ' The culture's short date must be in day-month-year order to match the DATEFORMAT set in
         ' the query.
