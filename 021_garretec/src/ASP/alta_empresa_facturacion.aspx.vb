@@ -765,6 +765,7 @@ Public Class facturacion_alta_empresa_facturacion_aspx
             rsConfig = Me.Server.CreateObject("Adodb.recordset")
             Conn.ConnectionString = Me.Application("ConexionAsp")
             Conn.Open()
+            Try
             ' The left outer join gives one row per option granted to the user. A user with no
             ' options still yields one row, with Opcion NULL, so every Find misses. IsNumeric
             ' above guarantees CDbl does not throw here. PumpNumberEnabler is the same count on
@@ -923,7 +924,11 @@ Public Class facturacion_alta_empresa_facturacion_aspx
                 rsConfig.movenext()
             Loop
             rsConfig.close()
-            Conn.Close()
+            Finally
+                If rs.State = 1 Then rs.Close()
+                If rsConfig.State = 1 Then rsConfig.close()
+                Conn.Close()
+            End Try
         End If
         'Fin leer las opciones de autorizacion
         Me.WriteUTF8ResourceString(__w, 26730, 2494, False)
