@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Web.UI.WebControls
 Imports garretec.AccesoGarretec
 
@@ -92,7 +93,7 @@ Public Class listar_facturas
             CmmBD.Parameters.AddWithValue("@NombreMaquina", Request.ServerVariables.Item("REMOTE_HOST"))
             CmmBD.Parameters.AddWithValue("@NumEs", Session("NumEs").ToString)
             ' When no workstation matches the client host name and NumEs, Read returns False and
-            ' the field access throws. The empty catch leaves CNumEs blank.
+            ' the field access throws. The catch closes the reader and leaves CNumEs blank.
             DtrBD = CmmBD.ExecuteReader()
             DtrBD.Read()
             CNumEs.Text = DtrBD("NumEs")
@@ -100,6 +101,7 @@ Public Class listar_facturas
             DtrBD.Close()
         Catch
             'Sin datos
+            If DtrBD IsNot Nothing Then DtrBD.Close()
         End Try
         'Fin estacion --------------------------------------------------------------------
 
@@ -129,6 +131,7 @@ Public Class listar_facturas
             Loop
             DtrBD.Close()
         Catch
+            CnxBD.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
@@ -151,6 +154,7 @@ Public Class listar_facturas
                 CRFC.Text = DtrBD("RFC")
             Catch
                 'Sin datos en las tablas consultadas
+                CnxBD.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=160&ref=" + Request("NumEmpresa") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 DtrBD.Close()
@@ -219,6 +223,7 @@ Public Class listar_facturas
                 CFacturaInicial.Text = DtrBD("NumFacturaSerie") - 1
                 CFacturaFinal.Text = CFacturaInicial.Text
             Catch
+                CnxBD.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 DtrBD.Close()
@@ -236,7 +241,7 @@ Public Class listar_facturas
     ''' </summary>
     Private Function ValorNumerico(ByVal Valor As String) As String
         If IsNumeric(Valor) Then
-            Return Valor
+            Return CDbl(Valor).ToString("R", CultureInfo.InvariantCulture)
         End If
         Return "NULL"
     End Function
