@@ -93,6 +93,8 @@ Public Class selecciona_serie
             Me.CRazonSocialES.Text = Trim(CStr(dr("RazonSocial")))
             dr.Close()
         Catch
+            If dr IsNot Nothing Then dr.Close()
+            cn.Close()
             Response.Redirect("/garretec/gasolinera/estacionestrabajo/alta_estacion_trabajo.aspx")
         End Try
 
@@ -102,11 +104,12 @@ Public Class selecciona_serie
                     "NumArtFact=(Select NumArtFact From TTFormatoFactura Where NumFormatoFactura = TSeriesFact.NumFormatoFactura), " & _
                     "FormatoFactura=(Select Descripcion From TTFormatoFactura Where NumFormatoFactura = TSeriesFact.NumFormatoFactura) " & _
                     "From TSeriesFact " & _
-                    "Where 	(NumSerie = (Select NumSerie1 From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina) " & _
-                    "or NumSerie = (Select NumSerie2 From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina))" & _
+                    "Where 	(NumSerie = (Select NumSerie1 From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina and NumEs = @NumEs) " & _
+                    "or NumSerie = (Select NumSerie2 From TEstacionesTrabajo Where NombreMaquina = @NombreMaquina and NumEs = @NumEs))" & _
                     "and NumSerie > 0"
             da = New SqlClient.SqlDataAdapter(Sql, cn)
             da.SelectCommand.Parameters.AddWithValue("@NombreMaquina", Request.ServerVariables("REMOTE_HOST"))
+            da.SelectCommand.Parameters.AddWithValue("@NumEs", NumEs)
             ds = New DataSet
             da.Fill(ds, "TSeriesFact")
 
