@@ -92,6 +92,7 @@ Partial Class config_veeder
 				myDataReader.Close()
 			Catch
 
+				myConnection.Close()
 				Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
 			End Try
 
@@ -107,9 +108,11 @@ Partial Class config_veeder
 				myDataReader.Close()
 			Catch
 
+				myConnection.Close()
 				Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
 			End Try
 
+			Dim hayControlador As Boolean = False
 			Try
 				sql = "Select *, " & _
 				"TConsola=(Select Descripcion From TTipoConsolaTT " & _
@@ -121,7 +124,8 @@ Partial Class config_veeder
 				myCommand.Parameters.AddWithValue("@NumEs", Session("NumEs").ToString())
 				myDataReader = myCommand.ExecuteReader()
 
-				myDataReader.Read()
+				hayControlador = myDataReader.Read()
+				If hayControlador Then CNumControladorTanques.Text = myDataReader("NumControladorTanques").ToString()
 				LNumEs.Text = CStr(myDataReader("NumEs"))
 				LTipoConsolaTT.Text = CStr(myDataReader("TConsola"))
 				LDescripcion.Text = CStr(myDataReader("Descripcion"))
@@ -155,7 +159,7 @@ Partial Class config_veeder
 				PanelModificacion.Visible = True
 				' "-1" marks a new controller. BtnGuardar reads this text on postback to choose
 				' Insert over Update, so it must stay "-1" until a row exists.
-				CNumControladorTanques.Text = "-1"
+				If Not hayControlador Then CNumControladorTanques.Text = "-1"
 
 			Finally
 
@@ -266,6 +270,7 @@ Partial Class config_veeder
 			' Response.Redirect ends the request here, so none of the later statements run after a
 			' rollback.
 			TRANSACCION.Rollback()
+			myConnection.Close()
 			Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=El Numero de Tanque no pude ser Modificaco, <br>ya que hay registros relacionados con el&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
 		End Try
 
@@ -282,6 +287,7 @@ Partial Class config_veeder
 				myDataReader.Close()
 			Catch
 				TRANSACCION.Rollback()
+				myConnection.Close()
 				Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
 			End Try
 		End If
@@ -303,6 +309,7 @@ Partial Class config_veeder
 
 		Catch
 			TRANSACCION.Rollback()
+			myConnection.Close()
 			Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
 		End Try
 
