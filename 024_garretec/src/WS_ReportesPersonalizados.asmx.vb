@@ -59,13 +59,16 @@ Public Class WS_ReportesPersonalizados
         End Try
 
 
+        Try
         Cmd = New SqlCommand(Procedimiento, Cnn)
         DA = New SqlDataAdapter(Cmd)
         DA.SelectCommand.CommandType = CommandType.StoredProcedure
 
+        If Parametros IsNot Nothing Then
         For i = 0 To Parametros.Length - 1
             agregarParametroDA(Parametros(i).Nombre, Parametros(i).Valor, Parametros(i).Tipo, prm, DA)
         Next
+        End If
         Try
             DA.Fill(DS)
         Catch ex As Exception
@@ -78,6 +81,9 @@ Public Class WS_ReportesPersonalizados
         RespuestaWs.DS = DS
         RespuestaWs.Respuesta = "OK"
         Return RespuestaWs
+        Finally
+            Cnn.Close()
+        End Try
 
     End Function
 
