@@ -75,7 +75,9 @@ Public Module dibujar_tanques
         ObjetoBrush.Color = Color.Black
 
         For IntFor = 0 To 10
-            graph.DrawString(AjustarDerecha((IntFor * 10000).ToString(), 5) & "-", New Font("Verdana", AnchoLetra), ObjetoBrush, CInt(AnchoTanque * 0.01), (PosicionY + PosTanqueX) - CInt(Altura * IntFor) - (AnchoLetra / 2) - 4)
+            Using FuenteEscala As New Font("Verdana", AnchoLetra)
+                graph.DrawString(AjustarDerecha((IntFor * 10000).ToString(), 5) & "-", FuenteEscala, ObjetoBrush, CInt(AnchoTanque * 0.01), (PosicionY + PosTanqueX) - CInt(Altura * IntFor) - (AnchoLetra / 2) - 4)
+            End Using
         Next
         ObjetoBrush.Color = Color.LightGray
         graph.FillRectangle(ObjetoBrush, PosicionX, (PosicionY + PosTanqueX) - CInt(Volumen), PosTanqueY, CInt(Volumen))
@@ -128,18 +130,21 @@ Public Module dibujar_tanques
         End If
 
 
-        If Not Directory.Exists(Folder) Then
-            Try
-                Directory.CreateDirectory(Folder)
-            Catch
-                Return Err.Description
-            End Try
-        End If
-        bmp.Save(NombreArchivo, System.Drawing.Imaging.ImageFormat.Jpeg)
-        ObjetoBrush.Dispose()
-        Pinceles.Dispose()
-        graph.Dispose()
-        bmp.Dispose()
+        Try
+            If Not Directory.Exists(Folder) Then
+                Try
+                    Directory.CreateDirectory(Folder)
+                Catch
+                    Return Err.Description
+                End Try
+            End If
+            bmp.Save(NombreArchivo, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            ObjetoBrush.Dispose()
+            Pinceles.Dispose()
+            graph.Dispose()
+            bmp.Dispose()
+        End Try
         Return "OK"
 
     End Function
