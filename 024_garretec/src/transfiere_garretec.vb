@@ -25,6 +25,8 @@ Public Module transfiere_garretec
             Cnx.Open()
             cmd.Connection = Cnx
         Catch
+            ar.Close()
+            If Cnx IsNot Nothing Then Cnx.Close()
             Return "0"
         End Try
         ar.BaseStream.Seek(0, SeekOrigin.Begin)
@@ -33,9 +35,13 @@ Public Module transfiere_garretec
                 Contenido = Contenido & "<br>" & ar.ReadLine
                 Generales = Split(Contenido, ",")
             Catch
+                ar.Close()
+                Cnx.Close()
                 Return -1
             End Try
         End While
+        ar.Close()
+        Cnx.Close()
         Return Contenido   'Datos a Retornar
     End Function
 
