@@ -112,6 +112,7 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
                 Cuantos = 1
             End If
         Catch
+            oconn2.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
         Finally
             lee.Close()
@@ -123,6 +124,7 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
                 cmm2.ExecuteNonQuery()
                 LInfo.Text = "RECIEN SE ACABA DE CREAR LA TABLA DE LOS REPORTES PERSONALIZADOS"
             Catch
+                oconn2.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
             End Try
         End If
@@ -230,6 +232,8 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
                 cmm2.Parameters.Clear()
             Next
         Catch
+            oconn.Close()
+            oconn2.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
         End Try
         LInfo.Text = LInfo.Text & "<br>SINCRONIZACION TERMINADA"
