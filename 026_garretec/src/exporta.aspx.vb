@@ -60,18 +60,21 @@ Partial Class exporta
                     Archivo = Fso.CreateTextFile(Server.MapPath(AutoAbrir))
                 Catch
                     Label1.Text = "ERROR AL CREAR EL ARCHIVO"
+                    Exit Sub
                 End Try
 
                 Try
                     While dr.Read
                         Archivo.writeLine(dr.Item("Movim"))
                     End While
-                    Archivo.close()
                 Catch
                     Label1.Text = "ERROR AL LLENAR EL ARCHIVO"
+                    Exit Sub
+                Finally
+                    Archivo.close()
                 End Try
-                ' MapPath returns backslashes, which become forward slashes in the URL. This also
-                ' runs after a file error above.
+                ' MapPath returns backslashes, which become forward slashes in the URL. This
+                ' runs only after the file was written.
                 Response.Write("<script>location='/garretec/covesexe/wfm.dll/Archivo?archivo=" & Replace(Server.MapPath(AutoAbrir), "\", "/") & "';</script>")
             Catch
                 Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, SQL))
