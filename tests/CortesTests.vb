@@ -178,6 +178,19 @@ Public Class CortesTests
         Next
     End Sub
 
+    ' Un corte que no existe lleva a la pagina de error; cada consulta devuelve su conexion.
+    <Fact>
+    Public Sub LaConsultaDeUnCorteQueNoExisteDevuelveSuConexion()
+        Dim C = Cliente()
+        Entrar(C, Ruta & "corte_turno2.aspx?PosAut=665&FechaHasta=05%2F01%2F2026%2018%3A00")
+        Dim Abiertas As String = "Select count(*) From pg_stat_activity Where datname Is Not Null"
+        Dim Antes As Integer = CInt(Consultar(Abiertas).Rows(0)(0))
+        For i As Integer = 1 To 5
+            Assert.Contains("error.aspx", Pagina(C, "corte_turno_consulta.aspx?NumCorte=0").Headers.Location.ToString())
+        Next
+        Assert.InRange(CInt(Consultar(Abiertas).Rows(0)(0)), 0, Antes + 1)
+    End Sub
+
     ' Reglas: entran las ventas desde el ultimo corte (inclusive) hasta antes de FechaHasta; el
     ' siguiente corte parte del anterior; una posicion sin ventas sale en ceros; sin posiciones
     ' conocidas la vista previa regresa a corte_turno1.
