@@ -76,6 +76,17 @@ Public Class OperacionTests
         Assert.Equal(1, CInt(Dato("Select Count(*) From TBitacoraGarretec Where NumEstacionTrabajo = @p0 and Descripcion = 'Baja de Estacion Trabajo'", Num)))
     End Sub
 
+    ' Con una sola estacion no hay cambio de estacion que recargue las series: la primera carga ya
+    ' ofrece las suyas.
+    <Fact>
+    Public Sub AltaDeEstacionDeTrabajoOfreceLasSeriesDeLaUnicaEstacion()
+        Ejecutar("Delete TEstaciones Where NumEs = 1010 Delete TSeriesFact Where NumSerie = 803")
+        Ejecutar("Insert TSeriesFact (NumSerie, NumEs, Descripcion, NumFacturaSerie) Values (803, 1, 'S803', 3)")
+        Dim Alta = Leer(Sesion(), Estaciones & "alta_estacion_trabajo.aspx")
+        Ejecutar("Delete TSeriesFact Where NumSerie = 803")
+        Assert.Contains("value=""803""", Regex.Match(Alta, "<select name=""CNumSerie1"".*?</select>", RegexOptions.Singleline).Value)
+    End Sub
+
     ' Posicion 81 en autoservicio con la venta NumMov cargada; devuelve NumMov.
     Private Function Posicion(ByVal Estado As Integer, ByVal Prepago As Decimal) As Integer
         Productos()
