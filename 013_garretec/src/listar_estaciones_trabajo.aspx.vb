@@ -178,6 +178,7 @@ Public Class listar_estaciones_trabajo
             comm.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Con.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=200&ref=" & Key)
         End Try
         Try
@@ -195,6 +196,7 @@ Public Class listar_estaciones_trabajo
         Catch
             ' Rolling back here also undoes the delete above.
             Tran.Rollback()
+            Con.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=118&ref=&error=" & Err.Description & "&sql" & Sql)
         End Try
         Try
