@@ -152,6 +152,7 @@ Public Class corte_turno2
             Comando.ExecuteNonQuery()
         Catch
             trans.Rollback()
+            SourceConn.Close()
             Response.Redirect(Application.Item("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -162,7 +163,9 @@ Public Class corte_turno2
             NumCorteTurno = reader.Item("ident")
             reader.Close()
         Catch
+            If reader IsNot Nothing Then reader.Close()
             trans.Rollback()
+            SourceConn.Close()
             Response.Redirect(Application.Item("PaginaError") & "?back=-1&err=-1&error=" & QuitarCambioDeLinea(Err.Description, cmd))
         End Try
 
@@ -176,6 +179,7 @@ Public Class corte_turno2
                 Comando.ExecuteNonQuery()
             Catch
                 trans.Rollback()
+                SourceConn.Close()
                 Response.Redirect(Application.Item("PaginaError") & "?back=-1&err=380&error=" & QuitarCambioDeLinea(Err.Description, cmd))
             End Try
         Next
