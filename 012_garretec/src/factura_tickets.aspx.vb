@@ -133,6 +133,7 @@ Public Class factura_tickets
             End If
             Dr.Close()
         Catch
+            Con.Close()
             Session("Regresar") = "/garretec/facturacion/factura_tickets.aspx?NumEmpresa=" & Request("NumEmpresa") & "&NumMov=" & Request("NumMov")
             Response.Redirect("/garretec/facturacion/selecciona_serie.aspx")
         End Try
@@ -149,6 +150,8 @@ Public Class factura_tickets
             CNumEs.Text = Dr("NumEs")
             Dr.Close()
         Catch
+            Con.Close()
+            Response.Redirect("/garretec/gasolinera/estacionestrabajo/alta_estacion_trabajo.aspx")
         End Try
 
         If Not Page.IsPostBack Then
