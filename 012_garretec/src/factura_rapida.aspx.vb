@@ -123,6 +123,7 @@ Partial Class factura_rapida
             End If
             DRFac.Close()
         Catch
+            DbConn.Close()
             Session("Regresar") = "/garretec/facturacion/factura_rapida.aspx?NumEmpresa=" & Request("NumEmpresa")
             Response.Redirect("/garretec/facturacion/selecciona_serie.aspx")
         End Try
@@ -140,6 +141,8 @@ Partial Class factura_rapida
             CNumEs.Text = DRFac("NumEs")
             DRFac.Close()
         Catch
+            DbConn.Close()
+            Response.Redirect("/garretec/gasolinera/estacionestrabajo/alta_estacion_trabajo.aspx")
         End Try
 
         If Page.IsPostBack = False Then
@@ -543,8 +546,11 @@ Partial Class factura_rapida
                     If Left(MensajeWS, 2) = "00" Then
                         NameFile = Right(MensajeWS, MensajeWS.Length - 2)
                     End If
-                    If Left(MensajeWS, 2) = "01" Or Left(MensajeWS, 7) = "MENSAJE" Then
+                    If Left(MensajeWS, 2) = "01" Then
                         NameFile = "MENSAJE " & Right(MensajeWS, MensajeWS.Length - 2)
+                    End If
+                    If Left(MensajeWS, 7) = "MENSAJE" Then
+                        NameFile = "MENSAJE " & Right(MensajeWS, MensajeWS.Length - 7)
                     End If
                     Facturas.GenerarArchivoFactura(DirLocalPDF, Trim(CDescripcionSerie.Text), MensajeWS, Request.ServerVariables("REMOTE_ADDR"))
             End Select
