@@ -156,6 +156,28 @@ Public Class FacturacionTests
         Assert.Equal(15.0, CDbl(Consultar("Select Volumen From TArticulosFactura Where NumFactura = @p0 and NumSerie = 7001", Folio).Rows(0)(0)))
     End Sub
 
+    ' Dos cajas buscan los mismos tickets; la que factura despues no se los lleva a su factura.
+    <Fact>
+    Public Sub UnTicketYaFacturadoNoSeFacturaOtraVez()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Dos Cajas SA", 3)
+        Ejecutar("Insert TMovs (NumEs, NumPosCarga, Producto, TipoMov, Volumen, Precio, Monto, NumEmpresa, NumFactura) Values (1, 7, 7001, 2, 10, 20, 200, 0, 0)")
+        Dim T As Integer = CInt(Consultar("Select Max(NumMov) From TMovs").Rows(0)(0))
+        Dim Pagina As String = "/facturacion/factura_tickets.aspx?NumEmpresa=" & NumEmpresa
+        Dim Cajas As HttpClient() = {Cliente(), Cliente()}
+        Dim Html(1) As String
+        For i As Integer = 0 To 1
+            Html(i) = EntrarConSerie(Cajas(i), Pagina)
+            Html(i) = Enviar(Cajas(i), Pagina, Html(i), New Dictionary(Of String, String) From {{NombreDe(Html(i), "CFolios"), T.ToString}}, NombreDe(Html(i), "BtnFolios")).Content.ReadAsStringAsync().Result
+            Assert.Contains("F7 Magna", Html(i))
+        Next
+        Dim Folio As Integer = CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7001").Rows(0)(0))
+        Assert.Contains("listar_empresas_factura.aspx", Ubicacion(Enviar(Cajas(0), Pagina, Html(0), New Dictionary(Of String, String), NombreDe(Html(0), "BtnRealizarFactura"))))
+        Assert.Contains("error.aspx", Ubicacion(Enviar(Cajas(1), Pagina, Html(1), New Dictionary(Of String, String), NombreDe(Html(1), "BtnRealizarFactura"))))
+        Assert.Equal(Folio, CInt(Consultar("Select NumFactura From TMovs Where NumMov = @p0", T).Rows(0)(0)))
+        Assert.Equal(0, Consultar("Select * From TFacturas Where NumFactura = @p0 and NumSerie = 7001", Folio + 1).Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub AltaDeEmpresaYListaDeEmpresas()
         Dim C As HttpClient = Cliente()
