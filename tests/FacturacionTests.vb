@@ -336,6 +336,25 @@ Public Class FacturacionTests
         Assert.Equal(Folio, CInt(Consultar("Select NumFactura From TArticulosFactura Where NumSerie = 7101 and Descripcion = '7B Articulo 11'").Rows(0)(0)))
         Assert.Equal(Folio + 1, CInt(Consultar("Select NumFacturaSerie From TSeriesFact Where NumSerie = 7101").Rows(0)(0)))
     End Sub
+    ' Reimpresas con otro folio, cada factura se imprime con su propia fecha (formato 7001: fecha en el renglon 2).
+    <Fact>
+    Public Sub ReimpresionConOtroFolioImprimeCadaFacturaConSuFecha()
+        Preparar()
+        Dim NumEmpresa As Integer = Empresa("F7 Fechas SA", 3)
+        Ejecutar("Delete TFacturas Where NumSerie = 7001 and NumFactura In (31, 32) " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (31, 7001, @p0, '20260105 10:30', 'F7 Enero', 50, 50) " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (32, 7001, @p0, '20260210 09:00', 'F7 Febrero', 50, 50)", NumEmpresa)
+        Dim C As HttpClient = Cliente()
+        Const Pagina As String = "/facturacion/reimpresion.aspx?algo=2"
+        Dim Html As String = EntrarConSerie(C, "/facturacion/reimpresion.aspx")
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CSerie", "7001"}, {"CFacturaInicial", "31"}, {"CFacturaFinal", "32"}}, "BtnBuscarFacturas").Content.ReadAsStringAsync().Result
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String), "BtnRealizarFacturas").Content.ReadAsStringAsync().Result
+        Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"__EVENTTARGET", "Mensaje"}, {"__EVENTARGUMENT", "Y:"}})
+        Dim Impreso As String = File.ReadAllText(Path.Combine(Temporales, "FF7A.txt"))
+        Assert.Contains("05/01/2026", Impreso)
+        Assert.Contains("10/02/2026", Impreso)
+    End Sub
+
     ' Con solo los renglones de database/02_catalogos.sql (la estacion de trabajo de quien
     ' llama con las series 1 "A" y 2 "B", Magna con IEPS y el aceite 4 con su existencia) se vende a
     ' mano de contado y se factura en el mostrador.
