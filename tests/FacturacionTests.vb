@@ -310,6 +310,19 @@ Public Class FacturacionTests
         Assert.Matches("^ {59}7BA\d+\r\n    7B Reimpresion SA", Previa)
     End Sub
 
+    ' Un formato que ninguna serie usa se guarda sin vista previa y sin mandar a la pagina de error.
+    <Fact>
+    Public Sub UnFormatoSinSerieSeGuardaSinVistaPrevia()
+        Ejecutar("Delete TPosFactura Where NumFormatoFactura = 7103 Delete TTFormatoFactura Where NumFormatoFactura = 7103 " & _
+                 "Insert TTFormatoFactura (NumFormatoFactura, NumEs, Descripcion) Values (7103, 1, '7B Sin Serie')")
+        Dim C As HttpClient = Cliente()
+        Const Pagina As String = "/facturacion/formato_factura.aspx?NumFormatoFactura=7103"
+        Dim Html As String = Seguir(C, Entrar(C, Pagina))
+        Dim R As HttpResponseMessage = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{NombreDe(Html, "CFormatoFactura"), "7B Guardado"}}, NombreDe(Html, "BtnAceptar"))
+        Assert.Equal(HttpStatusCode.OK, R.StatusCode)
+        Assert.Equal("7B Guardado", Consultar("Select Descripcion From TTFormatoFactura Where NumFormatoFactura = 7103").Rows(0)(0).ToString().Trim())
+    End Sub
+
     <Fact>
     Public Sub ReimpresionConElMismoFolioYConOtroFolio()
         PrepararReimpresion()
