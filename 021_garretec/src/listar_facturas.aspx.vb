@@ -173,9 +173,8 @@ Public Class listar_facturas
                     "From TFacturas Where NumEmpresa = " & ValorNumerico(Request("NumEmpresa"))
 
             If IsNumeric(Session("FacturaInicial")) Then
-                ' The start value is concatenated only after IsNumeric passes. The end value goes
-                ' through ValorNumerico.
-                Sql &= " and NumFactura Between " & Session("FacturaInicial").ToString & " and " & ValorNumerico(Session("FacturaFinal").ToString)
+                ' Both values go through ValorNumerico.
+                Sql &= " and NumFactura Between " & ValorNumerico(Session("FacturaInicial").ToString) & " and " & ValorNumerico(Session("FacturaFinal").ToString)
                 CFacturaInicial.Text = Session("FacturaInicial")
                 CFacturaFinal.Text = Session("FacturaFinal")
             End If
