@@ -193,6 +193,25 @@ Public Class BombasTests
         Assert.Equal(1, Bitacora("Baja de Dispensario"))
     End Sub
 
+    ' El dispensario 41 y su posicion tambien en la estacion 2, con la impresora 42 de esa estacion:
+    ' cada renglon de la lista muestra la impresora de su estacion.
+    <Fact>
+    Public Sub LaListaDeDispensariosMuestraLaImpresoraDeSuEstacion()
+        Preparar(1)
+        Dim Estacion2 = "Delete TPosCarga Where NumEs = 2 and NumPosCarga = 41 Delete TDispensarios Where NumEs = 2 and NumDispensario = 41 Delete TImpresoras Where NumEs = 2 and NumImpresora in (41, 42)"
+        Ejecutar(Estacion2)
+        Try
+            Ejecutar("Insert TImpresoras (NumEs, NumImpresora, Descripcion) Values (2, 41, 'Impresora 41 E2'), (2, 42, 'Impresora 42 E2')")
+            Ejecutar("Insert TDispensarios (NumEs, NumDispensario, Descripcion) Values (2, 41, 'Dispensario 41 E2')")
+            Ejecutar("Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario, NumImpresora) Values (2, 41, 'Posicion 41 E2', 41, 42)")
+            Dim Renglones = Regex.Split(Leer(Entrar(Cliente(), Lista)), "<tr", RegexOptions.IgnoreCase)
+            Assert.Contains(">Impresora 41<", Renglones.First(Function(R) R.Contains(">Dispensario 41<")))
+            Assert.Contains(">Impresora 42 E2<", Renglones.First(Function(R) R.Contains(">Dispensario 41 E2<")))
+        Finally
+            Ejecutar(Estacion2)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub OcultaLasBajasQueNoProcedenYLlevaLosErroresASuPagina()
         Preparar(1)

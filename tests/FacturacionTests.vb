@@ -178,6 +178,23 @@ Public Class FacturacionTests
         Assert.Equal(0, Consultar("Select * From TFacturas Where NumFactura = @p0 and NumSerie = 7001", Folio + 1).Rows.Count)
     End Sub
 
+    ' La maquina de quien llama tambien es estacion de trabajo de la estacion 2 (series 1 y 2):
+    ' se eligen las series de la estacion de la sesion.
+    <Fact>
+    Public Sub LaMaquinaEnOtraEstacionNoCambiaLasSeriesAElegir()
+        Preparar()
+        Ejecutar("Delete TEstacionesTrabajo Where NombreMaquina = 'localhost' and NumEs = 2 " & _
+                 "Insert TEstacionesTrabajo (NumEs, NombreMaquina, Descripcion, NumSerie1, NumSerie2) Values (2, 'localhost', 'Caja E2', 1, 2)")
+        Try
+            Dim C As HttpClient = Cliente()
+            Dim Html As String = Seguir(C, Entrar(C, "/facturacion/listar_empresas_mantenimiento_facturas.aspx"))
+            Assert.Contains("F7B", Html)
+            Assert.DoesNotContain("<td>B</td>", Html)
+        Finally
+            Ejecutar("Delete TEstacionesTrabajo Where NombreMaquina = 'localhost' and NumEs = 2")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AltaDeEmpresaYListaDeEmpresas()
         Dim C As HttpClient = Cliente()

@@ -130,8 +130,14 @@ Public Class OperacionTests
     <Fact>
     Public Sub ConsolaDeAutoservicioRespetaElEstadoDeLaPosicion()
         Posicion(7, 0)
+        Ejecutar("Delete TPosCarga Where NumEs = 1 and NumPosCarga = 82 Insert TPosCarga (NumEs, NumPosCarga, Descripcion, ModoOperacion, EstadoActual, Producto, Monto, Volumen) Values (1, 82, 'PC 82', 3, 0, 3, 0, 0)")
         Dim C = Sesion()
         Dim Pantalla = Leer(C, Consola)
+        ' La posicion 82 sin comunicacion (estado 0) no muestra el estado de la 81 (Despachando).
+        Dim Estado82 = Regex.Match(Pantalla, "id='PC82'.*?<b>(.*?)</b>", RegexOptions.Singleline)
+        Ejecutar("Delete TPosCarga Where NumEs = 1 and NumPosCarga = 82")
+        Assert.True(Estado82.Success)
+        Assert.Equal("", Estado82.Groups(1).Value)
         Assert.Contains("No se puede hacer un Prepago a esta Posicion de Carga", Cuerpo(Enviar(C, Consola, Pantalla, Boton("BtnPrepago").Concat({"CMontoPrepago=100"}).ToArray())))
         Assert.Contains("Su estado no es Esperando", Cuerpo(Enviar(C, Consola, Pantalla, Boton("BtnCambio"))))
         Assert.Equal(0D, CDec(Dato("Select Prepago From TPosCarga Where NumEs = 1 and NumPosCarga = 81")))
@@ -237,11 +243,14 @@ Public Class OperacionTests
         Ejecutar("Insert TTransaccionesPagoElectronico (TipoTransaccion, Estado, Respuesta, Fecha, NumPosCarga, Producto, Volumen, Monto) Values (2, 6, 'R820', DateAdd(minute, -10, GetDate()), 82, 808, 10, 235)")
         Ejecutar("Insert TTransaccionesPagoElectronico (TipoTransaccion, Estado, Respuesta, Fecha, NumPosCarga, Producto, Volumen, Monto) Values (1, 6, 'R821', DateAdd(minute, -10, GetDate()), 82, 808, 10, 235)")
         Ejecutar("Insert TTransaccionesPagoElectronico (TipoTransaccion, Estado, Respuesta, Fecha, NumPosCarga, Producto, Volumen, Monto) Values (2, 6, 'R822', DateAdd(minute, -90, GetDate()), 82, 808, 10, 235)")
+        Ejecutar("Insert TTransaccionesPagoElectronico (TipoTransaccion, Estado, Respuesta, Fecha, NumPosCarga, Producto, Volumen, Monto) Values (2, 6, 'R823', GetDate(), 82, 808, 10, 235)")
         Dim C = Sesion()
         Dim Ruta = "/gasolinera/operacion/transaccionespagoelectronico/estatus_transacciones_pagoelectronico.aspx"
         Dim Lista = Leer(C, Ruta)
         ' Solo ventas (tipo 2) de la ultima hora.
         Assert.Contains("R820", Lista)
+        ' Tambien la de hace un momento.
+        Assert.Contains("R823", Lista)
         Assert.DoesNotContain("R821", Lista)
         Assert.DoesNotContain("R822", Lista)
         Assert.Contains("Caduc y Cancelada", Lista)
