@@ -141,6 +141,7 @@ Partial Class autoservicio_visual
             CNumEs.Text = Registro("NumEs")
             Registro.Close()
         Catch
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=18")
         End Try
 
