@@ -78,6 +78,7 @@ Partial Class listar_solo_facturas
             CNumEs.Text = LookupReader.Item("NumEs")
             LookupReader.Close()
         Catch
+            If LookupReader IsNot Nothing Then LookupReader.Close()
         End Try
         Command.Parameters.Clear()
 
@@ -103,6 +104,7 @@ Partial Class listar_solo_facturas
             End While
             LookupReader.Close()
         Catch
+            Connection.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
