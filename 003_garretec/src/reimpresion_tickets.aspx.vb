@@ -314,6 +314,11 @@ Public Class reimpresion_tickets
                     NumImpresora = 1
                 End Try
             Else
+                If CImpresora.SelectedItem Is Nothing Then
+                    Mensaje.ShowMessage("No hay Impresoras para la Estacion de Servicio")
+                    con.Close()
+                    Exit Sub
+                End If
                 NumImpresora = CImpresora.SelectedItem.Value
 
             End If
