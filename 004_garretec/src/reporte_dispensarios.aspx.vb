@@ -1568,6 +1568,7 @@ Partial Class reporte_dispensarios
 
 
                 Catch
+                    Archivo.Close()
                     Response.Redirect(Application("PaginaError") & "?back=-1&err=1106&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
                 End Try
 
@@ -1641,7 +1642,8 @@ Partial Class reporte_dispensarios
                     End If
 
                 Catch
-                    Response.Redirect(Application("PaginaError") & "?back=-1&err=1106&error=" & encripta.QuitarCambioDeLinea(Err.Description, Left(ArrayRenglon(15), 16)))
+                    Archivo.Close()
+                    Response.Redirect(Application("PaginaError") & "?back=-1&err=1106&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
                 End Try
 
             End While
