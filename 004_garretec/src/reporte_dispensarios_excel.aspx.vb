@@ -1057,6 +1057,7 @@ Partial Class reporte_dispensarios_excel
 
                 Catch
 
+                    FileToRead.Close()
                     Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=1106&error=" + QuitarCambioDeLinea(Err.Description, ""))
 
                 End Try
@@ -1141,6 +1142,7 @@ Partial Class reporte_dispensarios_excel
 
                 Catch
 
+                    FileToRead.Close()
                     Response.Redirect(Application.Item("PaginaError") + "?back=-1&err=1106&error=" + QuitarCambioDeLinea(Err.Description, ""))
 
                 End Try
