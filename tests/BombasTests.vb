@@ -130,6 +130,33 @@ Public Class BombasTests
     End Sub
 
     <Fact>
+    Public Sub ElTableroMuestraElVolumenConDosDecimales()
+        Preparar(1)
+        Dim C = Cliente()
+        Dim Html = Leer(Entrar(C, "/gasolinera/impresion_tickets/impresion_Tickets.aspx"))
+        ' Las cifras del volumen (5.5) de la posicion 41
+        Dim Posicion = Html.Substring(Html.IndexOf("CNumPosCarga.value = 41;"))
+        Posicion = Posicion.Substring(Posicion.IndexOf(">Volumen<"), Posicion.IndexOf("Posicion 41") - Posicion.IndexOf(">Volumen<"))
+        Assert.Equal("BlancoBlancoBlanco5Punto50", String.Join("", Regex.Matches(Posicion, "numeros/(\w+)\.jpg").Cast(Of Match).Select(Function(M) M.Groups(1).Value)))
+    End Sub
+
+    <Fact>
+    Public Sub ElTableroAvisaQueLaEstacionNoTieneImpresoras()
+        Ejecutar("Delete TImpresoras Where NumEs = 1049 Delete TPosCarga Where NumEs = 1049 Delete TEstaciones Where NumEs = 1049")
+        Ejecutar("Insert TEstaciones (NumEs, RazonSocial, Siglas, RFC, ClavePemex) Values (1049, 'Estacion 49', 'E49', 'SGA010101AB1', 'E00049')")
+        Ejecutar("Insert TPosCarga (NumEs, NumPosCarga, Descripcion, Producto) Values (1049, 49, 'Posicion 49', 1)")
+        Dim C = Cliente()
+        IniciarSesion(C, NumEs:="1049")
+        Dim Pagina = "/gasolinera/impresion_tickets/impresion_Tickets.aspx"
+        Dim Html = C.GetStringAsync(Url & Pagina).Result
+        Assert.Contains("document.forma.CNumPosCarga.value = 49;", Html)
+        ' Imprimir en otra impresora que la de la venta
+        Dim R = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CNumPosCarga", "49"}, {"ChkMismaImpresora", Nothing}, {"BtnImprimir", "Imprimir"}})
+        Ejecutar("Delete TPosCarga Where NumEs = 1049 Delete TEstaciones Where NumEs = 1049")
+        Assert.Contains("No hay Impresoras para la Estacion de Servicio", Leer(R))
+    End Sub
+
+    <Fact>
     Public Sub ModificaUnDispensario()
         Preparar(1)
         Dim C = Cliente()
