@@ -281,6 +281,15 @@ Public Class OperacionTests
     End Sub
 
     <Fact>
+    Public Sub ConsolaConTipoFueraDelCatalogoSeModificaSinDuplicarse()
+        Ejecutar("Delete TControladoresTanques Where NumEs = 1 Insert TControladoresTanques (NumEs, Descripcion, TipoConsolaTT) Values (1, 'Consola824', 99)")
+        Dim C = Sesion()
+        Dim Ruta = "/veeder-root/config_veeder.aspx"
+        Enviar(C, Ruta, Leer(C, Ruta), "CTipoConsolaTT=2", "CDescripcion=Consola824b", "CTimeOutTx=0", "CTimeOutRx=0", "BtnGuardar=Guardar")
+        Assert.Equal("1|Consola824b", CStr(Dato("Select LTrim(Str(Count(*))) + '|' + Max(Descripcion) From TControladoresTanques Where NumEs = 1")))
+    End Sub
+
+    <Fact>
     Public Sub InicioMuestraClientesSegunLaOpcion77YNoElAutoservicioSinSuCarpeta()
         Dim C = Sesion()
         Assert.Contains("id=""BtnClientes""", Leer(C, "/index.aspx"))
