@@ -140,6 +140,17 @@ Public Class ReportesPersonalizadosTests
     End Sub
 
     <Fact>
+    Public Sub ElMetodoWebCorreUnProcedimientoSinParametros()
+        Ejecutar("Create Procedure dbo.I9WsSin As Select Uno = 1")
+        Dim Contenido As New StringContent("<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" &
+            "<ReportePersonalizado xmlns=""http://tempuri.org/""><Procedimiento>I9WsSin</Procedimiento><Clave></Clave></ReportePersonalizado></soap:Body></soap:Envelope>", Text.Encoding.UTF8, "text/xml")
+        Contenido.Headers.Add("SOAPAction", """http://tempuri.org/ReportePersonalizado""")
+        Dim Xml As String = Cliente().PostAsync(Url & "/WS_ReportesPersonalizados.asmx", Contenido).Result.Content.ReadAsStringAsync().Result
+        Assert.Contains("<Respuesta>OK</Respuesta>", Xml)
+        Assert.Contains("<Uno>1</Uno>", Xml)
+    End Sub
+
+    <Fact>
     Public Sub LaSincronizacionCopiaLosProcedimientosALaBaseDeLaEstacion()
         Try
             Ejecutar("Drop Database I9EST")
