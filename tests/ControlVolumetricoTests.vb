@@ -176,4 +176,14 @@ Public Class ControlVolumetricoTests
         Assert.Equal("<br>1,25000,100<br>2,18000,0", transfiere_garretec.TransferirExistenciasTanques("datos", Conexion, NumEs, Server))
         Assert.Equal("0", transfiere_garretec.TransferirExistenciasTanques("datos", "data source=127.0.0.1,1;connect timeout=2", NumEs, Server))
     End Sub
+
+    <Fact>
+    Public Sub LaTransferenciaSinConexionSueltaElArchivo()
+        AppDomain.CurrentDomain.SetData(".appVPath", "/garretec")
+        Dim Server As HttpServerUtility = New HttpContext(New Peticion(Folder)).Server
+        Directory.CreateDirectory(Folder & "datos")
+        File.WriteAllLines(Folder & "datos/ExistenciasTanques.txt", {"1,25000,100"})
+        Assert.Equal("0", transfiere_garretec.TransferirExistenciasTanques("datos", "data source=127.0.0.1,1;connect timeout=2", NumEs, Server))
+        File.WriteAllLines(Folder & "datos/ExistenciasTanques.txt", {"2,18000,0"})
+    End Sub
 End Class
