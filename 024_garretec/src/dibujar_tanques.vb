@@ -226,18 +226,21 @@ Public Module dibujar_tanques
 
         ObjetoBrush.Color = Color.Black
 
-        If Not Directory.Exists(Folder) Then
-            Try
-                Directory.CreateDirectory(Folder)
-            Catch
-                Return Err.Description
-            End Try
-        End If
-        bmp.Save(NombreArchivo, System.Drawing.Imaging.ImageFormat.Jpeg)
-        ObjetoBrush.Dispose()
-        Pinceles.Dispose()
-        graph.Dispose()
-        bmp.Dispose()
+        Try
+            If Not Directory.Exists(Folder) Then
+                Try
+                    Directory.CreateDirectory(Folder)
+                Catch
+                    Return Err.Description
+                End Try
+            End If
+            bmp.Save(NombreArchivo, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            ObjetoBrush.Dispose()
+            Pinceles.Dispose()
+            graph.Dispose()
+            bmp.Dispose()
+        End Try
         Return "OK"
     End Function
 
