@@ -79,12 +79,13 @@ Public Module dibujar_tanques
                 graph.DrawString(AjustarDerecha((IntFor * 10000).ToString(), 5) & "-", FuenteEscala, ObjetoBrush, CInt(AnchoTanque * 0.01), (PosicionY + PosTanqueX) - CInt(Altura * IntFor) - (AnchoLetra / 2) - 4)
             End Using
         Next
+        Dim Fuente As New Font("Verdana", AnchoLetra)
         ObjetoBrush.Color = Color.LightGray
         graph.FillRectangle(ObjetoBrush, PosicionX, (PosicionY + PosTanqueX) - CInt(Volumen), PosTanqueY, CInt(Volumen))
 
         graph.FillRectangle(ObjetoBrush, 1, CInt(AltoTanque * 0.75), 10, 10)
         ObjetoBrush.Color = Color.Black
-        graph.DrawString("Capacidad: " & VolumenCapacidad.ToString, New Font("Verdana", AnchoLetra), ObjetoBrush, 12, (AltoTanque * 0.75) - 3)
+        graph.DrawString("Capacidad: " & VolumenCapacidad.ToString, Fuente, ObjetoBrush, 12, (AltoTanque * 0.75) - 3)
 
 
         ObjetoBrush.Color = ColorGasolina
@@ -92,7 +93,7 @@ Public Module dibujar_tanques
 
         graph.FillRectangle(ObjetoBrush, 1, CInt(AltoTanque * 0.75) + 15, 10, 10)
         ObjetoBrush.Color = Color.Black
-        graph.DrawString(Combustible & ": " & VolumenGasolina.ToString, New Font("Verdana", AnchoLetra), ObjetoBrush, 12, (AltoTanque * 0.75) + 15 - 3)
+        graph.DrawString(Combustible & ": " & VolumenGasolina.ToString, Fuente, ObjetoBrush, 12, (AltoTanque * 0.75) + 15 - 3)
 
 
         If VolumenAgua > 0 Then
@@ -100,7 +101,7 @@ Public Module dibujar_tanques
             graph.FillRectangle(ObjetoBrush, PosicionX, (PosicionY + PosTanqueX) - CInt(VolumenA), PosTanqueY, CInt(VolumenA))
             graph.FillRectangle(ObjetoBrush, 1, CInt(AltoTanque * 0.75) + 45, 10, 10)
             ObjetoBrush.Color = Color.Black
-            graph.DrawString("Agua: " & VolumenAgua.ToString, New Font("Verdana", AnchoLetra), ObjetoBrush, 12, (AltoTanque * 0.75) + 45 - 3)
+            graph.DrawString("Agua: " & VolumenAgua.ToString, Fuente, ObjetoBrush, 12, (AltoTanque * 0.75) + 45 - 3)
         End If
 
         If ColorGasolina.Name = "Black" Then
@@ -118,15 +119,17 @@ Public Module dibujar_tanques
         graph.DrawRectangle(Pinceles, 1, CInt(AltoTanque * 0.75) + 30, 10, 10)
         ObjetoBrush.Color = Color.Black
 
-        graph.DrawString("Fondaje: " & VolumenFondaje.ToString, New Font("Verdana", AnchoLetra), ObjetoBrush, 12, (AltoTanque * 0.75) + 30 - 3)
+        graph.DrawString("Fondaje: " & VolumenFondaje.ToString, Fuente, ObjetoBrush, 12, (AltoTanque * 0.75) + 30 - 3)
 
         ObjetoBrush.Color = Color.Black
-        graph.DrawString(Tanque, New Font("Verdana", AnchoLetra), ObjetoBrush, 1, 1)
-        graph.DrawString(Fecha, New Font("Verdana", AnchoLetra), ObjetoBrush, 1, AltoTanque - 12)
+        graph.DrawString(Tanque, Fuente, ObjetoBrush, 1, 1)
+        graph.DrawString(Fecha, Fuente, ObjetoBrush, 1, AltoTanque - 12)
 
 
         If Temperatura <> 0 Then
-            graph.DrawString("(" & Temperatura.ToString & " ºC)", New Font("Verdana", 7), ObjetoBrush, 1, 20)
+            Using FuenteTemperatura As New Font("Verdana", 7)
+                graph.DrawString("(" & Temperatura.ToString & " ºC)", FuenteTemperatura, ObjetoBrush, 1, 20)
+            End Using
         End If
 
 
@@ -140,6 +143,7 @@ Public Module dibujar_tanques
             End If
             bmp.Save(NombreArchivo, System.Drawing.Imaging.ImageFormat.Jpeg)
         Finally
+            Fuente.Dispose()
             ObjetoBrush.Dispose()
             Pinceles.Dispose()
             graph.Dispose()
