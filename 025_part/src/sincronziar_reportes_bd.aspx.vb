@@ -74,6 +74,7 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
             oconn2.Open()
             cmm2.Connection = oconn2
         Catch
+            oconn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
@@ -85,6 +86,8 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
             LRazonSocialES.Text = Trim(lee("RazonSocial"))
             lee.Close()
         Catch
+            oconn.Close()
+            oconn2.Close()
             Response.Redirect("/garretec/gasolinera/configuracion/estaciontrabajo/alta_estacion_trabajo.aspx")
         End Try
 
@@ -95,6 +98,7 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
             Datoscoves.DataSource = lee
             Datoscoves.DataBind()
         Catch
+            oconn2.Close()
             Response.Redirect(Application("PaginaError") + "?back=-2&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, sql))
         Finally
             lee.Close()
@@ -172,6 +176,7 @@ Partial Public Class reportes_reportespersonalizados_sincronziar_reportes_bd
             oconn2.Open()
             cmm2.Connection = oconn2
         Catch
+            oconn.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=0&ref=Base Datos: " + Application("BD") + ", Servidor: " + Application("Servidor") + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
