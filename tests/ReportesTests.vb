@@ -134,6 +134,20 @@ Public Class ReportesTests
     End Sub
 
     <Fact>
+    Public Sub Exportacion_SinArchivoAvisaYNoDescarga()
+        Dim Exporta As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "www", "garretec", "temporales", "EXPORTA.txt")
+        IO.File.Delete(Exporta)
+        IO.Directory.CreateDirectory(Exporta)
+        Try
+            Dim Html As String = Abrir("/exportar/exporta.aspx", "FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin))
+            Assert.Contains("ERROR AL CREAR EL ARCHIVO", Texto(Html))
+            Assert.DoesNotContain("location=", Html)
+        Finally
+            IO.Directory.Delete(Exporta)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Archivos_ListaLaCarpetaDeControlYSusSubcarpetas()
         Dim Carpeta As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ReportesTests).Assembly.Location), "..", "run", "controlvolumetrico")
         IO.File.WriteAllText(IO.Path.Combine(Carpeta, "I5prueba.txt"), "I5")
