@@ -815,6 +815,7 @@ Public Class reportes_reportespersonalizados_reportes_personalizados_aspx
             RS.Find("opcion=67", 0, 1, 1)
             If Not RS.eof Then
                 Opcion67 = True
+                ModoAutoservicio = RS("PumpNumberEnabler").Value
             End If
             RS.Find("opcion=69", 0, 1, 1)
             If Not RS.eof Then

@@ -712,6 +712,7 @@ Public Class gasolinera_corteturno_corte_turno_consulta_aspx
             RsOpciones.Find("opcion=67", 0, 1, 1)
             If Not RsOpciones.eof Then
                 Opcion67 = True
+                EstadoAutoservicio = RsOpciones("PumpNumberEnabler").Value
             End If
             RsOpciones.Find("opcion=69", 0, 1, 1)
             If Not RsOpciones.eof Then

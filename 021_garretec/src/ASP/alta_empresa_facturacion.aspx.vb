@@ -829,6 +829,7 @@ Public Class facturacion_alta_empresa_facturacion_aspx
             rs.Find("opcion=67", 0, 1, 1)
             If Not rs.eof Then
                 total_general = True
+                autoservicio = rs("PumpNumberEnabler").Value
             End If
             rs.Find("opcion=69", 0, 1, 1)
             If Not rs.eof Then

@@ -951,6 +951,7 @@ Public Class veeder_root_config_veeder_aspx
             Rs.Find("opcion=67", 0, 1, 1)
             If Not Rs.eof Then
                 Opcion67 = True
+                AutoservicioAbierto = Rs("PumpNumberEnabler").Value
             End If
             Rs.Find("opcion=69", 0, 1, 1)
             If Not Rs.eof Then
