@@ -86,6 +86,7 @@ Partial Class dispensario
                 CEstadoConexion.SelectedIndex = CEstadoConexion.Items.IndexOf(CEstadoConexion.Items.FindByValue(CStr(Lector.Item("EstadoConexion"))))
                 CTipoDisp.SelectedIndex = CTipoDisp.Items.IndexOf(CTipoDisp.Items.FindByValue(CStr(Lector.Item("TipoDisp"))))
             Catch ex As Exception
+                Conn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             Finally
                 Lector.Close()
@@ -98,6 +99,7 @@ Partial Class dispensario
                         " and NumEs = " & CInt(CNumEs.Text).ToString & " Order by NumPosCarga"
                 DoDataBind(Sql)
             Catch
+                Conn.Close()
                 Response.Redirect(Application("PaginaError") & "?back=-1&err=165&ref=Numero de Empresa: " & i.ToString & "&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
             End Try
         End If
@@ -146,6 +148,8 @@ Partial Class dispensario
             Comm.Connection = Conn
             Comm.Transaction = Trans
         Catch
+            If Conn IsNot Nothing Then Conn.Close()
+            Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" + encripta.QuitarCambioDeLinea(Err.Description, ""))
         End Try
 
         If CDireccionIP.Text = "" Then CDireccionIP.Text = " "
@@ -168,6 +172,7 @@ Partial Class dispensario
             Comm.ExecuteNonQuery()
         Catch
             Trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
         Try
@@ -177,6 +182,7 @@ Partial Class dispensario
             Comm.ExecuteNonQuery()
         Catch
             Trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-1&err=-1&ref=&error=" + encripta.QuitarCambioDeLinea(Err.Description, Sql))
         End Try
 
@@ -237,6 +243,7 @@ Partial Class dispensario
             Comm.ExecuteNonQuery()
         Catch
             Trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=200&ref=" + Key.ToString)
         End Try
 
@@ -247,6 +254,7 @@ Partial Class dispensario
             Comm.ExecuteNonQuery()
         Catch
             Trans.Rollback()
+            Conn.Close()
             Response.Redirect(Application("PaginaError") & "?back=-2&err=118&ref=&error=" + Err.Description + "&sql" + Sql)
         End Try
 
