@@ -265,6 +265,27 @@ Public Class BombasTests
     End Sub
 
     <Fact>
+    Public Sub SinLaEstacionGuardarUnaPosicionVaALaPaginaDeError()
+        ' La posicion 48 del dispensario 48 de la estacion 1048, que no esta en TEstaciones.
+        Dim Estacion = "Delete TPosCarga Where NumEs = 1048 Delete TEstaciones Where NumEs = 1048"
+        Ejecutar(Estacion)
+        Try
+            Ejecutar("Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario) Values (1048, 48, 'Posicion 48', 48)")
+            Dim C = Cliente()
+            Dim Errores = "/garretec/comunes/error.aspx?back=-1&err=-1&"
+            Dim Pagina = "/gasolinera/config_dispensarios/alta_poscarga.aspx?NumDispensario=48&NumEs=1048"
+            Dim R = Enviar(C, Pagina, Leer(Entrar(C, Pagina)), New Dictionary(Of String, String) From {{"CNumPosCarga", "49"}, {"CNumLadoDisp", "1"}, {"CDescripcion", "Posicion 49"}, {"BtnAceptar", "Aceptar"}})
+            Assert.StartsWith(Errores, R.Headers.Location.OriginalString)
+            Pagina = "/gasolinera/config_dispensarios/poscarga.aspx?NumEs=1048&NumDispensario=48&NumPosCarga=48"
+            R = Enviar(C, Pagina, C.GetStringAsync(Url & Pagina).Result, New Dictionary(Of String, String) From {{"CDescripcion", "Posicion 48b"}, {"BtnAceptar", "Aceptar"}})
+            Assert.StartsWith(Errores, R.Headers.Location.OriginalString)
+            Assert.Equal(0, Consultar("Select NumPosCarga From TPosCarga Where NumEs = 1048 and Descripcion <> 'Posicion 48'").Rows.Count)
+        Finally
+            Ejecutar(Estacion)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DaDeAltaUnaPosicionYEscribeSusArchivosDIS()
         Preparar(1)
         Dim Inicio = Now
