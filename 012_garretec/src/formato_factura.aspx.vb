@@ -421,11 +421,11 @@ Partial Class formato_factura
                         Response.Redirect(Application("PaginaError") + "?back=-1&err=911&ref=en el select case&error=" + encripta.QuitarCambioDeLinea(Err.Description, cmdStr))
                     Case Else
                         'Crea el archivo temporal que tendra el redireccionador
-                        Dim SrcFolderF2Xvariable As Object = Application("FolderFacturas") + "FacturaPrevia.txt"
-                        Dim fs2 As Object = CreateObject("Scripting.FileSystemObject")
-                        Dim a2 As Object = fs2.CreateTextFile(Server.MapPath(SrcFolderF2Xvariable))
-                        a2.writeLine(strHTML)
-                        a2.close()
+                        Dim Archivo As Object = Application("FolderFacturas") + "FacturaPrevia.txt"
+                        Dim FSO As Object = CreateObject("Scripting.FileSystemObject")
+                        Dim ArchivoTexto As Object = FSO.CreateTextFile(Server.MapPath(Archivo))
+                        ArchivoTexto.writeLine(strHTML)
+                        ArchivoTexto.close()
                 End Select
 
             Catch
