@@ -60,27 +60,25 @@ Public Class WS_ReportesPersonalizados
 
 
         Try
-        Cmd = New SqlCommand(Procedimiento, Cnn)
-        DA = New SqlDataAdapter(Cmd)
-        DA.SelectCommand.CommandType = CommandType.StoredProcedure
+            Cmd = New SqlCommand(Procedimiento, Cnn)
+            DA = New SqlDataAdapter(Cmd)
+            DA.SelectCommand.CommandType = CommandType.StoredProcedure
 
-        If Parametros IsNot Nothing Then
-        For i = 0 To Parametros.Length - 1
-            agregarParametroDA(Parametros(i).Nombre, Parametros(i).Valor, Parametros(i).Tipo, prm, DA)
-        Next
-        End If
-        Try
-            DA.Fill(DS)
-        Catch ex As Exception
+            If Parametros IsNot Nothing Then
+                For i = 0 To Parametros.Length - 1
+                    agregarParametroDA(Parametros(i).Nombre, Parametros(i).Valor, Parametros(i).Tipo, prm, DA)
+                Next
+            End If
+            Try
+                DA.Fill(DS)
+            Catch ex As Exception
+                RespuestaWs.DS = DS
+                RespuestaWs.Respuesta = ex.Message
+                Return RespuestaWs
+            End Try
             RespuestaWs.DS = DS
-            RespuestaWs.Respuesta = ex.Message
+            RespuestaWs.Respuesta = "OK"
             Return RespuestaWs
-        Finally
-            Cnn.Close()
-        End Try
-        RespuestaWs.DS = DS
-        RespuestaWs.Respuesta = "OK"
-        Return RespuestaWs
         Finally
             Cnn.Close()
         End Try
