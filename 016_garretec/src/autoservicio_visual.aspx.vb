@@ -71,24 +71,24 @@ Partial Class autoservicio_visual
         End Try
 
         Try
-        If Not Page.IsPostBack Then
-            DoDataBindPosiciones()
-            CNumPosCarga.Attributes.Add("onkeypress", "javascript: changeFocus('CMontoPrepago');")
-            CNumPosCarga.Attributes.Add("onfocus", "javascript: cambiaFocus('CNumPosCarga');")
-            CMontoPrepago.Attributes.Add("onfocus", "javascript: cambiaFocus('CMontoPrepago');")
-            Javascript.SetFocusControl("CNumPosCarga", Me.Page)
+            If Not Page.IsPostBack Then
+                DoDataBindPosiciones()
+                CNumPosCarga.Attributes.Add("onkeypress", "javascript: changeFocus('CMontoPrepago');")
+                CNumPosCarga.Attributes.Add("onfocus", "javascript: cambiaFocus('CNumPosCarga');")
+                CMontoPrepago.Attributes.Add("onfocus", "javascript: cambiaFocus('CMontoPrepago');")
+                Javascript.SetFocusControl("CNumPosCarga", Me.Page)
 
-            Dim Acceso As New AccesoGarretec
-            Select Case Acceso.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), 77)
-                Case 0 ' No tiene ningun permiso
-                    Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
-                Case 1 ' Puede ver 
-                Case -1 ' Solo puede lectura
-                    BtnCapturarVenta.Visible = False
-            End Select
-        End If
+                Dim Acceso As New AccesoGarretec
+                Select Case Acceso.Permiso(Application("Conexion"), Session("Usuario_GARRETEC"), 77)
+                    Case 0 ' No tiene ningun permiso
+                        Response.Redirect(Application("PaginaError") & "?back=-1&err=0&ref=Base Datos: " & Application("BD") & ", Servidor: " & Application("Servidor") & "&error=" & encripta.QuitarCambioDeLinea(Err.Description, ""))
+                    Case 1 ' Puede ver 
+                    Case -1 ' Solo puede lectura
+                        BtnCapturarVenta.Visible = False
+                End Select
+            End If
         Finally
-        Conn.Close()
+            Conn.Close()
         End Try
     End Sub
 

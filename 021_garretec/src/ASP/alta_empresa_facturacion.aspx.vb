@@ -766,165 +766,165 @@ Public Class facturacion_alta_empresa_facturacion_aspx
             Conn.ConnectionString = Me.Application("ConexionAsp")
             Conn.Open()
             Try
-            ' The left outer join gives one row per option granted to the user. A user with no
-            ' options still yields one row, with Opcion NULL, so every Find misses. IsNumeric
-            ' above guarantees CDbl does not throw here. PumpNumberEnabler is the same count on
-            ' every row.
-            Consulta = "Select Opcion , PumpNumberEnabler=(Select Count(*) From TPosCarga Where PumpNumberEnabler > 0) From TUsuariosGarretec left outer join TOpcionesAut on TUsuariosGarretec.NumUsuarioGarretec = TOpcionesAut.NumUsuario Where NumUsuarioGarretec = " & CDbl(Me.Session("Usuario_GARRETEC"))
-            ' CursorType 2 is adOpenDynamic and LockType 3 is adLockOptimistic; a dynamic cursor
-            ' supports Find with a bookmark start.
-            rs.Open(Consulta, Conn, 2, 3)
-            ' Each Find starts at the first record (Start 1 is adBookmarkFirst), searches forward
-            ' (SearchDirection 1) and skips none (SkipRecords 0). The result never depends on the
-            ' previous Find, so the order of these checks does not matter. When no row has the
-            ' option, the recordset is left at EOF and the flag stays unset.
-            rs.Find("opcion=11", 0, 1, 1)
-            If Not rs.EOF Then
-                CTipoPuntoVenta = True
-            End If
-            rs.Find("opcion=12", 0, 1, 1)
-            If Not rs.eof Then
-                totalizadores = True
-            End If
-            rs.Find("opcion=13", 0, 1, 1)
-            If Not rs.eof Then
-                usuarios = True
-            End If
-            rs.Find("opcion=14", 0, 1, 1)
-            If Not rs.eof Then
-                ncbitacora = True
-            End If
-            rs.Find("opcion=41", 0, 1, 1)
-            If Not rs.eof Then
-                puntos_venta = True
-            End If
-            rs.Find("opcion=42", 0, 1, 1)
-            If Not rs.eof Then
-                ventasc = True
-            End If
-            rs.Find("opcion=43", 0, 1, 1)
-            If Not rs.eof Then
-                talonario = True
-            End If
-            rs.Find("opcion=51", 0, 1, 1)
-            If Not rs.eof Then
-                caiveh = True
-            End If
-            rs.Find("opcion=53", 0, 1, 1)
-            If Not rs.eof Then
-                reporte53 = True
-            End If
-            rs.Find("opcion=55", 0, 1, 1)
-            If Not rs.eof Then
-                reportecrm = True
-            End If
-            rs.Find("opcion=57", 0, 1, 1)
-            If Not rs.eof Then
-                reportistica = True
-            End If
-            rs.Find("opcion=63", 0, 1, 1)
-            If Not rs.eof Then
-                tanques58 = True
-            End If
-            rs.Find("opcion=67", 0, 1, 1)
-            If Not rs.eof Then
-                total_general = True
-                autoservicio = rs("PumpNumberEnabler").Value
-            End If
-            rs.Find("opcion=69", 0, 1, 1)
-            If Not rs.eof Then
-                recepcion = True
-            End If
-            rs.Find("opcion=71", 0, 1, 1)
-            If Not rs.eof Then
-                modo_operacion = True
-            End If
-            rs.Find("opcion=73", 0, 1, 1)
-            If Not rs.eof Then
-                modo_venta = True
-            End If
-            rs.Find("opcion=75", 0, 1, 1)
-            If Not rs.eof Then
-                reporte_productos = True
-            End If
-            rs.Find("opcion=77", 0, 1, 1)
-            If Not rs.eof Then
-                Facturacion = True
-            End If
-            rs.Find("opcion=79", 0, 1, 1)
-            If Not rs.eof Then
-                Series = True
-            End If
-            rs.Find("opcion=83", 0, 1, 1)
-            If Not rs.eof Then
-                reimpresion = True
-            End If
-            rs.Find("opcion=89", 0, 1, 1)
-            If Not rs.eof Then
-                Fact_Mantto = True
-            End If
-            rs.Find("opcion=91", 0, 1, 1)
-            If Not rs.eof Then
-                facturacion_1por = True
-            End If
-            rs.Find("opcion=101", 0, 1, 1)
-            If Not rs.eof Then
-                FE_PreEmision = True
-            End If
-            rs.Find("opcion=139", 0, 1, 1)
-            If Not rs.eof Then
-                Monitoreo = True
-            End If
-            rs.Find("opcion=103", 0, 1, 1)
-            If Not rs.eof Then
-                Caratula = True
-            End If
-            rs.Find("opcion=105", 0, 1, 1)
-            If Not rs.eof Then
-                Reimpresion_Tickets = True
-            End If
-            rs.Find("opcion=107", 0, 1, 1)
-            If Not rs.eof Then
-                ReportesP = True
-            End If
-            rs.Find("opcion=109", 0, 1, 1)
-            If Not rs.eof Then
-                Comentarios = True
-            End If
-            rs.Find("opcion=110", 0, 1, 1)
-            If Not rs.eof Then
-                reportegenerales = True
-            End If
-            ' The permissions recordset is closed before the configuration query opens on the same
-            ' connection.
-            rs.Close()
-            ' SQL SUBSTRING is 1-based, so FE is the 13th character of Valor. A Valor shorter than
-            ' 13 characters gives an empty string and leaves invoicing off. Top 1 means the loop
-            ' below runs at most once.
-            Consulta = "Select Top 1 FE     = SUBSTRING(Valor           ,13, 1) From TConfiguracion Where Variable = 'CodigoProducto'"
-            ' Set before the query so that a missing CodigoProducto row leaves electronic
-            ' invoicing off. In that case MetodoFacturacionE keeps whatever the session already
-            ' held.
-            Me.Session("FacturacionElectronica") = "0"
-            rsConfig.Open(Consulta, Conn, 2, 3)
-            Do While Not rsConfig.EOF
-                ' Only '1' and '2' enable electronic invoicing. '1' also sets the method to
-                ' BUZONFISCAL, '2' leaves the method empty, and any other character turns
-                ' invoicing off and clears the method.
-                If rsConfig("FE").Value = "1" Or rsConfig("FE").Value = "2" Then
-                    Me.Session("FacturacionElectronica") = "1"
-                    If rsConfig("FE").Value = "1" Then
-                        Me.Session("MetodoFacturacionE") = "BUZONFISCAL"
+                ' The left outer join gives one row per option granted to the user. A user with no
+                ' options still yields one row, with Opcion NULL, so every Find misses. IsNumeric
+                ' above guarantees CDbl does not throw here. PumpNumberEnabler is the same count on
+                ' every row.
+                Consulta = "Select Opcion , PumpNumberEnabler=(Select Count(*) From TPosCarga Where PumpNumberEnabler > 0) From TUsuariosGarretec left outer join TOpcionesAut on TUsuariosGarretec.NumUsuarioGarretec = TOpcionesAut.NumUsuario Where NumUsuarioGarretec = " & CDbl(Me.Session("Usuario_GARRETEC"))
+                ' CursorType 2 is adOpenDynamic and LockType 3 is adLockOptimistic; a dynamic cursor
+                ' supports Find with a bookmark start.
+                rs.Open(Consulta, Conn, 2, 3)
+                ' Each Find starts at the first record (Start 1 is adBookmarkFirst), searches forward
+                ' (SearchDirection 1) and skips none (SkipRecords 0). The result never depends on the
+                ' previous Find, so the order of these checks does not matter. When no row has the
+                ' option, the recordset is left at EOF and the flag stays unset.
+                rs.Find("opcion=11", 0, 1, 1)
+                If Not rs.EOF Then
+                    CTipoPuntoVenta = True
+                End If
+                rs.Find("opcion=12", 0, 1, 1)
+                If Not rs.eof Then
+                    totalizadores = True
+                End If
+                rs.Find("opcion=13", 0, 1, 1)
+                If Not rs.eof Then
+                    usuarios = True
+                End If
+                rs.Find("opcion=14", 0, 1, 1)
+                If Not rs.eof Then
+                    ncbitacora = True
+                End If
+                rs.Find("opcion=41", 0, 1, 1)
+                If Not rs.eof Then
+                    puntos_venta = True
+                End If
+                rs.Find("opcion=42", 0, 1, 1)
+                If Not rs.eof Then
+                    ventasc = True
+                End If
+                rs.Find("opcion=43", 0, 1, 1)
+                If Not rs.eof Then
+                    talonario = True
+                End If
+                rs.Find("opcion=51", 0, 1, 1)
+                If Not rs.eof Then
+                    caiveh = True
+                End If
+                rs.Find("opcion=53", 0, 1, 1)
+                If Not rs.eof Then
+                    reporte53 = True
+                End If
+                rs.Find("opcion=55", 0, 1, 1)
+                If Not rs.eof Then
+                    reportecrm = True
+                End If
+                rs.Find("opcion=57", 0, 1, 1)
+                If Not rs.eof Then
+                    reportistica = True
+                End If
+                rs.Find("opcion=63", 0, 1, 1)
+                If Not rs.eof Then
+                    tanques58 = True
+                End If
+                rs.Find("opcion=67", 0, 1, 1)
+                If Not rs.eof Then
+                    total_general = True
+                    autoservicio = rs("PumpNumberEnabler").Value
+                End If
+                rs.Find("opcion=69", 0, 1, 1)
+                If Not rs.eof Then
+                    recepcion = True
+                End If
+                rs.Find("opcion=71", 0, 1, 1)
+                If Not rs.eof Then
+                    modo_operacion = True
+                End If
+                rs.Find("opcion=73", 0, 1, 1)
+                If Not rs.eof Then
+                    modo_venta = True
+                End If
+                rs.Find("opcion=75", 0, 1, 1)
+                If Not rs.eof Then
+                    reporte_productos = True
+                End If
+                rs.Find("opcion=77", 0, 1, 1)
+                If Not rs.eof Then
+                    Facturacion = True
+                End If
+                rs.Find("opcion=79", 0, 1, 1)
+                If Not rs.eof Then
+                    Series = True
+                End If
+                rs.Find("opcion=83", 0, 1, 1)
+                If Not rs.eof Then
+                    reimpresion = True
+                End If
+                rs.Find("opcion=89", 0, 1, 1)
+                If Not rs.eof Then
+                    Fact_Mantto = True
+                End If
+                rs.Find("opcion=91", 0, 1, 1)
+                If Not rs.eof Then
+                    facturacion_1por = True
+                End If
+                rs.Find("opcion=101", 0, 1, 1)
+                If Not rs.eof Then
+                    FE_PreEmision = True
+                End If
+                rs.Find("opcion=139", 0, 1, 1)
+                If Not rs.eof Then
+                    Monitoreo = True
+                End If
+                rs.Find("opcion=103", 0, 1, 1)
+                If Not rs.eof Then
+                    Caratula = True
+                End If
+                rs.Find("opcion=105", 0, 1, 1)
+                If Not rs.eof Then
+                    Reimpresion_Tickets = True
+                End If
+                rs.Find("opcion=107", 0, 1, 1)
+                If Not rs.eof Then
+                    ReportesP = True
+                End If
+                rs.Find("opcion=109", 0, 1, 1)
+                If Not rs.eof Then
+                    Comentarios = True
+                End If
+                rs.Find("opcion=110", 0, 1, 1)
+                If Not rs.eof Then
+                    reportegenerales = True
+                End If
+                ' The permissions recordset is closed before the configuration query opens on the same
+                ' connection.
+                rs.Close()
+                ' SQL SUBSTRING is 1-based, so FE is the 13th character of Valor. A Valor shorter than
+                ' 13 characters gives an empty string and leaves invoicing off. Top 1 means the loop
+                ' below runs at most once.
+                Consulta = "Select Top 1 FE     = SUBSTRING(Valor           ,13, 1) From TConfiguracion Where Variable = 'CodigoProducto'"
+                ' Set before the query so that a missing CodigoProducto row leaves electronic
+                ' invoicing off. In that case MetodoFacturacionE keeps whatever the session already
+                ' held.
+                Me.Session("FacturacionElectronica") = "0"
+                rsConfig.Open(Consulta, Conn, 2, 3)
+                Do While Not rsConfig.EOF
+                    ' Only '1' and '2' enable electronic invoicing. '1' also sets the method to
+                    ' BUZONFISCAL, '2' leaves the method empty, and any other character turns
+                    ' invoicing off and clears the method.
+                    If rsConfig("FE").Value = "1" Or rsConfig("FE").Value = "2" Then
+                        Me.Session("FacturacionElectronica") = "1"
+                        If rsConfig("FE").Value = "1" Then
+                            Me.Session("MetodoFacturacionE") = "BUZONFISCAL"
+                        Else
+                            Me.Session("MetodoFacturacionE") = ""
+                        End If
                     Else
+                        Me.Session("FacturacionElectronica") = "0"
                         Me.Session("MetodoFacturacionE") = ""
                     End If
-                Else
-                    Me.Session("FacturacionElectronica") = "0"
-                    Me.Session("MetodoFacturacionE") = ""
-                End If
-                rsConfig.movenext()
-            Loop
-            rsConfig.close()
+                    rsConfig.movenext()
+                Loop
+                rsConfig.close()
             Finally
                 If rs.State = 1 Then rs.Close()
                 If rsConfig.State = 1 Then rsConfig.close()
