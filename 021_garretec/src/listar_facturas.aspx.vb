@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Data.SqlClient
-Imports System.Globalization
 Imports System.Web.UI.WebControls
 Imports garretec.AccesoGarretec
 
@@ -240,7 +239,7 @@ Public Class listar_facturas
     ''' </summary>
     Private Function ValorNumerico(ByVal Valor As String) As String
         If IsNumeric(Valor) Then
-            Return CDbl(Valor).ToString("R", CultureInfo.InvariantCulture)
+            Return CDbl(Valor).ToString("R", Globalization.CultureInfo.InvariantCulture)
         End If
         Return "NULL"
     End Function
