@@ -51,6 +51,7 @@ Public Module corre_garretec
                     GenerarArchivoExistenciasTanques = "Existencias Tanques TFechasGarretec UPDATE"
                     Exit Function
                 End Try
+                Connectioncoves.Close()
                 GenerarArchivoExistenciasTanques = "Existencias Tanques OK"
             ElseIf StrResultado = "ERROR" Then
                 GenerarArchivoExistenciasTanques = "Existencias Tanques ERROR"
@@ -97,6 +98,7 @@ Public Module corre_garretec
                     GenerarArchivoEstadoTanques = "Alarmas Tanques TFechasGarretec UPDATE"
                     Exit Function
                 End Try
+                Connectioncoves.Close()
                 GenerarArchivoEstadoTanques = "Alarmas Tanques OK"
             ElseIf StrResultado = "ERROR" Then
                 GenerarArchivoEstadoTanques = "Alarmas Tanques ERROR"
@@ -138,7 +140,7 @@ Public Module corre_garretec
         End Try
         Try
             'buscamos cual es la menor que esta sin datos y ke sea mayor ala FechaInicial y menor a FechaFinal 
-            Movimiento = "Set DateFormat dmy Select FechaUltimaRecepcionConDatos = isnull(Max(FechaRecepcion), getdate()) From TRecepcion Where 	FechaRecepcion <isnull((Select Min(FechaRecepcion) From TRecepcion Where 	FechaRecepcion >  @FechaInicial and FechaRecepcion <= @FechaFinal and NumEs = " & NumEs & " and FechaDocumento is null), getdate()) and FechaRecepcion >  @FechaInicial and FechaRecepcion <= @FechaFinal and FechaDocumento is not null and NumEs = " & NumEs
+            Movimiento = "Set DateFormat dmy Select FechaUltimaRecepcionConDatos = isnull(Max(FechaRecepcion), case when exists (Select * From TRecepcion Where FechaRecepcion >  @FechaInicial and FechaRecepcion <= @FechaFinal and NumEs = " & NumEs & " and FechaDocumento is null) then Convert(datetime, @FechaInicial) else getdate() end) From TRecepcion Where 	FechaRecepcion <isnull((Select Min(FechaRecepcion) From TRecepcion Where 	FechaRecepcion >  @FechaInicial and FechaRecepcion <= @FechaFinal and NumEs = " & NumEs & " and FechaDocumento is null), getdate()) and FechaRecepcion >  @FechaInicial and FechaRecepcion <= @FechaFinal and FechaDocumento is not null and NumEs = " & NumEs
             Sqlcoves.CommandText = Movimiento
             Sqlcoves.Parameters.AddWithValue("@FechaInicial", If(FechaInicial, ""))
             Sqlcoves.Parameters.AddWithValue("@FechaFinal", If(FechaFinal, ""))
@@ -152,9 +154,10 @@ Public Module corre_garretec
             Exit Function
         End Try
 
-        ' When the range reaches past that reception, FechaFinal is cut back to it. Receptions
-        ' after the first undocumented one are then left out, and TFechasGarretec control 3 is moved
-        ' only that far, so the next run picks them up.
+        ' When the range reaches past that reception, FechaFinal is cut back to it, or to
+        ' FechaInicial when no documented reception comes before the first undocumented one.
+        ' Receptions after the first undocumented one are then left out, and TFechasGarretec
+        ' control 3 is moved only that far, so the next run picks them up.
         If CDate(FechaFinal) >= CDate(FechaUltimaRecepcionConDatos) Then
             FechaFinal = Fechas.FechaHoraMinutosSegundos(FechaUltimaRecepcionConDatos)
             FechaMenorRecepcionConDatos = True
@@ -187,6 +190,7 @@ Public Module corre_garretec
         Catch ex As Exception
             GenerarArchivoRecepcionTanques = "Recepciones Tanques ERROR"
         End Try
+        Connectioncoves.Close()
     End Function
     ''' <summary>
     ''' Writes the VTA sales file, summaries then details, and on success stores FechaFinal under
@@ -203,10 +207,10 @@ Public Module corre_garretec
             ' Summary lines begin "C|", one for each NumPosCarga and Producto. Each carries the
             ' sale count and the summed volume and amount, with fixed "0" and date fields. Rows
             ' with NumPosCarga 0 are excluded.
-            Movimiento = "Str(Count(*))+'|'+ Str((Select NumDispensario From TPosCarga Where NumPosCarga = TMovs.NumPosCarga),2)+'|' + Str(NumPosCarga,2)+'|'+ (Select ClavePemex From TProductos Where Producto = TMovs.Producto)+'|'+ Str(Sum(Volumen), 9, 3)+'|'+ '0|'+ Str(Sum(Monto), 12, 2)+'|'+ '0001-01-01 01:01:01.00|" & FechaDentro & "|' as Movimiento From TMovs Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumPosCarga > 0 and NumEs = " & NumEs & " Group By NumPosCarga, Producto"
+            Movimiento = "Str(Count(*))+'|'+ Str((Select NumDispensario From TPosCarga Where NumPosCarga = TMovs.NumPosCarga and NumEs = " & NumEs & "),2)+'|' + Str(NumPosCarga,2)+'|'+ (Select ClavePemex From TProductos Where Producto = TMovs.Producto)+'|'+ Str(Sum(Volumen), 9, 3)+'|'+ '0|'+ Str(Sum(Monto), 12, 2)+'|'+ '0001-01-01 01:01:01.00|" & FechaDentro & "|' as Movimiento From TMovs Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumPosCarga > 0 and NumEs = " & NumEs & " Group By NumPosCarga, Producto"
             ' Detail lines begin "D|", one per sale in date order. They are written after all
             ' summary lines.
-            Movimiento2 = "Str(NumMov, 10)+'|'+ Str((Select NumDispensario From TPosCarga Where NumPosCarga = TMovs.NumPosCarga),2)+'|'+ Str(NumPosCarga,2)+'|'+ Str((Select ClavePemex From TProductos Where Producto = TMovs.Producto),5)+'|'+ Str(Volumen, 9, 3)+'|'+ Str(Precio, 7, 2)+'|'+ Str(Monto, 12, 2)+'|'+ Convert(Char (22),Fecha,21)+'|" & FechaDentro & "|' as Movimiento From TMovs Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumPosCarga > 0 and NumEs = " & NumEs & " Order By Fecha"
+            Movimiento2 = "Str(NumMov, 10)+'|'+ Str((Select NumDispensario From TPosCarga Where NumPosCarga = TMovs.NumPosCarga and NumEs = " & NumEs & "),2)+'|'+ Str(NumPosCarga,2)+'|'+ Str((Select ClavePemex From TProductos Where Producto = TMovs.Producto),5)+'|'+ Str(Volumen, 9, 3)+'|'+ Str(Precio, 7, 2)+'|'+ Str(Monto, 12, 2)+'|'+ Convert(Char (22),Fecha,21)+'|" & FechaDentro & "|' as Movimiento From TMovs Where Fecha > @FechaInicial and Fecha <= @FechaFinal and NumPosCarga > 0 and NumEs = " & NumEs & " Order By Fecha"
             StrResultado = GenerarArchivoGeneral(Movimiento, Movimiento2, "", "C|", "D|", "VTA", Folder, StrConexionSql, NumEs, Serve, False, FechaInicial, FechaFinal)
             If StrResultado = "ok" Then
 
@@ -232,6 +236,7 @@ Public Module corre_garretec
                     GenerarArchivoMovsDisp = "Ventas Disp TFechasGarretec UPDATE"
                     Exit Function
                 End Try
+                Connectioncoves.Close()
                 GenerarArchivoMovsDisp = "Ventas Disp OK"
             ElseIf StrResultado = "ERROR" Then
                 GenerarArchivoMovsDisp = "Ventas Disp ERROR"
@@ -276,6 +281,7 @@ Public Module corre_garretec
                     GenerarArchivoEstadoDisp = "Alarma Disp TFechasGarretec UPDATE"
                     Exit Function
                 End Try
+                Connectioncoves.Close()
                 GenerarArchivoEstadoDisp = "Alarmas Disp OK"
             ElseIf StrResultado = "ERROR" Then
                 GenerarArchivoEstadoDisp = "Alarmas Disp ERROR"
