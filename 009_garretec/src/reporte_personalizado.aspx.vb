@@ -201,7 +201,6 @@ Public Class reporte_personalizado
                 Select Case Tipo
                     Case "TMovs"
                         SQL = "Exec dbo.ReportePersonalizadoMovs " & CLng(Request("TipoReporte").ToString) & "--, '" & Session("BD") & "'"
-                        Titulo.Text = SQL
                     Case "TFacturas"
                         SQL = "Exec dbo.ReportePersonalizadoFacts " & CLng(Request("TipoReporte").ToString) & "--, '" & Session("BD") & "'"
                 End Select
