@@ -71,9 +71,10 @@ Partial Class reporte_dispensarios_excel
         ' comma is lost.
         Sup1 = Regex.Replace(Request("PosCargas") & "", "[^0-9,]", "")
         VentasCanceladas = Request("Canceladas")
-        ' Consumio is a Double filled by implicit conversion. Text that is not a number, including
-        ' an empty string, throws here, outside any Try, and it is read for every report.
-        Consumio = Request("Consumio")
+        ' Consumio is a Double filled by implicit conversion, and stays 0 when the field is blank or
+        ' missing. Other text that is not a number throws here, outside any Try, and it is read for
+        ' every report.
+        If Request("Consumio") <> "" Then Consumio = Request("Consumio")
 
         ' Encoded because the dates come straight from the request and the page is rendered as
         ' HTML.
@@ -404,7 +405,7 @@ Partial Class reporte_dispensarios_excel
                 sql3 = ""
                 Titulo.Text = "Movimientos Depurados"
 
-            Case "10"
+            Case "11"
                 sql1 = "Set DateFormat dmy " + _
                             "Select NumEs, Dispensario=(Select Descripcion " + _
                                             "From TDispensarios " + _
@@ -1328,7 +1329,7 @@ Partial Class reporte_dispensarios_excel
     ''' For each product with Tipo 1 and Producto above 0, VolumenTotal sums all sales and
     ''' VolumenSAT only those with Cancelado = 0. Diferencia is therefore the cancelled volume and
     ''' Porcentaje its share: 1000 and 950 give 50.00 and "5.00 %". It opens its own connection from
-    ''' Application("Conexion"). A Sum over no rows is NULL, not 0.
+    ''' Application("Conexion"). A Sum over no rows is NULL, which isnull turns into 0.
     ''' </summary>
     Protected Function ResumenVentas(ByVal FechaInicial As String, ByVal FechaFinal As String) As ICollection
 
@@ -1362,9 +1363,9 @@ Partial Class reporte_dispensarios_excel
         Try
             sql1 = "Set Dateformat dmy " + _
                   "Select Descripcion, " + _
-                  "VolumenTotal=(Select Sum(Volumen) From TMovs Where 	Producto = TProductos.Producto and " + _
-                  "NumPosCarga > 0 and Fecha Between @FechaInicial and @FechaFinal), " + _
-                  "VolumenSAT=(Select Sum(Volumen) From TMovs Where 	Producto = TProductos.Producto and NumPosCarga > 0 and Fecha Between @FechaInicial and @FechaFinal and Cancelado = 0) " + _
+                  "VolumenTotal=isnull((Select Sum(Volumen) From TMovs Where 	Producto = TProductos.Producto and " + _
+                  "NumPosCarga > 0 and Fecha Between @FechaInicial and @FechaFinal), 0), " + _
+                  "VolumenSAT=isnull((Select Sum(Volumen) From TMovs Where 	Producto = TProductos.Producto and NumPosCarga > 0 and Fecha Between @FechaInicial and @FechaFinal and Cancelado = 0), 0) " + _
                   "From TProductos Where Tipo = 1 and Producto > 0 Order by Producto"
             cm.CommandText = sql1
             cm.Parameters.AddWithValue("@FechaInicial", FechaInicial & "")
