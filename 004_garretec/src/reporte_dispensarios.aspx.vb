@@ -67,7 +67,8 @@ Partial Class reporte_dispensarios
         Dim PosCargas As String = SoloNumeros(Request("PosCargas"))
         Dim PosCarga As String = SoloNumeros(Request("PosCarga"))
         Dim Canceladas As String = SoloNumeros(Request("Canceladas"))
-        Dim Consumio As Double = Request("Consumio")
+        Dim Consumio As Double
+        If Request("Consumio") <> "" Then Consumio = Request("Consumio")
         Dim TipoTTFactura As String = SoloNumeros(Request("TTFactura"))
         Dim TipoVentasSAT As String = "6,7"
         Dim MesFE As Integer = CInt(Request("MesFE"))
