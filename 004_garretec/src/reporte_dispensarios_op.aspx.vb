@@ -52,10 +52,10 @@ Partial Public Class reporte_dispensarios_op
         Condiciones.EmpresaFinal = Request("EmpresaFinal")
         Condiciones.PosCargas = Request("PosCargas")
         ' PosCarga and Consumio are converted directly, so a non-numeric value makes the
-        ' conversion throw.
+        ' conversion throw. A blank Consumio leaves it at 0.
         Condiciones.PosCarga = CInt(Request("PosCarga"))
         Condiciones.Canceladas = Request("Canceladas")
-        Condiciones.Consumio = CDbl(Request("Consumio"))
+        If Request("Consumio") <> "" Then Condiciones.Consumio = CDbl(Request("Consumio"))
         Condiciones.TipoFactura = Request("TTFactura")
         Condiciones.Ventas = Request("Ventas")
 
@@ -178,7 +178,7 @@ Partial Public Class reporte_dispensarios_op
                 'Movimientos Depurados
                 Datos.DataSource = Reportes.ReporteMovimientosDepurados(Condiciones)
                 Titulo.Text = "Movimientos Depurados"
-            Case "10"
+            Case "11"
                 'Reporte de Cambio de Estado en Dispensarios
                 Datos.DataSource = Reportes.ReporteAlarmaDispensarios(Condiciones)
                 Titulo.Text = "Reporte de Cambio de Estado en Dispensarios"
