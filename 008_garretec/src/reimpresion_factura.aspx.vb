@@ -72,13 +72,15 @@ Public Class reimpresion_factura
             NumEs = CInt(RS("NumEs"))
             RS.Close()
         Catch
-            RS.Close()
+            If RS IsNot Nothing Then RS.Close()
+            Conexion.Close()
+            Response.Redirect("/garretec/gasolinera/estacionestrabajo/alta_estacion_trabajo.aspx")
         End Try
 
         If Request("NuevoFolio") = "1" Then
             NuevoFolio = True
             Try
-                strsql = "Select 	NumSerie, Descripcion, NumFacturaSerie From TSeriesFact " &
+                strsql = "Select 	NumSerie, Descripcion, NumFacturaSerie From TSeriesFact With (UpdLock) " &
                         "Where NumSerie = " + (Session("NumSerie1"))
                 Comando.CommandText = strsql
                 RS = Comando.ExecuteReader()
@@ -147,6 +149,7 @@ Public Class reimpresion_factura
                 Comando.ExecuteNonQuery()
             Catch
                 Tran.Rollback()
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=118&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -156,6 +159,7 @@ Public Class reimpresion_factura
                 Comando.ExecuteNonQuery()
             Catch
                 Tran.Rollback()
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=118&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -165,6 +169,7 @@ Public Class reimpresion_factura
                 Comando.ExecuteNonQuery()
             Catch
                 Tran.Rollback()
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=118&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -174,6 +179,7 @@ Public Class reimpresion_factura
                 Comando.ExecuteNonQuery()
             Catch
                 Tran.Rollback()
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=118&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -186,6 +192,7 @@ Public Class reimpresion_factura
                 CDescripcionSerie.Text = CStr(RS("Descripcion"))
                 RS.Close()
             Catch
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -197,6 +204,7 @@ Public Class reimpresion_factura
                 FechaEmisionOriginal = FormatDateTime(CDate(RS("Fecha_Emision")), DateFormat.ShortDate) & " " & FormatDateTime(CDate(RS("Fecha_Emision")), DateFormat.ShortTime)
                 RS.Close()
             Catch
+                Conexion.Close()
                 Response.Redirect(Application("PaginaError") + "?back=-1&err=-1&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
             End Try
 
@@ -209,6 +217,7 @@ Public Class reimpresion_factura
             Comando.ExecuteNonQuery()
         Catch
             Tran.Rollback()
+            Conexion.Close()
             Response.Redirect(Application("PaginaError") + "?back=-1&err=118&ref=ReImpresion de Factura: " + Serie_Factura + "&error=" + encripta.QuitarCambioDeLinea(Err.Description, strsql))
         End Try
 
