@@ -171,17 +171,14 @@ namespace garretec
             SqlDataReader reader = null;
             string Sql = "";
             string connectionString = Conversions.ToString(this.Application["Conexion"]);
-            // The start time is dropped here, so the length check on CHoraInicial changes nothing.
+            // The start time is read as in the other two searches, so all three cover one range.
             if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(Strings.Len(RuntimeHelpers.GetObjectValue(this.CHoraInicial.Text)), 4, false)))
             {
-                newValue = this.CFechaInicial.Text + " 00:00";
+                newValue = this.CFechaInicial.Text + " " + Strings.Left(this.CHoraInicial.Text, 2) + ":" + Strings.Right(this.CHoraInicial.Text, 2);
             }
             else
             {
-                // Both branches use midnight, so BuscarFacturas ignores CHoraInicial. Its range
-                // starts at the start of the chosen day, while the other two searches use the
-                // typed start time.
-                newValue = this.CFechaInicial.Text + " 00:00";
+                newValue = this.CFechaInicial.Text + " " + Strings.Left(this.CHoraInicial.Text, 1) + ":" + Strings.Right(this.CHoraInicial.Text, 2);
             }
             if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(Strings.Len(RuntimeHelpers.GetObjectValue(this.CHoraFinal.Text)), 4, false)))
             {
