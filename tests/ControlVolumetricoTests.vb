@@ -102,12 +102,47 @@ Public Class ControlVolumetricoTests
         End Try
     End Sub
 
+    ' Sin recepcion documentada antes de la primera sin documento, el rango se corta en
+    ' FechaInicial: no se manda nada y la fecha de control no se mueve.
+    <Fact>
+    Public Sub RecepcionSinDocumentoAlPrincipioNoSeManda()
+        Dim Cultura As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("es-MX")
+        Try
+            Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion) Values (1010, 1, 'DR', 8000, '20100301 11:00')")
+            Ejecutar("Insert TRecepcion (NumEs, NumTanque, TipoRegistro, VolumenRecepcion, FechaRecepcion, FechaDocumento) Values (1010, 1, 'DR', 8000, '20100301 12:00', '20100228')")
+            Assert.Equal("Recepciones Tanques OK", corre_garretec.GenerarArchivoRecepcionTanques("01/03/2010 09:00:00", "01/03/2010 13:00:00", Folder, Conexion, NumEs, Nothing))
+            Assert.Empty(Directory.GetFiles(Folder, "*REC*", SearchOption.AllDirectories))
+            Assert.Equal(New Date(2010, 3, 1, 9, 0, 0), FechaControl(3))
+        Finally
+            Thread.CurrentThread.CurrentCulture = Cultura
+        End Try
+    End Sub
+
+    ' Cada corrida devuelve sus conexiones: con dos en el pool, la de recepciones, que usa dos a la
+    ' vez, las halla libres despues de cada una de las otras y de si misma.
+    <Fact>
+    Public Sub LasCorridasDevuelvenSusConexiones()
+        Dim Dos As String = Conexion & ";Max Pool Size=2;Connect Timeout=3"
+        Dim Recepciones As Func(Of String) = Function() corre_garretec.GenerarArchivoRecepcionTanques("01/06/2010 00:00:00", "02/06/2010 00:00:00", Folder, Dos, NumEs, Nothing)
+        Assert.Equal("Existencias Tanques OK", corre_garretec.GenerarArchivoExistenciasTanques("01/06/2010 00:00:00", "02/06/2010 00:00:00", Folder, Dos, NumEs, Nothing))
+        Assert.Equal("Recepciones Tanques OK", Recepciones())
+        Assert.Equal("Alarmas Tanques OK", corre_garretec.GenerarArchivoEstadoTanques("01/06/2010 00:00:00", "02/06/2010 00:00:00", Folder, Dos, NumEs, Nothing))
+        Assert.Equal("Recepciones Tanques OK", Recepciones())
+        Assert.Equal("Ventas Disp OK", corre_garretec.GenerarArchivoMovsDisp("01/06/2010 00:00:00", "02/06/2010 00:00:00", Folder, Dos, NumEs, Nothing))
+        Assert.Equal("Recepciones Tanques OK", Recepciones())
+        Assert.Equal("Alarmas Disp OK", corre_garretec.GenerarArchivoEstadoDisp("01/06/2010 00:00:00", "02/06/2010 00:00:00", Folder, Dos, NumEs, Nothing))
+        Assert.Equal("Recepciones Tanques OK", Recepciones())
+    End Sub
+
     <Fact>
     Public Sub VentasEscribenResumenPorPosicionYProductoYLuegoElDetalle()
         Dim Sql As String = "Insert TMovs (NumEs, NumPosCarga, Producto, Volumen, Precio, Monto, Fecha) Values (1010, @p0, 1010, @p1, 10, @p2, @p3)"
         Ejecutar(Sql, 10, 20, 200, New Date(2010, 2, 1, 10, 0, 0))
         Ejecutar(Sql, 10, 40, 400, New Date(2010, 2, 1, 11, 0, 0))
         Ejecutar(Sql, 0, 5, 50, New Date(2010, 2, 1, 11, 30, 0))
+        ' Otra estacion con la misma posicion de carga no cambia el dispensario.
+        Ejecutar("Delete TPosCarga Where NumEs = 1011 Insert TPosCarga (NumEs, NumPosCarga, Descripcion, NumDispensario) Values (1011, 10, 'PC 10 E11', 6)")
         Dim Movs As DataTable = Consultar("Select NumMov From TMovs Where NumEs = 1010 and NumPosCarga = 10 Order By Fecha")
         Assert.Equal("Ventas Disp OK", corre_garretec.GenerarArchivoMovsDisp("01/02/2010 00:00:00", "02/02/2010 00:00:00", Folder, Conexion, NumEs, Nothing))
         Dim L() As String = Renglones("VTA")
