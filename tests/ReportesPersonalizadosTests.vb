@@ -59,6 +59,8 @@ Public Class ReportesPersonalizadosTests
         Dim Excel As HttpResponseMessage = Enviar(C, Destino.Substring("/garretec".Length), Reporte, "__EVENTTARGET", "LinkExcel")
         Assert.Equal("application/vnd.ms-excel", Excel.Content.Headers.ContentType.MediaType)
         Assert.Contains("I9 Premium", Excel.Content.ReadAsStringAsync().Result)
+        ' El titulo es la descripcion del formato.
+        Assert.Contains("I9 Ventas del periodo", T)
         Assert.Contains("Periodo: 01/09/2019 00:00:00 - 30/09/2019 23:59:00", T)
         Assert.Matches("(?i)Fecha Producto Litros Importe 10/09/2019 I9 Magna 10 190[.,]5.* 20/09/2019 I9 Premium 20 420", T)
         Assert.DoesNotContain("999", T)
