@@ -252,4 +252,32 @@ Public Class ReportesTests
         Assert.Contains("Total 3,100.00", Op("20"))
         Assert.Contains("1 5509 51 05/05/2005 10:00:00 Depurado I5", Op("9"))
     End Sub
+
+    ' Tipo 11 de la hoja de Excel y del visor op: cambios de estado en dispensarios.
+    <Fact>
+    Public Sub Excel_CambiosDeEstadoEnDispensarios()
+        Sembrar()
+        Ejecutar("Delete TEstadosDispensarios Where NumEs = 1 and Descripcion = 'Cambio I5' " & _
+                 "Insert TEstadosDispensarios (NumEs, NumDispensario, NumPosCarga, NumManguera, Descripcion, ModoOperacion, Fecha) Values (1, 1, 51, 1, 'Cambio I5', 4, @p0)", New Date(2005, 5, 5, 9, 0, 0))
+        Dim Periodo As String = "TipoReporte=11&NumEs=1&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)
+        Assert.Contains("1 Dispensario 1 PC I5 1 Cambio I5 Mantenimiento", Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", Periodo)))
+        Assert.Contains("Reporte de Cambio de Estado en Dispensarios", Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", Periodo)))
+    End Sub
+
+    ' Consumio en blanco vale 0 en el visor, su hoja de Excel y el visor op.
+    <Fact>
+    Public Sub ConsumioEnBlanco_NoDetieneElReporte()
+        Dim Periodo As String = "TipoReporte=3&Consumio=&NumEs=1&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)
+        Assert.Contains("150.00 $3,100.00", Reporte("3", "&Consumio="))
+        Assert.Contains("150.00 $3,100.00", Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", Periodo)))
+        Assert.Matches("Magna I5 . 100\.00 \$2,000\.00", Texto(Abrir("/dispensarios/reporte_dispensarios_op.aspx", Periodo)))
+    End Sub
+
+    ' Resumen de ventas de la hoja de Excel: los productos sin ventas en el periodo salen en 0.
+    <Fact>
+    Public Sub Excel_ResumenVentasConProductosSinVentas()
+        Dim T As String = Texto(Abrir("/dispensarios/reporte_dispensarios_excel.aspx", "TipoReporte=16&NumEs=1&FechaInicial=" & Uri.EscapeDataString(Ini) & "&FechaFinal=" & Uri.EscapeDataString(Fin)))
+        Assert.Contains("PREMIUM 0.00 0.00", T)
+        Assert.Contains("Magna I5 110.00 100.00 10.00 9.09 %", T)
+    End Sub
 End Class
