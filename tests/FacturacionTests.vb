@@ -455,4 +455,34 @@ Public Class FacturacionTests
         Assert.Matches("^ {59}F7B15\r\n", File.ReadAllText(Path.Combine(Temporales, "FF7B.txt")))
         Assert.Equal(0, CInt(Consultar("Select Cancelada From TFacturas Where NumFactura = 15 and NumSerie = 7002").Rows(0)(0)))
     End Sub
+
+    ' Una estacion sin estacion de trabajo para esta maquina (o ninguna en la sesion) no reimprime
+    ' con IVA 0: va a darla de alta.
+    <Fact>
+    Public Sub ReimpresionSinEstacionDeTrabajoVaADarlaDeAlta()
+        Preparar()
+        Ejecutar("Delete TFacturas Where NumFactura = 26 and NumSerie = 7002 " & _
+                 "Insert TFacturas (NumFactura, NumSerie, NumEmpresa, Fecha_Emision, Concepto, Monto, MontoPagado) Values (26, 7002, 0, GetDate(), 'F26 Concepto', 50, 50)")
+        Dim C As HttpClient = Cliente()
+        EntrarConSerie(C, "/facturacion/listar_empresas_mantenimiento_facturas.aspx")
+        For Each NumEs As String In {"7026", ""}
+            IniciarSesion(C, NumEs:=NumEs)
+            Dim R As HttpResponseMessage = C.GetAsync(Url & "/facturacion/reimpresion_factura.aspx?NumFactura=26&NumSerie=7002&NuevoFolio=0&TipoBusqueda=1&NumEmpresa=0").Result
+            Assert.Contains("alta_estacion_trabajo.aspx", Ubicacion(R))
+        Next
+    End Sub
+
+    ' La reimpresion de una factura que no existe va a la pagina de error y cierra su conexion: no
+    ' queda ninguna con la transaccion abierta.
+    <Fact>
+    Public Sub ReimpresionDeUnaFacturaQueNoExisteCierraSuConexion()
+        Preparar()
+        Dim C As HttpClient = Cliente()
+        EntrarConSerie(C, "/facturacion/listar_empresas_mantenimiento_facturas.aspx")
+        Dim Abiertas As String = "Select count(*) From pg_stat_activity Where state = 'idle in transaction'"
+        Dim Antes As Integer = CInt(Consultar(Abiertas).Rows(0)(0))
+        Dim R As HttpResponseMessage = C.GetAsync(Url & "/facturacion/reimpresion_factura.aspx?NumFactura=9999&NumSerie=7002&NuevoFolio=0&TipoBusqueda=1&NumEmpresa=0").Result
+        Assert.Contains("error.aspx", Ubicacion(R))
+        Assert.InRange(CInt(Consultar(Abiertas).Rows(0)(0)), 0, Antes)
+    End Sub
 End Class
