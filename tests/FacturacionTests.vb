@@ -275,6 +275,9 @@ Public Class FacturacionTests
         Assert.Matches("id=""LFacturadoTotal""[^>]*>100\.00<", Html)
         Assert.Matches("id=""LVentasJarreo""[^>]*>60\.00<", Html)
         Assert.Matches("id=""LSugerido""[^>]*>200\.00<", Html)
+        ' Desde las 11:00 del 12: lo facturado cuenta desde la misma hora que las ventas (la venta facturada fue a las 10:00)
+        Html = Enviar(C, Pagina, Html, New Dictionary(Of String, String) From {{"CFechaInicial", "12/03/2020"}, {"CHoraInicial", "1100"}}, "BtnBuscarMovimientos").Content.ReadAsStringAsync().Result
+        Assert.Matches("id=""LFacturadoTotal""[^>]*>0\.00<", Html)
         ' Cada busqueda devuelve su conexion: cinco mas no abren cinco conexiones nuevas en el servidor
         Dim Abiertas As String = "Select count(*) From pg_stat_activity Where datname Is Not Null"
         Dim Antes As Integer = CInt(Consultar(Abiertas).Rows(0)(0))
